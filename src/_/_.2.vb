@@ -1,0 +1,329 @@
+Imports System.IO
+Imports Helpers
+
+Namespace ӟ
+Partial Public Class Ӣ
+    Inherits DevComponents.DotNetBar.Office2007RibbonForm
+
+    ''' <summary>
+    ''' Draw Items in View
+    ''' </summary>
+    ''' <param name="e">Für gewöhnlich Tiles</param>
+    Private Sub DrawFileItem(ByVal sender As Object, ByVal e As DrawListViewItemEventArgs)
+        Dim w As Integer
+        Dim h As Integer
+        Dim img As Image
+        Dim text2draw As String
+        Dim job As FileEntry
+        Dim s1 As Size
+        Dim newJob As FileEntry
+        Dim id As Integer = CInt(e.Item.Tag)
+        Dim item2draw As FileInfo = AppState.Files(id)
+        If thumbnailCache.ContainsKey(item2draw.FullName) Then
+            img = thumbnailCache(item2draw.FullName).Thumbnail
+            s1 = thumbnailCache(item2draw.FullName).ImageSize
+            If (img.Width < selectedIndex AndAlso s1.Width >= selectedIndex) OrElse (img.Height < selectedIndex AndAlso s1.Height >= selectedIndex) Then
+                img = loadingImage
+                If Not thumbnailCache(item2draw.FullName).Thumbnail Is noImage Then thumbnailCache(item2draw.FullName).Thumbnail.Dispose()
+                thumbnailCache(item2draw.FullName) = Nothing
+                thumbnailCache.Remove(item2draw.FullName)
+                newJob.FilePath = item2draw.FullName
+                newJob.ItemIndex = e.ItemIndex
+                If Not pendingJobs.Contains(newJob) Then pendingJobs.Enqueue(newJob)
+            End If
+        Else
+            job.FilePath = item2draw.FullName
+            job.ItemIndex = e.ItemIndex
+            If Not pendingJobs.Contains(job) Then pendingJobs.Enqueue(job)
+            img = loadingImage
+        End If
+
+        If (e.State And ListViewItemStates.Default) <> 0 Then e.Graphics.FillRectangle(Brushes.White, e.Bounds)
+
+        If Form.ActiveForm Is Me Then
+            If e.Item.Selected And (e.State And ListViewItemStates.Hot) = 0 Then
+                e.Graphics.DrawLine(penSelected, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(penSelected, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(penSelected, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(penSelected, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
+                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(246, 251, 253), Color.FromArgb(213, 239, 252), Drawing2D.LinearGradientMode.Vertical), r)
+            End If
+            If (e.State And ListViewItemStates.Hot) <> 0 And Not e.Item.Selected Then
+                e.Graphics.DrawLine(penHot, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(penHot, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(penHot, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(penHot, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
+                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(245, 250, 253), Color.FromArgb(232, 245, 253), Drawing2D.LinearGradientMode.Vertical), r)
+            End If
+            If (e.State And ListViewItemStates.Hot) <> 0 And e.Item.Selected Then
+                e.Graphics.DrawLine(penHotSelected, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(penHotSelected, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(penHotSelected, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(penHotSelected, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
+                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(242, 249, 253), Color.FromArgb(197, 232, 250), Drawing2D.LinearGradientMode.Vertical), r)
+            End If
+        Else
+            If e.Item.Selected Then
+                e.Graphics.DrawLine(penInactive, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(penInactive, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(penInactive, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(penInactive, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
+                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(248, 248, 248), Color.FromArgb(229, 229, 229), Drawing2D.LinearGradientMode.Vertical), r)
+            End If
+        End If
+
+        'Zeichnen des Bildes
+        w = Math.Min(selectedIndex, img.Width)
+        h = Math.Min(selectedIndex, img.Height)
+        e.Graphics.DrawImage(img, CSng(e.Bounds.X + (e.Bounds.Width - w) / 2), CSng(e.Bounds.Y + (e.Bounds.Height - h) / 2 - 12), w, h)
+
+        text2draw = ""
+        If AppState.NamesById(id) = "" Then
+            text2draw = item2draw.Name
+        Else
+            text2draw = AppState.NamesById(id)
+        End If
+        If text2draw.Length > selectedIndex / 5 - 2 Then
+            text2draw = Strings.Left(text2draw, CInt(selectedIndex / 5 - 2)) & StringLookup.UnpackString("", 106611084)
+        End If
+        e.Graphics.DrawString(text2draw, lvFiles.Font, Brushes.Black, e.Bounds.X + (e.Bounds.Width - e.Graphics.MeasureString(text2draw, lvFiles.Font).Width) / 2, e.Bounds.Y + selectedIndex + 10)
+    End Sub
+
+    Private Sub OnScanButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnScan.Click
+        If Not bgwScanner.IsBusy Then
+            StartScan()
+        Else
+            bgwScanner.CancelAsync()
+        End If
+    End Sub
+
+    'Suchfunktionen
+    ''' <summary>
+    ''' Suche nach Text im Textfeld
+    ''' </summary>
+    Private Sub OnSearchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFilter.Click
+        ApplyViewFilter(Me.txtSearch.TextBox.Text)
+    End Sub
+
+    Private Sub RefreshCommandStates(ByVal sender As Object) Handles txtSearch.InputTextChanged
+        progressTotal = 0
+        btnFindNext.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "")
+        btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+    End Sub
+
+    Private Sub OnSearchTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
+        progressTotal = 0
+        btnFindNext.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "")
+        btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+    End Sub
+
+    Private Sub OnSearchKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyDown
+        If e.KeyCode = Keys.Enter Then FindNext(Me.txtSearch.TextBox.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Suche das erste Element nach dem aktuellen
+    ''' </summary>
+    Private Sub OnSearchRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
+        FindNext(Me.txtSearch.TextBox.Text)
+    End Sub
+
+    Private Sub OnNewItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        ToggleSelection()
+    End Sub
+
+    Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAbout.Click
+        ShowAbout()
+    End Sub
+
+    'Kontextmenü
+    Private Sub OnListMouseLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        fileToolTip.HideTooltip()
+    End Sub
+
+    Private Sub OnMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        OpenSelectedFile()
+    End Sub
+
+    Private Sub OnOpenFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyFiles.Click
+        CopySelectedFiles()
+    End Sub
+
+    Private Sub OnCopyItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyToClipboard.Click
+        CopySelectedFilesToClipboard()
+    End Sub
+
+    Private Sub OnPasteClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        OpenContainingFolder()
+    End Sub
+
+    Private Sub OnRefreshItemsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        fileToolTip.HideTooltip()
+        CancelTooltip()
+    End Sub
+
+    Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPreview.Click
+        If lvFiles.SelectedItems.Count > 0 Then
+            LoadImageFile(AppState.Files(CInt(lvFiles.SelectedItems(0).Tag)).FullName)
+            EnterPreview()
+        End If
+    End Sub
+
+    Private Sub OnOpenFileClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        If lvFiles.SelectedItems.Count > 0 Then
+            System.Diagnostics.Process.Start(AppState.Files(CInt(lvFiles.SelectedItems(0).Tag)).FullName)
+        End If
+    End Sub
+
+    Private Sub OnListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        fileToolTip.HideTooltip()
+    End Sub
+
+    Private Sub OnListEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+        lvFiles.Select()
+    End Sub
+
+#Region "User Key"
+    Private Sub OnListMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim i As ListViewItem = lvFiles.GetItemAt(e.X, e.Y)
+        If Not i Is Nothing Then progressTotal = i.Index : btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+    End Sub
+
+    Private Sub OnListDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim item As ListViewItem = lvFiles.GetItemAt(e.X, e.Y) 'Bestimme das geklickte Objekt
+        If Not item Is Nothing Then
+            Dim p As String = AppState.Files(CInt(item.Tag)).FullName
+            Select Case My.Settings.FileListDoubleClick
+                Case 0
+                    pageNumber = item.Index
+                    LoadImageFile(p)
+                    EnterPreview()
+                Case 1
+                    System.Diagnostics.Process.Start(p)
+            End Select
+        End If
+    End Sub
+
+    Private Sub OnListKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Select Case e.KeyCode
+            Case Keys.C 'Copy Selected
+                If e.Control Then CopySelectedFilesToClipboard()
+            Case Keys.Delete
+                RemoveSelectedItems()
+        End Select
+    End Sub
+
+    Private Sub OnItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs)
+        UpdateMenuStates()
+        lblSelected.Text = Format(lvFiles.SelectedItems.Count, StringLookup.UnpackString("", 1674142083)) & StringLookup.UnpackString("", 850463503)
+    End Sub
+
+    Private Sub OnListSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        UpdateMenuStates()
+    End Sub
+
+#End Region
+
+#Region "Ribbon"
+
+    '''''''''''''''''''''''''''''''''''''
+    '''Datei
+    Private Sub OnSortRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSort.Click
+        SortItems()
+    End Sub
+
+    Private Sub OnSortAndRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearAll.Click
+        ClearAll()
+        UpdateMenuStates()
+    End Sub
+
+    Private Sub OnDeleteClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemove.Click
+        RemoveSelectedItems()
+    End Sub
+
+    Private Sub OnRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExport.Click
+        ExportListWithDialog()
+    End Sub
+
+    Private Sub OnPropertiesClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        LoadFromChosenFile()
+    End Sub
+
+    '''''''''''''''''''''''''''''''''''''
+    ''Ansicht
+    Private Sub OnDetailsViewClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnDetailsView.Click
+        If AppState.FileListSettings.View = ViewMode.Details Then Exit Sub
+        Dim index As Integer
+        AppState.FileListSettings.View = ViewMode.Details
+        lvFiles.OwnerDraw = False
+        lvFiles.LabelEdit = False
+        If lvFiles.Items.Count > 0 Then
+            Try
+                index = lvFiles.GetItemAt(20, 25).Index
+            Catch ex As Exception
+                index = 0
+            End Try
+        End If
+        lvFiles.View = View.Details
+        If lvFiles.Items.Count > 0 Then lvFiles.TopItem = lvFiles.Items(index)
+    End Sub
+
+    ''' <summary>
+    ''' Zeige als Thumbnails an
+    ''' </summary>
+    Private Sub OnTileViewClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTileView.Click
+        If AppState.FileListSettings.View = ViewMode.Thumbnails Then Exit Sub
+        Dim index As Integer
+        Dim visibleIndex As Integer
+        Dim target As Integer
+        Dim newTop As Integer
+
+        AppState.FileListSettings.View = ViewMode.Thumbnails
+        lvFiles.OwnerDraw = True
+        lvFiles.LabelEdit = True
+        If lvFiles.Items.Count > 0 Then index = lvFiles.TopItem.Index
+        lvFiles.View = View.Tile
+        If lvFiles.Items.Count > 0 Then
+            lvFiles.EnsureVisible(index)
+            visibleIndex = lvFiles.GetItemAt(10, 30).Index
+            target = index + (index - visibleIndex)
+            If target > lvFiles.Items.Count - 1 Then
+                newTop = lvFiles.Items.Count - 1
+            Else
+                newTop = target
+            End If
+            If newTop < 0 Then newTop = 0
+            lvFiles.EnsureVisible(newTop)
+        End If
+    End Sub
+
+    Private Sub OnGroupNoneClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupNone.Click
+        lastGroupMode = AppState.FileListSettings.GroupBy
+        AppState.FileListSettings.GroupBy = FileGroupMode.None
+        lvFiles.ShowGroups = False
+    End Sub
+
+    Private Sub OnGroupByTypeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupByType.Click
+        AppState.FileListSettings.GroupBy = FileGroupMode.ByType
+        If Not lvFiles.ShowGroups Then lvFiles.ShowGroups = True
+        If AppState.FileListSettings.GroupBy = lastGroupMode AndAlso Not forceRegroup Then Exit Sub
+        lastGroupMode = AppState.FileListSettings.GroupBy
+        LoadFiles()
+    End Sub
+
+    Private Sub OnGroupByDateClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupByDate.Click
+        AppState.FileListSettings.GroupBy = FileGroupMode.ByDate
+        If Not lvFiles.ShowGroups Then lvFiles.ShowGroups = True
+        If AppState.FileListSettings.GroupBy = lastGroupMode AndAlso Not forceRegroup Then Exit Sub
+        lastGroupMode = AppState.FileListSettings.GroupBy
+        LoadFiles()
+    End Sub
+
+#End Region
+
+End Class
+End Namespace
