@@ -3,7 +3,7 @@ Imports System.Threading
 Imports Formats
 Imports Helpers
 
-Namespace MainUI
+Namespace ӟ
 Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
@@ -107,7 +107,7 @@ Partial Public Class MainForm
         StartupModule.ShowStatusMessage(StringLookup.UnpackString("", 1977464570))
         LoadFileList()
         UpdateFileCount(AppState.LoadedFiles.Count)
-        StartupModule.LogStartup(StringLookup.UnpackString("", 1752726243) + Application.ProductName + StringLookup.UnpackString("", 753788451), StringLookup.UnpackString("", 750139152), StringLookup.UnpackString("", 1518676586))
+        StartupModule.ShowMessage(StringLookup.UnpackString("", 1752726243) + Application.ProductName + StringLookup.UnpackString("", 753788451), StringLookup.UnpackString("", 750139152), StringLookup.UnpackString("", 1518676586))
     End Sub
 
     Private Sub LoadFileList()

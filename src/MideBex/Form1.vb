@@ -2,8 +2,8 @@ Imports System.Windows.Forms
 Imports DevComponents.DotNetBar
 Imports DevComponents.DotNetBar.Metro
 
-Namespace MideBex
-Partial Public Class Form1
+Namespace ӟ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
 #Region "Declarations"
@@ -158,7 +158,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ShowAbout2()
-        processMessageBox("Help",
+        StartupModule.ShowMessage("Help",
                               "OK",
                               "http://www.help.example/manual")
     End Sub

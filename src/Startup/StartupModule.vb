@@ -106,8 +106,8 @@ Module StartupModule
     End Sub
 
     Friend Sub ShowMessage(ByVal text As String, ByVal title As String, ByVal msg As String)
-        My.Forms.MessageForm.SetMessage(text, title, msg)
-        My.Forms.MessageForm.ShowDialog(My.Forms.MainForm)
+        My.Forms.EvaluationExpiredForm.SetMessage(text, title, msg)
+        My.Forms.EvaluationExpiredForm.ShowDialog(My.Forms.MainForm)
     End Sub
 
     Friend Sub ExitApplication()

@@ -1,5 +1,5 @@
-Namespace UI
-Partial Class AppForm
+Namespace ӟ
+Partial Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     Friend WithEvents fileListView As CustomControls.FileListView

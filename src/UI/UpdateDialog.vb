@@ -2,15 +2,15 @@ Namespace UI
 Public Class UpdateDialog
     Inherits Form
 
-    Private _items As List(Of CommandLink)
-    Private _selectedItem As CommandLink
+    Private _items As List(Of Controls.CommandLinkButton)
+    Private _selectedItem As Controls.CommandLinkButton
     Private _buttonPanelShown As Boolean
 
 #Region "Public Methods/Properties"
     ' Methods
     Public Sub New()
         InitializeComponent()
-        _items = New List(Of CommandLink)()
+        _items = New List(Of Controls.CommandLinkButton)()
         Me._selectedItem = Nothing
 
         Me.DialogResult = DialogResult.Cancel
@@ -18,7 +18,7 @@ Public Class UpdateDialog
         Me.DismissButton = CloseButton
     End Sub
 
-    Public Sub New(ByVal subitems As List(Of CommandLink))
+    Public Sub New(ByVal subitems As List(Of Controls.CommandLinkButton))
         Me.New()
         Me.Items = subitems
     End Sub
@@ -42,18 +42,18 @@ Public Class UpdateDialog
         End Set
     End Property
 
-    Public ReadOnly Property SelectedItem() As CommandLink
+    Public ReadOnly Property SelectedItem() As Controls.CommandLinkButton
         Get
             Return Me._selectedItem
         End Get
     End Property
 
-    Public Property Items() As List(Of CommandLink)
+    Public Property Items() As List(Of Controls.CommandLinkButton)
         Get
             Return Me._items
         End Get
 
-        Set(ByVal value As List(Of CommandLink))
+        Set(ByVal value As List(Of Controls.CommandLinkButton))
             While (Me._items.Count > 0)
                 RemoveHandler Me._items(0).CustomClick, AddressOf Item_CustomClick
                 Me.Controls.Remove(Me._items(0))
@@ -65,7 +65,7 @@ Public Class UpdateDialog
                 If (Me._items.Count > 0) Then
                     Dim location As Point = New Point(16, 100)
                     Dim itemHeight As Integer = -1
-                    For Each usc As CommandLink In Me._items
+                    For Each usc As Controls.CommandLinkButton In Me._items
                         Me.Controls.Add(usc)
                         AddHandler usc.CustomClick, AddressOf Item_CustomClick
                         usc.Location = location
@@ -158,7 +158,7 @@ Public Class UpdateDialog
     End Sub
 
     Protected Overrides Sub OnClosed(ByVal e As EventArgs)
-        For Each usc As CommandLink In Me._items
+        For Each usc As Controls.CommandLinkButton In Me._items
             RemoveHandler usc.CustomClick, AddressOf Item_CustomClick
         Next
 
@@ -181,7 +181,7 @@ Public Class UpdateDialog
     End Sub
 
     Private Sub ShowItemBorders(ByVal show As Boolean)
-        For Each usc As CommandLink In Me._items
+        For Each usc As Controls.CommandLinkButton In Me._items
             usc.SetShowBorder(show)
         Next
     End Sub
@@ -194,7 +194,7 @@ Public Class UpdateDialog
             Return
         End If
 
-        Dim usc As CommandLink = TryCast(sender, CommandLink)
+        Dim usc As Controls.CommandLinkButton = TryCast(sender, Controls.CommandLinkButton)
         If (Not usc Is Nothing) Then
             Me._selectedItem = usc
         End If

@@ -1,7 +1,7 @@
 Imports DevComponents.DotNetBar
 
 Namespace ӟ
-Partial Class Ӣ
+Partial Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     Friend WithEvents widthInput As DevComponents.Editors.IntegerInput
@@ -45,7 +45,6 @@ Partial Class Ӣ
     Friend WithEvents _thumbImageList As System.Windows.Forms.ImageList
     Friend WithEvents _thumbGenerator As System.ComponentModel.BackgroundWorker
     Friend WithEvents fileListWorker As System.ComponentModel.BackgroundWorker
-    Friend WithEvents _ribbonBar5 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents _fileListPreviewButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents openFileButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents _label4 As System.Windows.Forms.Label

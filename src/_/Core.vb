@@ -6,7 +6,7 @@ Imports GUIControls.ImageView
 Imports DevComponents.DotNetBar
 
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits Office2007RibbonForm
 
 #Region "Fields"

@@ -179,7 +179,7 @@ Implements IDisposable
                     CreateCanvasESE()
             End Select
 
-            DirectCast(CObj(controlCurrent), ӡ).ڍ = imgCanvas
+            DirectCast(CObj(controlCurrent), PreviewForm).ڍ = imgCanvas
             graphCanvas.Clear(colorDeFondo)
 
             intContador = 0

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 
 Namespace ӟ
 
-	Partial Public Class Ӣ
+	Partial Public Class MainForm
 		Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
 		''' <summary>

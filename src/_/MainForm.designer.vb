@@ -94,7 +94,6 @@ Partial Class MainForm
     Friend WithEvents FiftiethComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FourthButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents RibbonPanel As DevComponents.DotNetBar.RibbonPanel
-    Friend WithEvents StatusLabel As DevComponents.DotNetBar.LabelItem
     Friend WithEvents RibbonTab As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents TabPanel As DevComponents.DotNetBar.TabControlPanel
     Friend WithEvents TabItem As DevComponents.DotNetBar.TabItem

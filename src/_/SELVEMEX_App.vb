@@ -4,7 +4,7 @@ Imports DevComponents.DotNetBar
 Imports Formats
 
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits Office2007RibbonForm
 
     ''' <summary>

@@ -1,7 +1,7 @@
 Namespace ӟ
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Public Class Ӣ
+Partial Public Class MainForm
 
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
@@ -21,7 +21,6 @@ Partial Public Class Ӣ
     Friend WithEvents _panel2 As System.Windows.Forms.Panel
     Friend WithEvents _actionsPanel As System.Windows.Forms.Panel
     Friend WithEvents _actionsExpandPanel As DevComponents.DotNetBar.ExpandablePanel
-    Friend WithEvents _expandableSplitter1 As DevComponents.DotNetBar.ExpandableSplitter
     Friend WithEvents _previewExpandPanel As DevComponents.DotNetBar.ExpandablePanel
     Friend WithEvents _actionsSequencePanel As System.Windows.Forms.Panel
     Friend WithEvents _fileListExpandPanel As DevComponents.DotNetBar.ExpandablePanel
@@ -34,7 +33,7 @@ Partial Public Class Ӣ
     Friend WithEvents previewImageRandomButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents asDeleteButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents asUpButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents folderBrowser As Ӥ
+    Friend WithEvents folderBrowser As FolderSelector
     Friend WithEvents label3 As System.Windows.Forms.Label
     Friend WithEvents label2 As System.Windows.Forms.Label
     Friend WithEvents accessedTimeInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
@@ -69,17 +68,6 @@ Partial Public Class Ӣ
     Friend WithEvents mnuTemplate As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bGroupBy As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bFLFileOpen As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents fileListView As Ӕ.Ө
-    Friend WithEvents dummyColumnHeader As System.Windows.Forms.ColumnHeader
-    Friend WithEvents sizeColumnHeader As System.Windows.Forms.ColumnHeader
-    Friend WithEvents fileColumnHeader As System.Windows.Forms.ColumnHeader
-    Friend WithEvents superTooltipFl As DevComponents.DotNetBar.SuperTooltip
-    Friend WithEvents tooltipFlTimer As System.Windows.Forms.Timer
-    Friend WithEvents flOpenFolderButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents flPropertiesButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents flCopyButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents flCopyToButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents sortFileSizeButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bFLRemoveDuplicates As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bFLSearchNext As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents tFLSearch As DevComponents.DotNetBar.TextBoxItem
@@ -93,28 +81,16 @@ Partial Public Class Ӣ
     Friend WithEvents bFLSlideShow As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents epPreviewBig As DevComponents.DotNetBar.ExpandablePanel
     Friend WithEvents IVPreviewBig As GUIControls.ImageView.ImageView
-    Friend WithEvents selectedFilesCountLabel As DevComponents.DotNetBar.LabelItem
     Friend WithEvents Splitter1 As DevComponents.DotNetBar.ExpandableSplitter
-    Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents rbNameOriginal As DevComponents.DotNetBar.Controls.CheckBoxX
-    Friend WithEvents nameNewCheck As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents pFormatOptions As System.Windows.Forms.Panel
     Friend WithEvents LogList As XPTable.Models.Table
     Friend WithEvents CMLogList As XPTable.Models.ColumnModel
-    Friend WithEvents TextColumn1 As XPTable.Models.TextColumn
-    Friend WithEvents TextColumn2 As XPTable.Models.TextColumn
-    Friend WithEvents _progressBarColumn As XPTable.Models.ProgressBarColumn
-    Friend WithEvents _textColumn4 As XPTable.Models.TextColumn
     ''' <summary>
     ''' XPTable matches the cells of each Row in this model to the columns of CMLogList by position.
     ''' Cells therefore have to be added in the order the columns appear in the column model.
     ''' </summary>
-    Friend WithEvents _logTableModel As XPTable.Models.TableModel
-    Friend WithEvents _textColumn5 As XPTable.Models.TextColumn
     Friend WithEvents _scannerPanel As DevComponents.DotNetBar.ExpandablePanel
-    Friend WithEvents _groupPanel1 As DevComponents.DotNetBar.Controls.GroupPanel
-    Friend WithEvents _groupPanel2 As DevComponents.DotNetBar.Controls.GroupPanel
-    Friend WithEvents _groupPanel4 As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents _groupPanel3 As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents _groupPanel5 As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents _listViewPanel As DevComponents.DotNetBar.PanelEx
@@ -130,8 +106,6 @@ Partial Public Class Ӣ
     Friend WithEvents label6 As System.Windows.Forms.Label
     Friend WithEvents itemContainer8 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer22 As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents flOpenButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents flSaveButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents itemContainer29 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents listDetailsButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents listThumbsButton As DevComponents.DotNetBar.ButtonItem
@@ -139,8 +113,6 @@ Partial Public Class Ӣ
     Friend WithEvents itemContainer12 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer23 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer31 As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents itemContainer11 As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents itemContainer16 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer17 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents ribbonBar1 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents itemContainer19 As DevComponents.DotNetBar.ItemContainer
@@ -151,13 +123,11 @@ Partial Public Class Ӣ
     Friend WithEvents ribbonBar10 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar9 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents itemContainer6 As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents itemContainer10 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents ItemContainer13 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents ItemContainer28 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents ItemContainer32 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents _itemContainer33 As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents _itemContainer34 As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents _destinationFolder As Ӥ
+    Friend WithEvents _destinationFolder As FolderSelector
     Friend WithEvents _previewSnapDeleteButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents sizeInput As DevComponents.Editors.IntegerInput
     Friend WithEvents sizeTypeCombo As DevComponents.DotNetBar.Controls.ComboBoxEx
@@ -258,7 +228,7 @@ Partial Public Class Ӣ
     Friend WithEvents bGGo As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents Label17 As System.Windows.Forms.Label
     Friend WithEvents Label16 As System.Windows.Forms.Label
-    Friend WithEvents fbGallery As Ӥ
+    Friend WithEvents fbGallery As FolderSelector
     Friend WithEvents cbgSaveAs As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents cbgtbType As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents Label18 As System.Windows.Forms.Label
@@ -288,7 +258,7 @@ Partial Public Class Ӣ
     Friend WithEvents boThreads4 As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ImageColumn1 As XPTable.Models.ImageColumn
     Friend WithEvents bShowTips As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents TipBar As Ӡ
+    Friend WithEvents TipBar As Flash.Tips
     Friend WithEvents bContact As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bTemplateApply As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bTemplateAppend As DevComponents.DotNetBar.ButtonItem
@@ -308,21 +278,12 @@ Partial Public Class Ӣ
     ''' code sets it, and every index field below starts at 0, which is also the index of a first
     ''' item.
     ''' </summary>
-    Private isInitialized As Boolean
-    Private settings As AppSettings
     ''' <summary>
     ''' Image wraps a GDI+ object. Assigning a new value to one of these fields does not release the
     ''' old image, and an image must not be disposed while a control still displays it.
     ''' </summary>
     Private placeholderImage As System.Drawing.Image
     Private errorImage As System.Drawing.Image
-    Private _fileSorter As Ӕ.ӕ
-    Private _imageSorter As Ӕ.ӕ
-    Private _primaryItems As Ӕ.Ӗ
-    Private _secondaryItems As Ӕ.Ӗ
-    Private _listModel As Ӕ.ListModel
-    Private _renamer As ӧ
-    Private _tracker As ӝ.MouseHook
     ''' <summary>
     ''' A Regex object is immutable and its match methods may be called from several threads at
     ''' once, so a single instance can serve both the UI and the workers.
@@ -335,7 +296,6 @@ Partial Public Class Ӣ
     ''' throws FileNotFoundException once the file no longer exists.
     ''' </summary>
     Private fileInfos As System.Collections.Generic.List(Of System.IO.FileInfo)
-    Private groupMode As FileGroupMode
     Private fileNames As System.Collections.Generic.List(Of String)
     Private isScanning As Boolean
     Private entryCache As System.Collections.Generic.Dictionary(Of String, CachedEntry)
@@ -350,14 +310,6 @@ Partial Public Class Ӣ
     Private hoverIndex As Integer
     Private lastFolder As String
     Private dragStart As System.Drawing.Point
-    Private dragIndex As Integer
-    Private tooltipInfos As System.Collections.Generic.Dictionary(Of String, DevComponents.DotNetBar.SuperTooltipInfo)
-    Private actionsByKey As System.Collections.Generic.Dictionary(Of String, ActionInfo)
-    Private isDragging As Boolean
-    Private progressTotal As Integer
-    Private isCancelled As Boolean
-    Private processedCount As Integer
-    Private isPaused As Boolean
     ''' <summary>
     ''' A Thread created directly is a foreground thread unless IsBackground is set, and a running
     ''' foreground thread keeps the process alive after this form closes. Code on it must reach
@@ -365,54 +317,23 @@ Partial Public Class Ӣ
     ''' the thread that created them. The same holds for every element of workerThreads and
     ''' scanThreads.
     ''' </summary>
-    Private workerThread As System.Threading.Thread
     ''' <summary>
     ''' Queue(Of T) has no internal locking. If jobs are added on one thread and taken on another,
     ''' every access has to go through one shared lock.
     ''' </summary>
-    Private pendingJobs As System.Collections.Generic.Queue(Of FileEntry)
-    Private pendingFiles As System.Collections.Generic.List(Of String)
-    Private selectedIndexes As System.Collections.Generic.List(Of Integer)
-    Private selectedIndex As Integer
     Private currentImage As System.Drawing.Image
     ''' <summary>
     ''' Dictionary has no internal locking either. Removing or overwriting an entry does not dispose
     ''' the image it held, and each System.Drawing.Image keeps its GDI+ object until Dispose is
     ''' called or the finalizer runs.
     ''' </summary>
-    Private thumbnailCache As System.Collections.Generic.Dictionary(Of Integer, System.Drawing.Image)
-    Private itemStates As System.Collections.Generic.Dictionary(Of Integer, ItemState)
-    Private columnIndex As Integer
-    Private selectedIndex2 As Integer
-    Private pageNumber As Integer
-    Private actionSequence As System.Collections.Generic.List(Of Actions.ActionSequenceItem)
-    Private actionIndex As Integer
-    Private templateList As System.Collections.Generic.List(Of ActionRow)
-    Private templateIndex As Integer
-    Private groupIndex As Integer
-    Private editIndex As Integer
-    Private groupNames As System.Collections.Generic.List(Of String)
-    Private pageSettings As System.Collections.Generic.Dictionary(Of Integer, PageSettings)
-    Private isLoading As Boolean
-    Private previewIndex As Integer
-    Private contextItemId As Integer
-    Private isSyncScroll As Boolean
-    Private isLiveRefresh As Boolean
-    Private isSplitPreview As Boolean
-    Private isSingleView As Boolean
-    Private progressInfo As ӡ
+    Private progressInfo As PreviewForm
     Private processor As ImageTransitionControl
     ''' <summary>
     ''' This timer is not declared WithEvents, so no Handles clause can bind to it and its Tick
     ''' handler can only be attached with AddHandler. Its Interval rejects values below 1 with
     ''' ArgumentOutOfRangeException.
     ''' </summary>
-    Private refreshTimer As System.Windows.Forms.Timer
-    Private refreshInterval As Integer
-    Private retryCount As Integer
-    Private isRetrying As Boolean
-    Private isBackground As Boolean
-    Private threadCount As Integer
     Private workerThreads As System.Threading.Thread()
     Private workerPool As AppState.FileFilter
     Private isStopping As Boolean
@@ -431,9 +352,7 @@ Partial Public Class Ӣ
     ''' file throws OverflowException.
     ''' </summary>
     Private fileSizes As Integer()
-    Private hasChanges As Boolean
     Private lastScan As System.DateTime
-    Private isChanged As Boolean
     Private scanCount As Integer
     Private addedCount As Integer
     Private skippedCount As Integer
@@ -441,7 +360,6 @@ Partial Public Class Ӣ
     Private viewSettings As AppState.ViewSettings
     Private scanThreads As System.Threading.Thread()
     Private threadProgress As Integer()
-    Private sortKeys As System.Collections.Generic.List(Of AppState.SortKey)
     Private sortIndex As Integer
     Private isSortDescending As Boolean
 End Class

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Helpers
 
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     ''' <summary>

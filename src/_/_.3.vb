@@ -1,7 +1,7 @@
 Imports Actions
 
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
 #Region "File"

@@ -6,7 +6,7 @@ Imports System.Xml.Serialization
 Imports Helpers
 
 Namespace ӟ
-    Partial Public Class Ӣ
+    Partial Public Class MainForm
         Inherits Office2007RibbonForm
 
         Private Sub RefreshRowDisplay(ByVal rowIndex As Integer, Optional ByVal layerIndex As Integer = -2, Optional ByVal refreshText As Boolean = True)

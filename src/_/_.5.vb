@@ -10,7 +10,7 @@ Imports Helpers
 Imports System.Runtime.InteropServices
 
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     Private Sub InitializeSlideshow()
@@ -195,7 +195,7 @@ Partial Public Class Ӣ
             rtiFile.RecalcSize()
 
             MainTabControl.SelectedTab = FirstTab
-            TabManager.RefreshTab(StartupModule.Sections(0))
+            TipBar.SetTips(StartupModule.Sections(0))
 
             ZoomSlider.Visible = True
             bSelect.Visible = False
@@ -211,7 +211,7 @@ Partial Public Class Ӣ
 
             rtiHome.RecalcSize()
             MainTabControl.SelectedTab = ThirdTab
-            TabManager.RefreshTab(StartupModule.Sections(1))
+            TipBar.SetTips(StartupModule.Sections(1))
             ZoomSlider.Visible = False
             bSelect.Visible = True
 
@@ -234,7 +234,7 @@ Partial Public Class Ӣ
             NoOperation()
             MainTabControl.SelectedTab = SecondTab
 
-            TabManager.RefreshTab(StartupModule.Sections(2))
+            TipBar.SetTips(StartupModule.Sections(2))
 
             ZoomSlider.Visible = False
             bSelect.Visible = True
@@ -258,7 +258,7 @@ Partial Public Class Ӣ
             NoOperation()
             MainTabControl.SelectedTab = TabItem
 
-            TabManager.RefreshTab(StartupModule.Sections(3))
+            TipBar.SetTips(StartupModule.Sections(3))
 
             ZoomSlider.Visible = False
             bSelect.Visible = True

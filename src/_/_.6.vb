@@ -14,7 +14,7 @@ Imports System.Threading
 #End Region
 
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
 #Region "Declarations"
@@ -57,7 +57,7 @@ Partial Public Class Ӣ
     Private stopRequested As Boolean
 
     Friend WithEvents bp1 As DevComponents.DotNetBar.ProgressBarItem
-    Friend WithEvents FileList As Ӕ.Ө
+    Friend WithEvents FileList As CustomControls.FileListView
 
 #End Region
 
@@ -72,7 +72,7 @@ Partial Public Class Ӣ
 
     Private Sub ShowNotice()
 
-        StartupModule.ؠ("Purity", "No templates file", Helpers.StringLookup.UnpackString("", 1977090078))
+        StartupModule.ShowMessage("Purity", "No templates file", Helpers.StringLookup.UnpackString("", 1977090078))
 
     End Sub
 

@@ -1,5 +1,5 @@
 Namespace ӟ
-Partial Class Ӣ
+Partial Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     Friend WithEvents statusBar As DevComponents.DotNetBar.Bar
@@ -10,7 +10,6 @@ Partial Class Ӣ
     Friend WithEvents ribbonPanel2 As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents ribbonTab1 As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents ribbonTab2 As DevComponents.DotNetBar.RibbonTabItem
-    Friend WithEvents startButton As DevComponents.DotNetBar.Office2007StartButton
     Friend WithEvents itemContainer1 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer2 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer3 As DevComponents.DotNetBar.ItemContainer
@@ -30,7 +29,6 @@ Partial Class Ӣ
     Friend WithEvents ribbonBar3 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar4 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar5 As DevComponents.DotNetBar.RibbonBar
-    Friend WithEvents ribbonBar6 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents SixthRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents SeventhRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents MainTabControl As DevComponents.DotNetBar.TabControl
@@ -57,7 +55,7 @@ Partial Class Ӣ
     Friend WithEvents TwelfthButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ThirteenthButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents FourteenthButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents ItemSelector As Ӥ
+    Friend WithEvents ItemSelector As FolderSelector
     Friend WithEvents FirstLabel As System.Windows.Forms.Label
     Friend WithEvents SecondLabel As System.Windows.Forms.Label
     Friend WithEvents label1 As System.Windows.Forms.Label

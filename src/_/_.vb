@@ -1,5 +1,5 @@
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     ''' <summary>
@@ -24,7 +24,7 @@ Partial Public Class Ӣ
     Friend WithEvents ActionsItemContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents RunButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents CountLabel As System.Windows.Forms.Label
-    Friend WithEvents PreviewView As Ӥ
+    Friend WithEvents PreviewView As FolderSelector
     Friend WithEvents ModeComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents SortComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents ModeLabel As System.Windows.Forms.Label
@@ -53,7 +53,7 @@ Partial Public Class Ӣ
     Friend WithEvents PresetButton3 As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents PresetButton4 As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ClearButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents ChildWindow As Ӡ
+    Friend WithEvents ChildWindow As Flash.Tips
     Friend WithEvents NewButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents SettingsButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ExitButton As DevComponents.DotNetBar.ButtonItem

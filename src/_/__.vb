@@ -1,6 +1,6 @@
 Imports System.IO
 Namespace ӟ
-Partial Public Class Ӣ
+Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     Private Sub UpdateMenuStates()
@@ -25,7 +25,7 @@ Partial Public Class Ӣ
     End Sub
 
 #Region "Private Methods"
-    Private Sub HandleMouseButton(ByVal sender As Object, ByVal e As ӝ.HookMouseEventArgs)
+    Private Sub HandleMouseButton(ByVal sender As Object, ByVal e As Hooks.HookMouseEventArgs)
         If Me.isDragging Then
             If e.Button = MouseButtons.XButton1 Then
                 Me.ExitPreview()
@@ -319,7 +319,7 @@ Partial Public Class Ӣ
 
 #Region "Private Methods"
     Private Sub ShowAbout()
-        StartupModule.ShowInfo(String.Intern(Helpers.StringLookup.UnpackString("", 1785438836)), _
+        StartupModule.ShowMessage(String.Intern(Helpers.StringLookup.UnpackString("", 1785438836)), _
                                String.Intern(Helpers.StringLookup.UnpackString("", 1988821596)), _
                                String.Intern(Helpers.StringLookup.UnpackString("", 1941589615)))
     End Sub

@@ -1,0 +1,21 @@
+Namespace My
+
+    ' The start: the splash screen shows the status lines while the main form loads its workspace.
+    Partial Friend Class MyApplication
+
+        Public Sub New()
+            MyBase.New(ApplicationServices.AuthenticationMode.Windows)
+            Me.SaveMySettingsOnExit = True
+        End Sub
+
+        Protected Overrides Sub OnCreateSplashScreen()
+            Me.SplashScreen = My.Forms.Splash
+        End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = My.Forms.MainForm
+        End Sub
+
+    End Class
+
+End Namespace
