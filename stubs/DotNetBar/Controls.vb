@@ -100,13 +100,6 @@ Namespace DevComponents.DotNetBar
             text = System.Text.RegularExpressions.Regex.Replace(text, "<br\s*/?>", vbCrLf, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Return System.Net.WebUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Replace(text, "<[^>]*>", ""))
         End Function
-
-        ' Moves the children that are not docked below a title drawn at the top of the panel.
-        Sub MoveBelowTitle(ByVal panel As Control, ByVal titleHeight As Integer)
-            For Each c As Control In panel.Controls
-                If c.Dock = DockStyle.None Then c.Top += titleHeight
-            Next
-        End Sub
     End Module
 
     Public Class Office2007RibbonForm
@@ -490,7 +483,9 @@ Namespace DevComponents.DotNetBar.Controls
             MyBase.OnCreateControl()
             If _moved Then Return
             _moved = True
-            Markup.MoveBelowTitle(Me, TitleHeight)
+            For Each c As Control In Controls
+                If c.Dock = DockStyle.None Then c.Top += TitleHeight
+            Next
             Padding = New Padding(0, TitleHeight, 0, 0)
         End Sub
 

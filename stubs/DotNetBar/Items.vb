@@ -589,6 +589,13 @@ Namespace DevComponents.DotNetBar
         Public Sub RecalcLayout()
             ItemViews.Fill(Me, Items, Me)
         End Sub
+
+        ' Items keep the sizes they are given: the form's scaling does not change them.
+        Protected Overrides ReadOnly Property ScaleChildren As Boolean
+            Get
+                Return False
+            End Get
+        End Property
     End Class
 
     Public Class ItemPanel

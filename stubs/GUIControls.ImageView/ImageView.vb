@@ -10,8 +10,8 @@ Namespace GUIControls.ImageView
         Private _dragStart As Point
         Private _dragOrigin As Point
 
-        Public Event ZoomChanged As EventHandler
-        Public Event OriginChanged As EventHandler
+        Public Event ZoomChanged()
+        Public Event OriginChanged()
 
         Public Sub New()
             DoubleBuffered = True
@@ -39,7 +39,7 @@ Namespace GUIControls.ImageView
                 If value <= 0 OrElse value = _zoom Then Return
                 _zoom = value
                 Invalidate()
-                RaiseEvent ZoomChanged(Me, EventArgs.Empty)
+                RaiseEvent ZoomChanged()
             End Set
         End Property
 
@@ -52,7 +52,7 @@ Namespace GUIControls.ImageView
                 If value = _origin Then Return
                 _origin = value
                 Invalidate()
-                RaiseEvent OriginChanged(Me, EventArgs.Empty)
+                RaiseEvent OriginChanged()
             End Set
         End Property
 
@@ -64,8 +64,8 @@ Namespace GUIControls.ImageView
             _zoom = factor
             _origin = New Point(CInt(center.X - (center.X - oldOrigin.X) * oldZoom / factor), CInt(center.Y - (center.Y - oldOrigin.Y) * oldZoom / factor))
             Invalidate()
-            If _zoom <> oldZoom Then RaiseEvent ZoomChanged(Me, EventArgs.Empty)
-            If _origin <> oldOrigin Then RaiseEvent OriginChanged(Me, EventArgs.Empty)
+            If _zoom <> oldZoom Then RaiseEvent ZoomChanged()
+            If _origin <> oldOrigin Then RaiseEvent OriginChanged()
         End Sub
 
         ' Fits the image into the view (no enlarging) and centres it.
