@@ -20,7 +20,7 @@ Partial Public Class MainForm
     Private _tracker As New Hooks.MouseHook
     Private FileExplorerHoverItemIndex As Integer = -1
     Private addedFiles As New List(Of IO.FileInfo)
-    Private groupMode As FileGroupMode = FileGroupMode.None
+    Private lastGroupMode As FileGroupMode = FileGroupMode.None
     Private recentFiles As New List(Of String)
     Private isFileListDirty As Boolean = False
     Private fileCache As New Dictionary(Of String, CachedEntry)
@@ -44,7 +44,7 @@ Partial Public Class MainForm
     Private selectedIndexes As New List(Of Integer)
     Private selectedIndex As Integer = 100
     Private thumbnailCache As New Dictionary(Of Integer, Image)
-    Private itemStates As New Dictionary(Of Integer, ItemState)
+    Private itemStates As New Dictionary(Of Integer, SnapshotEntry)
     Private columnIndex As Integer = 1
     Private selectedIndex2 As Integer = 1
     Private pageNumber As Integer = -1
@@ -55,7 +55,7 @@ Partial Public Class MainForm
     Private groupIndex As Integer = 0
     Private editIndex As Integer = -1
     Private groupNames As New List(Of String)
-    Private pageSettings As New Dictionary(Of Integer, PageSettings)
+    Private pageSettings As New Dictionary(Of Integer, SavedSequence)
     Private isLoading As Boolean = False
     Private previewIndex As Integer = 0
     Private contextItemId As Integer = -1
@@ -99,7 +99,7 @@ Partial Public Class MainForm
         ProcessStartupFiles()
         StartupModule.ShowStatusMessage(StringLookup.UnpackString("", 1171756013))
         StartupModule.LoadSections()
-        ApplyViewerDefaults()
+        LoadSettingsToMenu()
         StartupModule.ShowStatusMessage(StringLookup.UnpackString("", 528671881))
         LoadListViewIcons()
         CreateToolTips()
@@ -139,7 +139,7 @@ Partial Public Class MainForm
             If listOfFile.Count > 0 Then
                 SetBusyState(True)
                 ClearAll()
-                SetStatusText(StringLookup.UnpackString("", 927733946))
+                ShowStatus(StringLookup.UnpackString("", 927733946))
                 For i As Integer = 0 To listOfFile.Count - 1
                     stepCounter += 1
                     If stepCounter = 300 Then
@@ -147,14 +147,14 @@ Partial Public Class MainForm
                         progressValue += 1
                         Application.DoEvents()
                         If progressValue < 50 Then
-                            LoadProgressBar.Value = progressValue
+                            StatusProgressBar.Value = progressValue
                         End If
                     End If
                     If IO.File.Exists(listOfFile(i)) Then
-                        AddFile(New IO.FileInfo(listOfFile(i)), "")
+                        RegisterFile(New IO.FileInfo(listOfFile(i)), "")
                     End If
                 Next
-                PopulateFileList(AppState.LoadedFiles)
+                AddFilesToList(AppState.LoadedFiles)
                 SetBusyState(False)
                 UpdateMenuStates()
             End If

@@ -133,7 +133,7 @@ Partial Public Class MainForm
         FourthRibbonBar.Enabled = True
         SixthRibbonBar2.Enabled = True
         sp1.Image = My.Resources.gal1_64
-        pb1.Value = 0
+        StatusProgressBar.Value = 0
     End Sub
 
     Private Sub EmptyPlaceholder()
@@ -184,7 +184,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RunSelectedAction()
-        Dim checkedItem As Actions.ActionSequenceItem = actionSequence(actionIndex).Clone(_SelectedActionID)
+        Dim checkedItem As Actions.ActionSequenceItem = actionSequence(actionIndex).Clone()
         AddAction(checkedItem.Action, checkedItem.InUse)
     End Sub
 

@@ -43,6 +43,45 @@ Friend Module AppState
     Friend PreviewSettings As New MideBex.PreviewOptions
     Friend FileListSettings As New MideBex.FileListOptions
 
+    ' The same registries and lists under the other names the code reads them by.
+    Friend Encoders As Dictionary(Of Integer, Formats.EncoderInfo) = _DicEncNuevo
+    Friend ImageEncoders As Dictionary(Of Integer, Formats.EncoderInfo) = _DicEncNuevo
+    Friend _ೃ As Dictionary(Of Integer, Formats.EncoderInfo) = _DicEncNuevo
+    Friend Decoders As Dictionary(Of Integer, Formats.DecoderInfo) = _DicDecodificadores
+    Friend ImageDecoders As Dictionary(Of Integer, Formats.DecoderInfo) = _DicDecodificadores
+    Friend ImageDecoderSystemDefault As Formats.DecoderInfo = _DefaultDecoder
+    Friend ActionTypes As Dictionary(Of Integer, Type) = _DicEncoders
+    Friend Files As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
+    Friend FilesById As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
+    Friend FileInfos As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
+    Friend LoadedFiles As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
+    Friend FoundFiles As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
+    Friend _ೈ As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
+    Friend FileIds As New List(Of Integer)
+    Friend FoundFileKeys As List(Of Integer) = FileIds
+    Friend _ೋ As List(Of Integer) = FileIds
+    Friend KnownPaths As New List(Of String)
+    Friend FilePaths As List(Of String) = KnownPaths
+    Friend Thumbnails As New Dictionary(Of Integer, Image)
+    Friend Settings As MideBex.FileOptions = _fileption
+    Friend SearchOptions As MideBex.FileOptions = _fileption
+
+    ' The encoder that LoadCodecs finds as the default, under its two names.
+    Friend Property DefaultEncoder As Formats.EncoderInfo
+        Get
+            Return _EncoderInfo
+        End Get
+        Set(ByVal value As Formats.EncoderInfo)
+            _EncoderInfo = value
+        End Set
+    End Property
+
+    Friend ReadOnly Property ImageEncoderSystemDefault As Formats.EncoderInfo
+        Get
+            Return _EncoderInfo
+        End Get
+    End Property
+
 #End Region
 
 #Region "Globales Cache"
@@ -80,6 +119,7 @@ Friend Module AppState
         Friend Path As String
         Friend Level As ViewLevel
         Friend EncoderCode As String
+        Friend ItemIndex As Integer
         Friend Modified As Date
     End Structure
 
@@ -141,12 +181,23 @@ Friend Module AppState
         Friend AutoRotate As Boolean
         Friend ShowToolbar As Boolean
         Friend ShowStatusBar As Boolean
+        ' The gallery export's own settings, read under their names in ExportForm.
+        Friend StyleIndex As Integer
+        Friend ExportFolder As String
+        Friend moi_cot_bang_bao_nhieu_dong As Integer
+        Friend moi_trang_bang_bao_nhieu_cot As Integer
+        Friend IncludeExtraAttribute As Boolean
+        Friend SeparateItemFiles As Boolean
     End Structure
 
     Friend Enum LayoutKind
         Grid = 0
         List = 1
         Tiles = 2
+        ' The gallery's image kinds are read through the same field.
+        Original = 0
+        Convert = 1
+        Png = 2
     End Enum
 
 End Module

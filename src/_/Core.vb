@@ -13,8 +13,6 @@ Partial Public Class MainForm
 
     Friend WithEvents _ribApd_Collection As RibbonBar
     Friend WithEvents _panImage As ExpandablePanel
-    Friend WithEvents _imgView As GUIControls.ImageView.ImageView
-    Friend WithEvents _ivComposite As GUIControls.ImageView.ImageView
     Friend WithEvents _colImage As System.Windows.Forms.DataGridViewImageColumn
     Friend WithEvents _gpFltGallery As GalleryContainer
     Friend WithEvents _pmOther As ButtonItem
@@ -56,7 +54,7 @@ Partial Public Class MainForm
             .FixedSize = New Size(75, 68)
         End With
         HelpTooltip.SetSuperTooltip(irBtn, New SuperTooltipInfo(item.Title, _
-                                                                String.Intern(Helpers.StringLookup.UnpackString("", 1438053274)), String.Intern(Helpers.StringLookup.UnpackString("", 2036186894)) + item.Description, _
+                                                                String.Intern(Helpers.StringLookup.UnpackString("", 1438053274)), String.Intern(Helpers.StringLookup.UnpackString("", 2036186894)) + item.ActionNames, _
                                                                 item.Thumbnail, _
                                                                 My.Resources.info_off32, _
                                                                 eTooltipColor.System))
@@ -145,7 +143,7 @@ Partial Public Class MainForm
 
             Dim irSer As New XmlSerializer(GetType(List(Of SerializableActionSequenceItem)), String.Intern(Helpers.StringLookup.UnpackString("", 2059519991)))
 
-            irMemStream = New MemoryStream(pageSettings(index).Data)
+            irMemStream = New MemoryStream(pageSettings(index).SequenceData)
             irList = CType(irSer.Deserialize(irMemStream), List(Of SerializableActionSequenceItem))
             irMemStream.Close()
 
@@ -160,7 +158,7 @@ Partial Public Class MainForm
             isLoading = False
 
             UpdateToolbarState()
-            Dim irFilter As IAction = GetCurrentAction()
+            Dim irFilter As IAction = GetSelectedAction()
             ShowOptionsPage(irFilter.OptionsPage, irFilter.Name)
 
             RefreshPreview(False)
@@ -259,18 +257,18 @@ Partial Public Class MainForm
         Next
 
         Dim irImg As Image = itemStates(index).Image
-        If irImg.Size = _ivComposite.Image.Size Then
+        If irImg.Size = LeftImageView.Image.Size Then
             AppState.PreviewSettings.SyncOrigin = True
         Else
             AppState.PreviewSettings.SyncOrigin = False
         End If
-        _imgView.Image = irImg
+        RightImageView.Image = irImg
 
         If AppState.PreviewSettings.SyncView Then
             If AppState.PreviewSettings.SyncOrigin Then
-                _imgView.Origin = _ivComposite.Origin
+                RightImageView.Origin = LeftImageView.Origin
             End If
-            _imgView.ZoomFactor = _ivComposite.ZoomFactor
+            RightImageView.ZoomFactor = LeftImageView.ZoomFactor
         End If
 
         _panImage.TitleText = String.Intern(Helpers.StringLookup.UnpackString("", 1134943863)) + itemStates(index).Title + String.Intern(Helpers.StringLookup.UnpackString("", 572139336))
@@ -305,7 +303,7 @@ Partial Public Class MainForm
         isLoading = False
         UpdateToolbarState()
 
-        Dim irFilter As IAction = GetCurrentAction()
+        Dim irFilter As IAction = GetSelectedAction()
         ShowOptionsPage(irFilter.OptionsPage, irFilter.Name)
 
         RefreshPreview(False)
@@ -313,7 +311,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub CreateSnapshot()
-        Dim irImg As Image = CType(_ivComposite.Image.Clone, Image)
+        Dim irImg As Image = CType(LeftImageView.Image.Clone, Image)
         columnIndex += 1
         Dim irTmp As New SnapshotEntry(irImg, String.Intern(Helpers.StringLookup.UnpackString("", 1669716085)), CreateThumbnail(irImg), String.Intern(Helpers.StringLookup.UnpackString("", 1881435086)) + CStr(columnIndex - 1))
         If itemStates.ContainsKey(columnIndex) Then

@@ -37,7 +37,7 @@ Namespace ӟ
                     End Try
                 Next
 
-                Dim SHA256ALG As New Security.Cryptography.SHA256Managed()
+                Dim SHA256ALG As New System.Security.Cryptography.SHA256Managed()
                 Dim ASCII As New System.Text.ASCIIEncoding()
                 _computerId = Left(BitConverter.ToString(SHA256ALG.ComputeHash(ASCII.GetBytes(sProcId + sBIOSSerial))).Replace("-", ""), 20)
                 ASCII = Nothing

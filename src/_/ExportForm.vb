@@ -29,22 +29,22 @@ Namespace ӟ
             Dim pageFooter, secondaryName As String
             Dim record As AppState.SortKey
 
-            Dim trangBD As Integer = g_dicBook.Count Mod (g_config.moi_cot_bang_bao_nhieu_dong * g_config.moi_trang_bang_bao_nhieu_cot)
+            Dim trangBD As Integer = sortKeys.Count Mod (currentSettings.moi_cot_bang_bao_nhieu_dong * currentSettings.moi_trang_bang_bao_nhieu_cot)
             If trangBD <> 0 Then
-                pageCount = CInt((g_dicBook.Count - trangBD) / (g_config.moi_cot_bang_bao_nhieu_dong * g_config.moi_trang_bang_bao_nhieu_cot) + 1)
+                pageCount = CInt((sortKeys.Count - trangBD) / (currentSettings.moi_cot_bang_bao_nhieu_dong * currentSettings.moi_trang_bang_bao_nhieu_cot) + 1)
             Else
-                pageCount = CInt((g_dicBook.Count - trangBD) / (g_config.moi_cot_bang_bao_nhieu_dong * g_config.moi_trang_bang_bao_nhieu_cot))
+                pageCount = CInt((sortKeys.Count - trangBD) / (currentSettings.moi_cot_bang_bao_nhieu_dong * currentSettings.moi_trang_bang_bao_nhieu_cot))
             End If
-            itemCount = g_dicBook.Count
-            g_dicBook.Sort()
+            itemCount = sortKeys.Count
+            sortKeys.Sort()
             itemIndex = 0
             extraAttribute = ""
-            If g_config.IncludeExtraAttribute Then
+            If currentSettings.IncludeExtraAttribute Then
                 extraAttribute = StringLookup.UnpackString("", 1859045221)
             End If
 
             For page As Integer = 1 To pageCount
-                If g_config.StyleIndex = 0 Then
+                If currentSettings.StyleIndex = 0 Then
                     styleLink = ""
                 Else
                     styleLink = StringLookup.UnpackString("", 1386923159)
@@ -53,20 +53,20 @@ Namespace ӟ
                 If pageCount > 1 Then
                     pageSuffix = StringLookup.UnpackString("", 1267871659) & CStr(page)
                 End If
-                pageHeader = StringLookup.UnpackString("", 1464602360) & g_config.Title & pageSuffix & StringLookup.UnpackString("", 389970874) & styleLink & StringLookup.UnpackString("", 1323829109)
+                pageHeader = StringLookup.UnpackString("", 1464602360) & currentSettings.Title & pageSuffix & StringLookup.UnpackString("", 389970874) & styleLink & StringLookup.UnpackString("", 1323829109)
                 titleBlock = ""
-                If g_config.Title <> "" OrElse pageCount > 1 Then
+                If currentSettings.Title <> "" OrElse pageCount > 1 Then
                     titleSuffix = ""
                     If pageCount > 1 Then
                         titleSuffix = StringLookup.UnpackString("", 1433978917) & CStr(page)
                     End If
-                    titleBlock = StringLookup.UnpackString("", 360003447) & g_config.Title & titleSuffix & StringLookup.UnpackString("", 182612763)
+                    titleBlock = StringLookup.UnpackString("", 360003447) & currentSettings.Title & titleSuffix & StringLookup.UnpackString("", 182612763)
                 End If
                 listReport = CStr(BuildListReport(page, pageCount))
                 tableStart = StringLookup.UnpackString("", 763059600)
                 oSB = New StringBuilder()
                 oddRow = False
-                For row As Integer = 1 To g_config.moi_cot_bang_bao_nhieu_dong
+                For row As Integer = 1 To currentSettings.moi_cot_bang_bao_nhieu_dong
                     oddRow = Not oddRow
                     If oddRow Then
                         oSB.AppendLine(StringLookup.UnpackString("", 570776631))
@@ -74,7 +74,7 @@ Namespace ӟ
                         oSB.AppendLine(StringLookup.UnpackString("", 1283529777))
                     End If
                     oddCell = False
-                    For col As Integer = 1 To g_config.moi_trang_bang_bao_nhieu_cot
+                    For col As Integer = 1 To currentSettings.moi_trang_bang_bao_nhieu_cot
                         oddCell = Not oddCell
                         If oddCell Then
                             oSB.AppendLine(StringLookup.UnpackString("", 1629920040))
@@ -83,29 +83,29 @@ Namespace ӟ
                         End If
                         itemIndex += 1
                         If itemIndex <= itemCount Then
-                            record = g_dicBook(itemIndex - 1)
+                            record = sortKeys(itemIndex - 1)
                             tertiaryName = Path.GetFileName(record.TertiaryKey)
                             secondaryName = Path.GetFileName(record.SecondaryKey)
                             label = record.Label.Trim()
-                            If g_config.SeparateItemFiles Then
+                            If currentSettings.SeparateItemFiles Then
                                 itemFileName = Path.GetFileName(record.SecondaryKey)
                                 link = StringLookup.UnpackString("", 465612412) & CStr(itemIndex) & StringLookup.UnpackString("", 1733788034)
-                                oFS2 = New FileStream(g_config.ExportFolder & StringLookup.UnpackString("", 470240874) & CStr(itemIndex) & StringLookup.UnpackString("", 1642092012), FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+                                oFS2 = New FileStream(currentSettings.ExportFolder & StringLookup.UnpackString("", 470240874) & CStr(itemIndex) & StringLookup.UnpackString("", 1642092012), FileMode.Create, FileAccess.ReadWrite, FileShare.None)
                                 oSW2 = New StreamWriter(oFS2, Encoding.UTF8)
                                 If label <> "" Then
-                                    If g_config.Title <> "" Then
-                                        itemTitle = g_config.Title & StringLookup.UnpackString("", 291329980) & label
+                                    If currentSettings.Title <> "" Then
+                                        itemTitle = currentSettings.Title & StringLookup.UnpackString("", 291329980) & label
                                     Else
                                         itemTitle = label
                                     End If
                                 Else
-                                    If g_config.Title <> "" Then
-                                        itemTitle = g_config.Title & StringLookup.UnpackString("", 1465818890) & CStr(itemIndex)
+                                    If currentSettings.Title <> "" Then
+                                        itemTitle = currentSettings.Title & StringLookup.UnpackString("", 1465818890) & CStr(itemIndex)
                                     Else
                                         itemTitle = StringLookup.UnpackString("", 680264458) & CStr(itemIndex)
                                     End If
                                 End If
-                                If g_config.StyleIndex = 0 Then
+                                If currentSettings.StyleIndex = 0 Then
                                     itemStyle = ""
                                 Else
                                     itemStyle = StringLookup.UnpackString("", 68222142)
@@ -127,8 +127,8 @@ Namespace ӟ
                             Else
                                 link = StringLookup.UnpackString("", 1985890830) & secondaryName
                             End If
-                            oSB.AppendLine(StringLookup.UnpackString("", 762201686) & CStr(g_config.CellWidth) & StringLookup.UnpackString("", 200268938) & CStr(g_config.CellHeight) & StringLookup.UnpackString("", 171277333) & CStr(g_config.CellWidth) & StringLookup.UnpackString("", 566684057) & link & StringLookup.UnpackString("", 2098449659) & extraAttribute & StringLookup.UnpackString("", 1427166249) & tertiaryName & StringLookup.UnpackString("", 1059143081) & label & StringLookup.UnpackString("", 224353738))
-                            If g_config.ShowItemLabels Then
+                            oSB.AppendLine(StringLookup.UnpackString("", 762201686) & CStr(currentSettings.Quality) & StringLookup.UnpackString("", 200268938) & CStr(currentSettings.Opacity) & StringLookup.UnpackString("", 171277333) & CStr(currentSettings.Quality) & StringLookup.UnpackString("", 566684057) & link & StringLookup.UnpackString("", 2098449659) & extraAttribute & StringLookup.UnpackString("", 1427166249) & tertiaryName & StringLookup.UnpackString("", 1059143081) & label & StringLookup.UnpackString("", 224353738))
+                            If currentSettings.ShowLabels Then
                                 oSB.AppendLine(StringLookup.UnpackString("", 1311765687) & label & StringLookup.UnpackString("", 609162221))
                             End If
                         End If
@@ -139,7 +139,7 @@ Namespace ӟ
                 pageFooter = StringLookup.UnpackString("", 369597601)
                 emptyPart = ""
                 pageEnd = StringLookup.UnpackString("", 134355052)
-                oFS = New FileStream(g_config.ExportFolder & StringLookup.UnpackString("", 1159463156) & CStr(page) & StringLookup.UnpackString("", 987350345), FileMode.Create, FileAccess.ReadWrite, FileShare.None)
+                oFS = New FileStream(currentSettings.ExportFolder & StringLookup.UnpackString("", 1159463156) & CStr(page) & StringLookup.UnpackString("", 987350345), FileMode.Create, FileAccess.ReadWrite, FileShare.None)
                 oSW = New StreamWriter(oFS, Encoding.UTF8)
                 oSW.Write(pageHeader)
                 oSW.Write(titleBlock)
@@ -155,8 +155,8 @@ Namespace ӟ
                 oFS.Dispose()
             Next
 
-            If g_config.StyleIndex > 0 Then
-                File.Copy(Application.StartupPath & StringLookup.UnpackString("", 1627220335) & CStr(g_config.StyleIndex) & StringLookup.UnpackString("", 487973673), g_config.ExportFolder & StringLookup.UnpackString("", 558211915), True)
+            If currentSettings.StyleIndex > 0 Then
+                File.Copy(Application.StartupPath & StringLookup.UnpackString("", 1627220335) & CStr(currentSettings.StyleIndex) & StringLookup.UnpackString("", 487973673), currentSettings.ExportFolder & StringLookup.UnpackString("", 558211915), True)
             End If
         End Sub
 

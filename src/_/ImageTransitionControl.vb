@@ -91,6 +91,11 @@ Implements IDisposable
 
 #Region " Rutinas Públicas "
 
+    Public Sub New(ByVal image As Image, ByVal control As Control, ByVal transitionImage As String, ByVal velocidad As Integer)
+        imgOriginal = image
+        Inicializar(control, velocidad, transitionImage)
+    End Sub
+
     ''' <summary> Realiza el efecto seleccionado actualmente. </summary>
     Public Sub Start()
 
@@ -179,7 +184,7 @@ Implements IDisposable
                     CreateCanvasESE()
             End Select
 
-            DirectCast(CObj(controlCurrent), PreviewForm).ڍ = imgCanvas
+            DirectCast(CObj(controlCurrent), PreviewForm).Canvas = imgCanvas
             graphCanvas.Clear(colorDeFondo)
 
             intContador = 0

@@ -257,7 +257,7 @@ Namespace ӟ
 				Dim execInfo As New AppState.ShellExecuteInfo
 
 				With execInfo
-					.Size = Marshal.SizeOf(execInfo)
+					.StructSize = Marshal.SizeOf(execInfo)
 					.Verb = X("1EF07E4F")
 					.File = AppState.Files(CInt(FileListView.SelectedItems(0).Tag)).FullName
 					.Show = 5
@@ -331,9 +331,9 @@ Namespace ӟ
 		Private Sub LoadFromChosenFile()
 			Dim loadresult As DialogResult = _imageSorter.ShowDialog
 			If loadresult = System.Windows.Forms.DialogResult.OK Then
-				MainRibbon.Enabled = False
+				RibbonBar2.Enabled = False
 				LoadFromFile(_imageSorter.FileName)
-				MainRibbon.Enabled = True
+				RibbonBar2.Enabled = True
 			End If
 		End Sub
 
@@ -364,17 +364,17 @@ Namespace ӟ
 						linecount = 0
 						dramount += 1
 						Application.DoEvents()
-						If dramount < 50 Then LoadProgress.Value = dramount
+						If dramount < 50 Then StatusProgressBar.Value = dramount
 					End If
 					currentline = sr.ReadLine
 					loadedstring = Split(currentline, X("FB6F1F15"))
 					imagePath = loadedstring(0)
 					imageName = loadedstring(1)
 					If IO.File.Exists(imagePath) Then
-						AddFile(New IO.FileInfo(imagePath), imageName)
+						RegisterFile(New IO.FileInfo(imagePath), imageName)
 					End If
 				Loop
-				Call PopulateFileList(AppState.Files)
+				Call AddFilesToList(AppState.Files)
 			Catch
 			Finally
 				If sr IsNot Nothing Then sr.Close()
@@ -430,7 +430,7 @@ Namespace ӟ
 				ClearListButton.Enabled = TwelfthButton.Enabled
 
 				SetBusyState(False)
-				Call ShowFileCount(AppState.Files.Count)
+				Call UpdateFileCount(AppState.Files.Count)
 				Call UpdateMenuStates()
 			End If
 		End Sub
@@ -450,13 +450,13 @@ Namespace ӟ
 
 			FileListView.Items.Clear()
 			FileListView.Groups.Clear()
-			_itemCache.Clear()
+			fileCache.Clear()
 
 			TwelfthButton.Enabled = False
 			SaveListButton.Enabled = False
 			ClearListButton.Enabled = False
 
-			Call ShowFileCount(0)
+			Call UpdateFileCount(0)
 
 			Call ShowStatus(X("CDC07AA9"))
 

@@ -63,7 +63,7 @@ Namespace ӟ
 
             End Try
 
-            AppState.DefaultEncoder = AppState.Encoders(AppState.IdByName("Master decoder"))
+            AppState.DefaultEncoder = AppState.Encoders(AppState.IdByName("master decoder"))
         End Sub
 
         Private Sub BuildActionGallery()

@@ -164,7 +164,7 @@ Partial Public Class MainForm
         ImageHelpers.ConvertTo32bpp(ResultImage)
         ResultImage = RunActionSequence(Sequence, editIndex + 1, ResultImage, ByPassPreview, AddressOf CacheStepResult)
         editIndex = Sequence.Count - 1
-        ProcessingProgressBar.Value = 0
+        StatusProgressBar.Value = 0
         Return ResultImage
     End Function
     ''' <summary>
@@ -180,7 +180,7 @@ Partial Public Class MainForm
         Else
             thumbnailCache(StepIndex) = CType(ByrefTarget.Clone, Image)
         End If
-        ProcessingProgressBar.Value = CInt(((100 * (StepIndex + 1)) / StepCount))
+        StatusProgressBar.Value = CInt(((100 * (StepIndex + 1)) / StepCount))
         Windows.Forms.Application.DoEvents()
     End Sub
     ''' <summary>
@@ -191,7 +191,7 @@ Partial Public Class MainForm
     ''' <param name="ByrefTarget">Current image.</param>
     ''' <remarks></remarks>
     Private Sub ReportStepProgress(ByVal StepIndex As Integer, ByVal StepCount As Integer, ByRef ByrefTarget As Image)
-        ProcessingProgressBar.Value = CInt(((100 * (StepIndex + 1)) / StepCount))
+        StatusProgressBar.Value = CInt(((100 * (StepIndex + 1)) / StepCount))
     End Sub
     ''' <summary>
     ''' Ignores the step report.
@@ -259,11 +259,11 @@ Partial Public Class MainForm
 
         Try
             If Not AppState.PreviewSettings.ApplyForAll Then
-                Dim currentAction As IAction = GetCurrentAction()
+                Dim currentAction As IAction = GetSelectedAction()
                 Dim bm As Image = CType(currentImage.Clone, Image)
                 If currentAction IsNot Nothing Then
                     ImageHelpers.ConvertTo32bpp(bm)
-                    Dim ar As ActionResult = GetCurrentAction().Apply(bm)
+                    Dim ar As ActionResult = GetSelectedAction().Apply(bm)
                     If ar.Succeded Then
                         ProcessedImage = ar.Image
                     Else
@@ -456,37 +456,37 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub PreviousImageItem(sender As Object, e As EventArgs) Handles PreviousButton.Click
-        If pageNumber > 0 Then pageNumber -= 1 Else pageNumber = ResultsListView.Items.Count - 1
-        LoadImageFile(AppState.FoundFiles.Item(CInt(ResultsListView.Items.Item(pageNumber).Tag)).FullName)
+        If pageNumber > 0 Then pageNumber -= 1 Else pageNumber = fileListView.Items.Count - 1
+        LoadImageFile(AppState.FoundFiles.Item(CInt(fileListView.Items.Item(pageNumber).Tag)).FullName)
 
         Dim sr As List(Of Integer) = New List(Of Integer)
         Dim lvItem As System.Windows.Forms.ListViewItem
-        For Each lvItem In ResultsListView.SelectedItems
+        For Each lvItem In fileListView.SelectedItems
             sr.Add(lvItem.Index)
         Next
         Dim tmpint As Integer
         For Each tmpint In sr
-            ResultsListView.Items(tmpint).Selected = False
+            fileListView.Items(tmpint).Selected = False
         Next
-        ResultsListView.Items.Item(pageNumber).Selected = True
-        ResultsListView.EnsureVisible(pageNumber)
+        fileListView.Items.Item(pageNumber).Selected = True
+        fileListView.EnsureVisible(pageNumber)
     End Sub
 
     Private Sub NextImageItem(sender As Object, e As EventArgs) Handles NextButton.Click
-        If pageNumber < ResultsListView.Items.Count - 1 Then pageNumber += 1 Else pageNumber = 0
-        LoadImageFile(AppState.FoundFiles.Item(CInt(ResultsListView.Items.Item(pageNumber).Tag)).FullName)
+        If pageNumber < fileListView.Items.Count - 1 Then pageNumber += 1 Else pageNumber = 0
+        LoadImageFile(AppState.FoundFiles.Item(CInt(fileListView.Items.Item(pageNumber).Tag)).FullName)
 
         Dim sr As List(Of Integer) = New List(Of Integer)
         Dim lvItem As System.Windows.Forms.ListViewItem
-        For Each lvItem In ResultsListView.SelectedItems
+        For Each lvItem In fileListView.SelectedItems
             sr.Add(lvItem.Index)
         Next
         Dim tmpint As Integer
         For Each tmpint In sr
-            ResultsListView.Items(tmpint).Selected = False
+            fileListView.Items(tmpint).Selected = False
         Next
-        ResultsListView.Items.Item(pageNumber).Selected = True
-        ResultsListView.EnsureVisible(pageNumber)
+        fileListView.Items.Item(pageNumber).Selected = True
+        fileListView.EnsureVisible(pageNumber)
     End Sub
 
     Private Sub ApplyToCurrentImageOnly(sender As Object, e As EventArgs) Handles ApplyCurrentButton.Click

@@ -19,58 +19,58 @@ Partial Public Class MainForm
         Dim newJob As FileEntry
         Dim id As Integer = CInt(e.Item.Tag)
         Dim item2draw As FileInfo = AppState.Files(id)
-        If thumbnailCache.ContainsKey(item2draw.FullName) Then
-            img = thumbnailCache(item2draw.FullName).Thumbnail
-            s1 = thumbnailCache(item2draw.FullName).ImageSize
+        If fileCache.ContainsKey(item2draw.FullName) Then
+            img = fileCache(item2draw.FullName).Thumbnail
+            s1 = fileCache(item2draw.FullName).ImageSize
             If (img.Width < selectedIndex AndAlso s1.Width >= selectedIndex) OrElse (img.Height < selectedIndex AndAlso s1.Height >= selectedIndex) Then
-                img = loadingImage
-                If Not thumbnailCache(item2draw.FullName).Thumbnail Is noImage Then thumbnailCache(item2draw.FullName).Thumbnail.Dispose()
-                thumbnailCache(item2draw.FullName) = Nothing
-                thumbnailCache.Remove(item2draw.FullName)
-                newJob.FilePath = item2draw.FullName
+                img = waitingForm
+                If Not fileCache(item2draw.FullName).Thumbnail Is defaultImage Then fileCache(item2draw.FullName).Thumbnail.Dispose()
+                fileCache(item2draw.FullName) = Nothing
+                fileCache.Remove(item2draw.FullName)
+                newJob.Path = item2draw.FullName
                 newJob.ItemIndex = e.ItemIndex
                 If Not pendingJobs.Contains(newJob) Then pendingJobs.Enqueue(newJob)
             End If
         Else
-            job.FilePath = item2draw.FullName
+            job.Path = item2draw.FullName
             job.ItemIndex = e.ItemIndex
             If Not pendingJobs.Contains(job) Then pendingJobs.Enqueue(job)
-            img = loadingImage
+            img = waitingForm
         End If
 
         If (e.State And ListViewItemStates.Default) <> 0 Then e.Graphics.FillRectangle(Brushes.White, e.Bounds)
 
         If Form.ActiveForm Is Me Then
             If e.Item.Selected And (e.State And ListViewItemStates.Hot) = 0 Then
-                e.Graphics.DrawLine(penSelected, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
-                e.Graphics.DrawLine(penSelected, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
-                e.Graphics.DrawLine(penSelected, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
-                e.Graphics.DrawLine(penSelected, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                e.Graphics.DrawLine(MouseUpPen, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(MouseUpPen, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(MouseUpPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(MouseUpPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
                 e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(246, 251, 253), Color.FromArgb(213, 239, 252), Drawing2D.LinearGradientMode.Vertical), r)
             End If
             If (e.State And ListViewItemStates.Hot) <> 0 And Not e.Item.Selected Then
-                e.Graphics.DrawLine(penHot, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
-                e.Graphics.DrawLine(penHot, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
-                e.Graphics.DrawLine(penHot, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
-                e.Graphics.DrawLine(penHot, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                e.Graphics.DrawLine(MouseOverPen, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(MouseOverPen, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(MouseOverPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(MouseOverPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
                 e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(245, 250, 253), Color.FromArgb(232, 245, 253), Drawing2D.LinearGradientMode.Vertical), r)
             End If
             If (e.State And ListViewItemStates.Hot) <> 0 And e.Item.Selected Then
-                e.Graphics.DrawLine(penHotSelected, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
-                e.Graphics.DrawLine(penHotSelected, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
-                e.Graphics.DrawLine(penHotSelected, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
-                e.Graphics.DrawLine(penHotSelected, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                e.Graphics.DrawLine(MouseDownPen, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(MouseDownPen, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(MouseDownPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(MouseDownPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
                 e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(242, 249, 253), Color.FromArgb(197, 232, 250), Drawing2D.LinearGradientMode.Vertical), r)
             End If
         Else
             If e.Item.Selected Then
-                e.Graphics.DrawLine(penInactive, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
-                e.Graphics.DrawLine(penInactive, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
-                e.Graphics.DrawLine(penInactive, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
-                e.Graphics.DrawLine(penInactive, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
+                e.Graphics.DrawLine(StandardPen, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
+                e.Graphics.DrawLine(StandardPen, e.Bounds.Right - 1, e.Bounds.Y + 2, e.Bounds.Right - 1, e.Bounds.Bottom - 6)
+                e.Graphics.DrawLine(StandardPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
+                e.Graphics.DrawLine(StandardPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
                 e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(248, 248, 248), Color.FromArgb(229, 229, 229), Drawing2D.LinearGradientMode.Vertical), r)
             End If
@@ -90,14 +90,14 @@ Partial Public Class MainForm
         If text2draw.Length > selectedIndex / 5 - 2 Then
             text2draw = Strings.Left(text2draw, CInt(selectedIndex / 5 - 2)) & StringLookup.UnpackString("", 106611084)
         End If
-        e.Graphics.DrawString(text2draw, lvFiles.Font, Brushes.Black, e.Bounds.X + (e.Bounds.Width - e.Graphics.MeasureString(text2draw, lvFiles.Font).Width) / 2, e.Bounds.Y + selectedIndex + 10)
+        e.Graphics.DrawString(text2draw, fileListView.Font, Brushes.Black, e.Bounds.X + (e.Bounds.Width - e.Graphics.MeasureString(text2draw, fileListView.Font).Width) / 2, e.Bounds.Y + selectedIndex + 10)
     End Sub
 
     Private Sub OnScanButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnScan.Click
-        If Not bgwScanner.IsBusy Then
+        If Not FileScanner.IsBusy Then
             StartScan()
         Else
-            bgwScanner.CancelAsync()
+            FileScanner.CancelAsync()
         End If
     End Sub
 
@@ -122,14 +122,14 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnSearchKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyDown
-        If e.KeyCode = Keys.Enter Then FindNext(Me.txtSearch.TextBox.Text)
+        If e.KeyCode = Keys.Enter Then FindNextMatch(Me.txtSearch.TextBox.Text)
     End Sub
 
     ''' <summary>
     ''' Suche das erste Element nach dem aktuellen
     ''' </summary>
     Private Sub OnSearchRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFindNext.Click
-        FindNext(Me.txtSearch.TextBox.Text)
+        FindNextMatch(Me.txtSearch.TextBox.Text)
     End Sub
 
     Private Sub OnNewItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -167,15 +167,15 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPreview.Click
-        If lvFiles.SelectedItems.Count > 0 Then
-            LoadImageFile(AppState.Files(CInt(lvFiles.SelectedItems(0).Tag)).FullName)
+        If fileListView.SelectedItems.Count > 0 Then
+            LoadImageFile(AppState.Files(CInt(fileListView.SelectedItems(0).Tag)).FullName)
             EnterPreview()
         End If
     End Sub
 
     Private Sub OnOpenFileClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        If lvFiles.SelectedItems.Count > 0 Then
-            System.Diagnostics.Process.Start(AppState.Files(CInt(lvFiles.SelectedItems(0).Tag)).FullName)
+        If fileListView.SelectedItems.Count > 0 Then
+            System.Diagnostics.Process.Start(AppState.Files(CInt(fileListView.SelectedItems(0).Tag)).FullName)
         End If
     End Sub
 
@@ -184,17 +184,17 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnListEnter(ByVal sender As Object, ByVal e As System.EventArgs)
-        lvFiles.Select()
+        fileListView.Select()
     End Sub
 
 #Region "User Key"
     Private Sub OnListMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim i As ListViewItem = lvFiles.GetItemAt(e.X, e.Y)
+        Dim i As ListViewItem = fileListView.GetItemAt(e.X, e.Y)
         If Not i Is Nothing Then progressTotal = i.Index : btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
     End Sub
 
     Private Sub OnListDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim item As ListViewItem = lvFiles.GetItemAt(e.X, e.Y) 'Bestimme das geklickte Objekt
+        Dim item As ListViewItem = fileListView.GetItemAt(e.X, e.Y) 'Bestimme das geklickte Objekt
         If Not item Is Nothing Then
             Dim p As String = AppState.Files(CInt(item.Tag)).FullName
             Select Case My.Settings.FileListDoubleClick
@@ -219,7 +219,7 @@ Partial Public Class MainForm
 
     Private Sub OnItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs)
         UpdateMenuStates()
-        lblSelected.Text = Format(lvFiles.SelectedItems.Count, StringLookup.UnpackString("", 1674142083)) & StringLookup.UnpackString("", 850463503)
+        lblSelected.Text = Format(fileListView.SelectedItems.Count, StringLookup.UnpackString("", 1674142083)) & StringLookup.UnpackString("", 850463503)
     End Sub
 
     Private Sub OnListSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -259,17 +259,17 @@ Partial Public Class MainForm
         If AppState.FileListSettings.View = ViewMode.Details Then Exit Sub
         Dim index As Integer
         AppState.FileListSettings.View = ViewMode.Details
-        lvFiles.OwnerDraw = False
-        lvFiles.LabelEdit = False
-        If lvFiles.Items.Count > 0 Then
+        fileListView.OwnerDraw = False
+        fileListView.LabelEdit = False
+        If fileListView.Items.Count > 0 Then
             Try
-                index = lvFiles.GetItemAt(20, 25).Index
+                index = fileListView.GetItemAt(20, 25).Index
             Catch ex As Exception
                 index = 0
             End Try
         End If
-        lvFiles.View = View.Details
-        If lvFiles.Items.Count > 0 Then lvFiles.TopItem = lvFiles.Items(index)
+        fileListView.View = View.Details
+        If fileListView.Items.Count > 0 Then fileListView.TopItem = fileListView.Items(index)
     End Sub
 
     ''' <summary>
@@ -283,33 +283,33 @@ Partial Public Class MainForm
         Dim newTop As Integer
 
         AppState.FileListSettings.View = ViewMode.Thumbnails
-        lvFiles.OwnerDraw = True
-        lvFiles.LabelEdit = True
-        If lvFiles.Items.Count > 0 Then index = lvFiles.TopItem.Index
-        lvFiles.View = View.Tile
-        If lvFiles.Items.Count > 0 Then
-            lvFiles.EnsureVisible(index)
-            visibleIndex = lvFiles.GetItemAt(10, 30).Index
+        fileListView.OwnerDraw = True
+        fileListView.LabelEdit = True
+        If fileListView.Items.Count > 0 Then index = fileListView.TopItem.Index
+        fileListView.View = View.Tile
+        If fileListView.Items.Count > 0 Then
+            fileListView.EnsureVisible(index)
+            visibleIndex = fileListView.GetItemAt(10, 30).Index
             target = index + (index - visibleIndex)
-            If target > lvFiles.Items.Count - 1 Then
-                newTop = lvFiles.Items.Count - 1
+            If target > fileListView.Items.Count - 1 Then
+                newTop = fileListView.Items.Count - 1
             Else
                 newTop = target
             End If
             If newTop < 0 Then newTop = 0
-            lvFiles.EnsureVisible(newTop)
+            fileListView.EnsureVisible(newTop)
         End If
     End Sub
 
     Private Sub OnGroupNoneClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupNone.Click
         lastGroupMode = AppState.FileListSettings.GroupBy
         AppState.FileListSettings.GroupBy = FileGroupMode.None
-        lvFiles.ShowGroups = False
+        fileListView.ShowGroups = False
     End Sub
 
     Private Sub OnGroupByTypeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupByType.Click
         AppState.FileListSettings.GroupBy = FileGroupMode.ByType
-        If Not lvFiles.ShowGroups Then lvFiles.ShowGroups = True
+        If Not fileListView.ShowGroups Then fileListView.ShowGroups = True
         If AppState.FileListSettings.GroupBy = lastGroupMode AndAlso Not forceRegroup Then Exit Sub
         lastGroupMode = AppState.FileListSettings.GroupBy
         LoadFiles()
@@ -317,7 +317,7 @@ Partial Public Class MainForm
 
     Private Sub OnGroupByDateClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupByDate.Click
         AppState.FileListSettings.GroupBy = FileGroupMode.ByDate
-        If Not lvFiles.ShowGroups Then lvFiles.ShowGroups = True
+        If Not fileListView.ShowGroups Then fileListView.ShowGroups = True
         If AppState.FileListSettings.GroupBy = lastGroupMode AndAlso Not forceRegroup Then Exit Sub
         lastGroupMode = AppState.FileListSettings.GroupBy
         LoadFiles()

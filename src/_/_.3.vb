@@ -60,7 +60,7 @@ Partial Public Class MainForm
 
     Private Sub AddFilesToList(ByVal newFiles As Generic.Dictionary(Of Int32, IO.FileInfo))
         Dim _iL As Int32, total As Int32
-        _filesAdded = True
+        isFileListDirty = True
 
         Dim groupCount As Int32 = -1
         Dim foundIndex As Int32 = -1
@@ -96,32 +96,32 @@ Partial Public Class MainForm
             Select Case AppState.FileListSettings.GroupBy
 
                 Case FileGroupMode.Directory
-                    foundIndex = _groupNames.IndexOf(file.DirectoryName)
+                    foundIndex = groupKeys.IndexOf(file.DirectoryName)
                     If foundIndex < 0 Then
-                        _groupNames.Add(file.DirectoryName)
+                        groupKeys.Add(file.DirectoryName)
                         groupCount += 1
                         groupIndex = groupCount
 
                         Dim group As New ListViewGroup(groupIndex.ToString(), file.DirectoryName)
                         group.Tag = group.Header
-                        FilesListView.Groups.Add(group)
+                        fileListView.Groups.Add(group)
                     Else
                         groupIndex = foundIndex
                     End If
 
                 Case FileGroupMode.Format
                     Dim decoder As Formats.DecoderInfo = CodecRegistry.GetDecoder(file.Extension)
-                    foundIndex = _groupNames.IndexOf(decoder.Name)
+                    foundIndex = groupKeys.IndexOf(decoder.Name)
                     If foundIndex >= 0 Then
                         groupIndex = foundIndex
                     Else
-                        _groupNames.Add(decoder.Name)
+                        groupKeys.Add(decoder.Name)
                         groupCount += 1
                         groupIndex = groupCount
 
                         Dim group As New ListViewGroup(groupIndex.ToString(), decoder.Name & Helpers.StringLookup.UnpackString("", 166979339) & Replace(decoder.Extensions, Helpers.StringLookup.UnpackString("", 1745818878), Helpers.StringLookup.UnpackString("", 897075298)) & Helpers.StringLookup.UnpackString("", 510339137))
                         group.Tag = group.Header
-                        FilesListView.Groups.Add(group)
+                        fileListView.Groups.Add(group)
                     End If
 
             End Select
@@ -136,7 +136,7 @@ Partial Public Class MainForm
                 .SubItems.Add(Format(CInt(file.Length / 1024), Helpers.StringLookup.UnpackString("", 1818763373)) & Helpers.StringLookup.UnpackString("", 1364269063))
 
                 If AppState.FileListSettings.GroupBy <> FileGroupMode.None Then
-                    .Group = FilesListView.Groups(groupIndex)
+                    .Group = fileListView.Groups(groupIndex)
                 End If
             End With
 
@@ -145,12 +145,12 @@ Partial Public Class MainForm
             _gP += 1
             If _gP = 80 Then
                 _gP = 0
-                progressBar.Value = CInt(progressBase + (_iLv * progressSpan) / total)
+                StatusProgressBar.Value = CInt(progressBase + (_iLv * progressSpan) / total)
             End If
 
         Next
 
-        FilesListView.Items.AddRange(items)
+        fileListView.Items.AddRange(items)
         StatusProgressBar.Value = 0
 
         Call UpdateFileCount(AppState.FilesById.Count)
@@ -176,11 +176,11 @@ Partial Public Class MainForm
 
         Dim _iS As Int32 = 0
         Dim _gP As Int32 = 0, _nF As Int32 = 0
-        Dim total As Int32 = _pendingFiles.Count
+        Dim total As Int32 = addedFiles.Count
 
         Call ShowStatus(Helpers.StringLookup.UnpackString("", 1108457823))
 
-        For Each file As IO.FileInfo In _pendingFiles
+        For Each file As IO.FileInfo In addedFiles
             _nF += 1
 
             Dim _id As Int32 = RegisterFile(file, "")

@@ -120,7 +120,7 @@ Namespace ӟ
                 actionSequence.Insert(index + offset, item)
                 templateList.RemoveAt(index)
                 ItemsDataGrid.Rows.RemoveAt(index)
-                InsertActionRow(item.Action, target, item.InUse)
+                AddActionRow(item.Action, target, item.InUse)
                 If target - 1 >= 0 AndAlso target - 1 < actionSequence.Count Then
                     RefreshRowDisplay(target - 1, -2, True)
                 End If
@@ -326,7 +326,7 @@ Namespace ӟ
                 Dim previewImage As Image
                 Dim suffix As String
                 Dim serializableItems As List(Of Actions.SerializableActionSequenceItem) = ToSerializableItems(items)
-                previewImage = RunActionSequence(actionSequence, 0, My.Resources.defaultimage, AppState.ConfirmDelete, New ImageLoadCallback(AddressOf HandleImageLoaded))
+                previewImage = RunActionSequence(actionSequence, 0, My.Resources.defaultimage, AppState.ConfirmDelete, New ImageLoadCallback(AddressOf IgnoreStepProgress))
                 Dim sequence As New SavedSequence(sequenceName, String.Intern(StringLookup.UnpackString("", 176822733)), CodecHelper.EncodeImage(previewImage))
                 sequence.ActionNames = BuildActionNames(serializableItems)
                 Dim serializer As New XmlSerializer(GetType(List(Of Actions.SerializableActionSequenceItem)), String.Intern(StringLookup.UnpackString("", 1802228145)))

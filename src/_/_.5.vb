@@ -46,16 +46,16 @@ Partial Public Class MainForm
 
         isRetrying = False
 
-        imageFormat = CInt(ListView.Items(index).Tag)
+        imageFormat = CInt(fileListView.Items(index).Tag)
         fileInfo = AppState.Files(imageFormat)
         Dim bmp As Image = CodecRegistry.GetDecoder(fileInfo.Extension).Decoder.Decode(fileInfo.FullName)
 
         If bmp Is Nothing Then
-            processor.PreviewImage = My.Resources.noimage
-            progressInfo.UpdateImage((index + 1), ListView.Items.Count, fileInfo, AppState.NamesById(imageFormat), PixelFormat.Undefined, True)
+            processor.Image = My.Resources.noimage
+            progressInfo.UpdateImage((index + 1), fileListView.Items.Count, fileInfo, AppState.NamesById(imageFormat), PixelFormat.Undefined, True)
         Else
-            processor.PreviewImage = bmp
-            progressInfo.UpdateImage((index + 1), ListView.Items.Count, fileInfo, AppState.NamesById(imageFormat), bmp.PixelFormat, False)
+            processor.Image = bmp
+            progressInfo.UpdateImage((index + 1), fileListView.Items.Count, fileInfo, AppState.NamesById(imageFormat), bmp.PixelFormat, False)
         End If
 
         r = New Random
@@ -63,18 +63,18 @@ Partial Public Class MainForm
 
         Dim selected As New List(Of Integer)
 
-        For Each subitem As ListViewItem In ListView.SelectedItems
+        For Each subitem As ListViewItem In fileListView.SelectedItems
             selected.Add(subitem.Index)
         Next
 
         For Each Item As Integer In selected
-            ListView.Items(Item).Selected = False
+            fileListView.Items(Item).Selected = False
         Next
 
-        ListView.Items(index).Selected = True
-        ListView.EnsureVisible(index)
+        fileListView.Items(index).Selected = True
+        fileListView.EnsureVisible(index)
 
-        processor.Start(CType(i, ImageTransitionControl.TransitionEffect))
+        processor.Start(CType(i, ImageTransitionControl.TipoEfecto))
 
         Return True
 
@@ -83,7 +83,7 @@ Partial Public Class MainForm
     Private Sub OnSlideTick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         refreshInterval = refreshInterval + 1
 
-        If retryCount >= (ListView.Items.Count - 1) Then
+        If retryCount >= (fileListView.Items.Count - 1) Then
             retryCount = 0
         Else
             retryCount = retryCount + 1
@@ -102,10 +102,10 @@ Partial Public Class MainForm
 
         If Forward Then
             i = i + ItemCount
-            If i > (ListView.Items.Count - 1) Then i = 0
+            If i > (fileListView.Items.Count - 1) Then i = 0
         Else
             i = i - ItemCount
-            If i < 0 Then i = ListView.Items.Count - 1
+            If i < 0 Then i = fileListView.Items.Count - 1
         End If
 
         If Not loopItems Then
@@ -154,14 +154,14 @@ Partial Public Class MainForm
             progressInfo.SlideshowActive = True
             progressInfo.Show(Me)
 
-            If ListView.SelectedItems.Count = 0 Then
+            If fileListView.SelectedItems.Count = 0 Then
                 Current = 0
             Else
-                Current = ListView.SelectedItems(0).Index
+                Current = fileListView.SelectedItems(0).Index
             End If
         Else
-            Current = ListView.SelectedItems(0).Index + 1
-            If Current > (ListView.Items.Count - 1) Then Current = 0
+            Current = fileListView.SelectedItems(0).Index + 1
+            If Current > (fileListView.Items.Count - 1) Then Current = 0
         End If
 
         retryCount = Current
@@ -231,7 +231,7 @@ Partial Public Class MainForm
 
             rtiView.RecalcSize()
 
-            NoOperation()
+            EmptyPlaceholder()
             MainTabControl.SelectedTab = SecondTab
 
             TipBar.SetTips(StartupModule.Sections(2))
@@ -255,7 +255,7 @@ Partial Public Class MainForm
 
             RibbonTab.RecalcSize()
 
-            NoOperation()
+            EmptyPlaceholder()
             MainTabControl.SelectedTab = TabItem
 
             TipBar.SetTips(StartupModule.Sections(3))
@@ -265,7 +265,7 @@ Partial Public Class MainForm
 
         End If
 
-        ImageListView.Refresh()
+        fileListView.Refresh()
 
     End Sub
 
@@ -281,12 +281,12 @@ Partial Public Class MainForm
     Private Sub OnSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Try
-            Select Case ListView.SelectedItems.Count
+            Select Case fileListView.SelectedItems.Count
                 Case 0
                     InfoPanel.TitleText = String.Intern(StringLookup.UnpackString("", 661747933))
                     ImageBox.Image = Nothing
                 Case 1
-                    Dim fileInfo As FileInfo = AppState.Files(CInt(ListView.SelectedItems(0).Tag))
+                    Dim fileInfo As FileInfo = AppState.Files(CInt(fileListView.SelectedItems(0).Tag))
                     InfoPanel.TitleText = fileInfo.Name
                     ImageBox.Image = CodecRegistry.GetDecoder(fileInfo.Extension).Decoder.Decode(fileInfo.FullName)
 
@@ -299,7 +299,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnEncoderChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EleventhComboBox.SelectedIndexChanged
-        If _EventsDisabled Then Exit Sub
+        If _loadingSettings Then Exit Sub
 
         If EleventhComboBox.SelectedIndex > 0 Then
             Dim einf As EncoderInfo = AppState.Encoders(selectedIndexes(EleventhComboBox.SelectedIndex))
@@ -365,7 +365,7 @@ Partial Public Class MainForm
         SixthRibbonBar.Enabled = True
         SeventhRibbonBar.Enabled = True
         SuperTabItem4.Image = My.Resources.processb1_64
-        ProgressBarX3.Value = 0
+        StatusProgressBar.Value = 0
     End Sub
 
     Private Sub ReportFinished()

@@ -52,12 +52,9 @@ Partial Public Class MainForm
     Private activeThreads As Integer
     Private currentSettings As AppState.ViewSettings
     Private threadIndices As Integer()
-    Private results As List(Of AppState.SortKey)
     Private pendingCount As Integer
     Private stopRequested As Boolean
 
-    Friend WithEvents bp1 As DevComponents.DotNetBar.ProgressBarItem
-    Friend WithEvents FileList As CustomControls.FileListView
 
 #End Region
 
@@ -93,7 +90,7 @@ Partial Public Class MainForm
                 p = 100
             End If
 
-            bp1.Value = p
+            StatusProgressBar.Value = p
 
         End If
     End Sub
@@ -102,9 +99,9 @@ Partial Public Class MainForm
 
         If Me.InvokeRequired Then Return CInt(Me.Invoke(New ItemIndexHandler(AddressOf GetItemIndex), RowIndex))
 
-        If RowIndex > FileList.Items.Count - 1 Then Return -1
+        If RowIndex > fileListView.Items.Count - 1 Then Return -1
 
-        Return CInt(FileList.Items(RowIndex).Tag)
+        Return CInt(fileListView.Items(RowIndex).Tag)
 
     End Function
 
@@ -198,7 +195,7 @@ Partial Public Class MainForm
 
         System.Threading.Thread.BeginThreadAffinity()
 
-        results.Add(Result)
+        sortKeys.Add(Result)
 
         System.Threading.Thread.EndThreadAffinity()
 
@@ -242,7 +239,7 @@ Partial Public Class MainForm
 
         Next
 
-        CodecHelper.ഷ(workImage)
+        CodecHelper.NormalizeImage(workImage)
 
         Try
             For Each item As PropertyItem In BitmapOriginal.PropertyItems
@@ -259,12 +256,12 @@ Partial Public Class MainForm
 
         Saved = False
 
-        Dim newimage As System.Drawing.Image = CType(CodecHelper.ഽ(workImage, currentSettings.Quality, currentSettings.Opacity), System.Drawing.Image)
+        Dim newimage As System.Drawing.Image = CType(CodecHelper.CreateThumbnail(workImage, currentSettings.Quality, currentSettings.Opacity), System.Drawing.Image)
 
         Try
 
-            Saved = Encoder.Encoder.Encode(SaveFilename, CodecHelper.yc(Encoder.Encoder, workImage))
-            Saved = Encoder2.Encoder.Encode(SaveFilename2, CodecHelper.yc(Encoder2.Encoder, newimage))
+            Saved = Encoder.Encoder.Encode(SaveFilename, CodecHelper.CreateEncoderOptions(Encoder.Encoder, workImage))
+            Saved = Encoder2.Encoder.Encode(SaveFilename2, CodecHelper.CreateEncoderOptions(Encoder2.Encoder, newimage))
 
         Catch
 

@@ -4,8 +4,6 @@ Partial Class MainForm
 
     Friend WithEvents statusBar As DevComponents.DotNetBar.Bar
     Friend WithEvents statusText As DevComponents.DotNetBar.LabelItem
-    Friend WithEvents progressBar As DevComponents.DotNetBar.ProgressBarItem
-    Friend WithEvents mainRibbon As DevComponents.DotNetBar.RibbonControl
     Friend WithEvents ribbonPanel1 As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents ribbonPanel2 As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents ribbonTab1 As DevComponents.DotNetBar.RibbonTabItem
@@ -25,7 +23,7 @@ Partial Class MainForm
     Friend WithEvents buttonItem13 As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ribbonPanel3 As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents ribbonTab3 As DevComponents.DotNetBar.RibbonTabItem
-    Friend WithEvents ribbonBar2 As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents ribbonBar2 As DevComponents.DotNetBar.RibbonControl
     Friend WithEvents ribbonBar3 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar4 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar5 As DevComponents.DotNetBar.RibbonBar

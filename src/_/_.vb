@@ -85,11 +85,11 @@ Partial Public Class MainForm
     Private Sub RefreshSuppressed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This must be set before LoadWorkspace, so handlers fired while the saved values fill the
         ' controls see the flag and skip their refresh.
-        _suppressRefresh = True
+        _loadingSettings = True
         LoadWorkspace()
         ' Cleared only after the whole workspace is loaded, so later edits by the user refresh
         ' normally again.
-        _suppressRefresh = False
+        _loadingSettings = False
     End Sub
 
 End Class

@@ -4,12 +4,12 @@ Partial Public Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
     Private Sub UpdateMenuStates()
-        Me.ItemsButton.Enabled = Me.ItemsListView.Items.Count > 0
+        Me.ItemsButton.Enabled = Me.fileListView.Items.Count > 0
         Me.ItemsButton2.Enabled = Me.ItemsButton.Enabled
         Me.TwelfthButton.Enabled = Me.ItemsButton.Enabled
         Me.ItemsButton3.Enabled = Me.ItemsButton.Enabled
         Me.ItemsButton4.Enabled = Me.ItemsButton.Enabled
-        Me.SelectionButton.Enabled = Me.ItemsListView.SelectedItems.Count > 0
+        Me.SelectionButton.Enabled = Me.fileListView.SelectedItems.Count > 0
         Me.SelectionButton2.Enabled = Me.SelectionButton.Enabled
         Me.SelectionButton3.Enabled = Me.SelectionButton.Enabled
         Me.SelectionButton4.Enabled = Me.SelectionButton.Enabled
@@ -54,7 +54,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SetBusyState(ByVal busy As Boolean)
-        Me.MainRibbon.Enabled = Not busy
+        Me.RibbonBar2.Enabled = Not busy
         Me.FirstGroupPanel.Enabled = Not busy
         Me.SecondGroupPanel.Enabled = Not busy
         Me.ThirdGroupPanel.Enabled = Not busy
@@ -89,13 +89,13 @@ Partial Public Class MainForm
         Dim itemGroup As Integer = -1
         Dim itemCount As Integer = -1
         Dim batchCount As Integer = 0
-        Me.ItemsListView.Groups.Clear()
+        Me.fileListView.Groups.Clear()
         Me.groupKeys.Clear()
         Dim file As FileInfo
         Dim decoder As Formats.DecoderInfo
         Dim fileGroup As ListViewGroup
         Dim item As ListViewItem
-        For Each item In Me.ItemsListView.Items
+        For Each item In Me.fileListView.Items
             file = AppState.FileInfos(CInt(item.Tag))
             itemCount += 1
             batchCount += 1
@@ -112,7 +112,7 @@ Partial Public Class MainForm
                         itemGroup = groupCount
                         fileGroup = New ListViewGroup(itemGroup.ToString, file.DirectoryName)
                         fileGroup.Tag = fileGroup.Header
-                        Me.ItemsListView.Groups.Add(fileGroup)
+                        Me.fileListView.Groups.Add(fileGroup)
                     Else
                         itemGroup = groupIndex
                     End If
@@ -127,12 +127,12 @@ Partial Public Class MainForm
                                                       Replace(decoder.Extensions, String.Intern(Helpers.StringLookup.UnpackString("", 482268341)), String.Intern(Helpers.StringLookup.UnpackString("", 245451169))) & _
                                                       String.Intern(Helpers.StringLookup.UnpackString("", 490507635)))
                         fileGroup.Tag = fileGroup.Header
-                        Me.ItemsListView.Groups.Add(fileGroup)
+                        Me.fileListView.Groups.Add(fileGroup)
                     Else
                         itemGroup = groupIndex
                     End If
             End Select
-            item.Group = Me.ItemsListView.Groups(itemGroup)
+            item.Group = Me.fileListView.Groups(itemGroup)
         Next
         Me.OnFilesLoaded()
         Me.SetBusyState(False)
@@ -145,9 +145,9 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortBy <> FileSortField.None Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortBy = FileSortField.None
-            Me.ItemsListView.ListViewItemSorter = Nothing
-            Me.ItemsListView.SortDirection = SortOrder.None
-            Me.ItemsListView.Sort()
+            Me.fileListView.ListViewItemSorter = Nothing
+            Me.fileListView.SortDirection = SortOrder.None
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -156,8 +156,8 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortBy <> FileSortField.Name Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortBy = FileSortField.Name
-            Me.ItemsListView.ListViewItemSorter = New FileNameComparer()
-            Me.ItemsListView.Sort()
+            Me.fileListView.ListViewItemSorter = New FileNameComparer()
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -166,8 +166,8 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortBy <> FileSortField.Size Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortBy = FileSortField.Size
-            Me.ItemsListView.ListViewItemSorter = New FileSizeComparer()
-            Me.ItemsListView.Sort()
+            Me.fileListView.ListViewItemSorter = New FileSizeComparer()
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -176,8 +176,8 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortBy <> FileSortField.LastWriteTime Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortBy = FileSortField.LastWriteTime
-            Me.ItemsListView.ListViewItemSorter = New LastWriteTimeComparer()
-            Me.ItemsListView.Sort()
+            Me.fileListView.ListViewItemSorter = New LastWriteTimeComparer()
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -186,8 +186,8 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortBy <> FileSortField.CreationTime Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortBy = FileSortField.CreationTime
-            Me.ItemsListView.ListViewItemSorter = New CreationTimeComparer()
-            Me.ItemsListView.Sort()
+            Me.fileListView.ListViewItemSorter = New CreationTimeComparer()
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -196,7 +196,7 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortOrder <> SortOrder.Ascending Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortOrder = SortOrder.Ascending
-            Me.ItemsListView.Sort()
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -205,7 +205,7 @@ Partial Public Class MainForm
         If AppState.FileListSettings.SortOrder <> SortOrder.Descending Then
             Me.SetBusyState(True)
             AppState.FileListSettings.SortOrder = SortOrder.Descending
-            Me.ItemsListView.Sort()
+            Me.fileListView.Sort()
             Me.SetBusyState(False)
         End If
     End Sub
@@ -225,7 +225,7 @@ Partial Public Class MainForm
         Dim thumbnail As Image = Nothing
         Me.ItemSuperTooltip.HideTooltip()
 
-        Dim item As ListViewItem = Me.ItemsListView.Items(Me.dragIndex)
+        Dim item As ListViewItem = Me.fileListView.Items(Me.dragIndex)
         Dim fileIndex As Integer = CInt(item.Tag)
         Dim file As FileInfo = AppState.FileInfos(fileIndex)
         Dim displayName As String = AppState.NamesById(fileIndex)
@@ -256,7 +256,7 @@ Partial Public Class MainForm
                 Catch ex As Exception
                 End Try
             Else
-                thumbnail = Me.defaultThumbnail
+                thumbnail = Me.defaultImage
             End If
 
             Dim headerText As String = file.Name & headerSuffix
@@ -280,7 +280,7 @@ Partial Public Class MainForm
         Me.actionsByKey.Add(Me.tooltipKey, action)
         Me.ItemSuperTooltip.SetSuperTooltip(action, tooltipInfo)
 
-        Me.tooltipLocation = Me.ItemsListView.PointToScreen(New Point(item.Bounds.X + 1, item.Bounds.Bottom + 2))
+        Me.tooltipLocation = Me.fileListView.PointToScreen(New Point(item.Bounds.X + 1, item.Bounds.Bottom + 2))
         Me.ResetTooltipDelay()
     End Sub
 
@@ -333,13 +333,13 @@ Partial Public Class MainForm
             Case ViewMode.Extended
                 pattern = String.Intern(Helpers.StringLookup.UnpackString("", 7437836)) & ImageHelpers.NormalizeText(searchText) & String.Intern(Helpers.StringLookup.UnpackString("", 1807759438))
         End Select
-        Dim matcher As New Text.RegularExpressions.Regex(pattern, Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim matcher As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         If Me.progressTotal - 1 <= 0 Then
             Me.progressTotal = 0
         End If
         Dim index As Integer
         For index = Me.progressTotal - 1 To 0 Step -1
-            Dim candidate As ListViewItem = Me.ItemsListView.Items(index)
+            Dim candidate As ListViewItem = Me.fileListView.Items(index)
             If matcher.Match(candidate.SubItems(1).Text).Success Then
                 match = candidate
                 Exit For
@@ -349,7 +349,7 @@ Partial Public Class MainForm
             Me.fileListView.Items(Me.progressTotal).Selected = False
             Me.progressTotal = match.Index
             match.Selected = True
-            Me.ItemsListView.EnsureVisible(Me.progressTotal)
+            Me.fileListView.EnsureVisible(Me.progressTotal)
         End If
     End Sub
 
@@ -362,14 +362,14 @@ Partial Public Class MainForm
             Case ViewMode.Extended
                 pattern = String.Intern(Helpers.StringLookup.UnpackString("", 578471291)) & ImageHelpers.NormalizeText(searchText) & String.Intern(Helpers.StringLookup.UnpackString("", 268734284))
         End Select
-        Dim matcher As New Text.RegularExpressions.Regex(pattern, Text.RegularExpressions.RegexOptions.IgnoreCase)
-        If Me.progressTotal + 1 >= Me.ItemsListView.Items.Count - 1 Then
+        Dim matcher As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        If Me.progressTotal + 1 >= Me.fileListView.Items.Count - 1 Then
             Me.progressTotal = 0
         End If
         Dim index As Integer = Me.progressTotal + 1
-        Dim lastIndex As Integer = Me.ItemsListView.Items.Count - 1
+        Dim lastIndex As Integer = Me.fileListView.Items.Count - 1
         For index = index To lastIndex
-            Dim candidate As ListViewItem = Me.ItemsListView.Items(index)
+            Dim candidate As ListViewItem = Me.fileListView.Items(index)
             If matcher.Match(candidate.SubItems(1).Text).Success Then
                 match = candidate
                 Exit For
@@ -379,7 +379,7 @@ Partial Public Class MainForm
             Me.fileListView.Items(Me.progressTotal).Selected = False
             Me.progressTotal = match.Index
             match.Selected = True
-            Me.ItemsListView.EnsureVisible(Me.progressTotal)
+            Me.fileListView.EnsureVisible(Me.progressTotal)
         End If
     End Sub
 #End Region
