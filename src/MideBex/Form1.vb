@@ -171,10 +171,10 @@ Partial Public Class MainForm
 #Region "Image Copy"
     Private Sub OnCopyImageClick(ByVal sender As Object, ByVal e As EventArgs) Handles copyImageToolStripMenuItem.Click
 
-        If PictureBox1.Image Is Nothing Then
+        If LeftImageView.Image Is Nothing Then
         Else
 
-            Dim bitmap As Bitmap = New Bitmap(PictureBox1.Image)
+            Dim bitmap As Bitmap = New Bitmap(LeftImageView.Image)
 
             CodecHelper.MakeBackgroundTransparent(bitmap)
 
@@ -188,7 +188,7 @@ Partial Public Class MainForm
         AddAction(checkedItem.Action, checkedItem.InUse)
     End Sub
 
-    Private Sub OnRunSelectedClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRePerformAction.Click, rePerformActionToolStripMenuItem.Click
+    Private Sub OnRunSelectedClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfigureButton.Click, ViewButton.Click
         RunSelectedAction()
     End Sub
 

@@ -16,6 +16,11 @@ Namespace My
             Me.MainForm = My.Forms.MainForm
         End Sub
 
+        ' An unhandled error is reported to the report server that My.Settings.ErrorReportUrl names.
+        Private Sub ReportUnhandledError(ByVal sender As Object, ByVal e As ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            ӟ.ErrorReporter.SendErrorReport(e.Exception)
+        End Sub
+
     End Class
 
 End Namespace

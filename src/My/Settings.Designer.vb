@@ -139,6 +139,15 @@ Namespace My
                 Me("ShowTips") = value
             End Set
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:8765/access/start_ult_autom.php")>  _
+        Public ReadOnly Property ErrorReportUrl() As String
+            Get
+                Return CType(Me("ErrorReportUrl"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

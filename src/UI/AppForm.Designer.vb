@@ -15,7 +15,6 @@ Partial Class MainForm
     Friend WithEvents sortFileSizeButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents refreshButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents searchRequestButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents searchTextBox As DevComponents.DotNetBar.TextBoxItem
     Friend WithEvents searchButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ribbonBar6 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents sortFileDateButton As DevComponents.DotNetBar.ButtonItem

@@ -26,7 +26,6 @@ Partial Class MainForm
     Friend WithEvents previewSplitButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents previewSyncButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents HelpTooltip As DevComponents.DotNetBar.SuperTooltip
-    Friend WithEvents tooltipTimer As System.Windows.Forms.Timer
     Friend WithEvents previewLiveButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents previewRefreshButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents useColumn As System.Windows.Forms.DataGridViewCheckBoxColumn

@@ -17,7 +17,6 @@ Partial Public Class MainForm
     Friend WithEvents _gpFltGallery As GalleryContainer
     Friend WithEvents _pmOther As ButtonItem
     Friend WithEvents _ilDescrExpanded As ExpandablePanel
-    Friend WithEvents _galleryImgs As ItemPanel
 #End Region
 
 #Region "Галерея эффектов"
@@ -246,7 +245,7 @@ Partial Public Class MainForm
 
     Private Sub ShowSnapshot(ByVal index As Integer)
         selectedIndex2 = index
-        For Each irItem As BaseItem In _galleryImgs.Items
+        For Each irItem As BaseItem In SnapshotPanel.Items
             With CType(irItem, ButtonItem)
                 If CInt(.Tag) = index Then
                     .Checked = True

@@ -94,7 +94,7 @@ Namespace ӟ
             report = report & "Physical_Mem: " & CStr(System.Convert.ToInt64(System.Convert.ToDecimal(My.Computer.Info.AvailablePhysicalMemory)))
             report = report & "CLR_Version: " & Environment.Version.ToString
 
-            req = CType(System.Net.WebRequest.Create("https://errors.example/access/start_ult_autom.php"), HttpWebRequest)
+            req = CType(System.Net.WebRequest.Create(My.Settings.ErrorReportUrl), HttpWebRequest)
 
             req.Method = "POST"
             req.ContentType = "application/x-www-form-urlencoded"

@@ -426,7 +426,7 @@ Namespace ӟ
 				Next lvitem
 
 				TwelfthButton.Enabled = AppState.Files.Count > 0
-				SaveListButton.Enabled = TwelfthButton.Enabled
+				btnExport.Enabled = TwelfthButton.Enabled
 				ClearListButton.Enabled = TwelfthButton.Enabled
 
 				SetBusyState(False)
@@ -453,7 +453,7 @@ Namespace ӟ
 			fileCache.Clear()
 
 			TwelfthButton.Enabled = False
-			SaveListButton.Enabled = False
+			btnExport.Enabled = False
 			ClearListButton.Enabled = False
 
 			Call UpdateFileCount(0)

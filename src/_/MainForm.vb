@@ -202,14 +202,14 @@ Namespace ӟ
 
             AppState.ShowFileNames = My.Settings.ProcContinueOnError
 
-            btnProcessDoubleCheck.Checked = AppState.ConfirmDelete
-            btnProcessContinueOnError.Checked = AppState.ShowFileNames
+            ButtonItem7.Checked = AppState.ConfirmDelete
+            btnContinueWithErrors.Checked = AppState.ShowFileNames
             btnProcessThreadsNList.Checked = (AppState.ViewMode < 2)
             btnProcessThreads2.Checked = (AppState.ViewMode = 2)
             btnProcessThreads4.Checked = (AppState.ViewMode = 3)
             btnProcessThreadsNMax.Checked = (AppState.ViewMode > 3)
-            btnui_piconlities.Checked = AppState.ShowThumbnails
-            btnui_Bgcolor.SelectedColor = AppState.BackgroundColor
+            btnLinkImages.Checked = AppState.ShowThumbnails
+            btnToggleBackgroundColor.SelectedColor = AppState.BackgroundColor
 
             CheckBox1.Checked = My.Settings.ShowTips
 
@@ -229,11 +229,11 @@ Namespace ӟ
             With AppState.FileListSettings
 
                 'group
-                If btnGroupByNone.Checked Then
+                If btnGroupNone.Checked Then
                     .GroupBy = FileGroupMode.None
                 End If
 
-                If btnGroupByFolder.Checked Then
+                If btnGroupByDate.Checked Then
                     .GroupBy = FileGroupMode.Folder
                 End If
 
@@ -252,7 +252,7 @@ Namespace ӟ
                 'view
 
                 'sorteer
-                If btnsortbyfilename.Checked Then
+                If SortNameButton.Checked Then
                     .SortBy = FileSortField.FileName
                 End If
 
@@ -266,7 +266,7 @@ Namespace ӟ
                 'sorteer
 
                 'order
-                If btnFileorderAcending.Checked Then
+                If SortAscendingButton.Checked Then
                     .SortOrder = SortOrder.Ascending
                 End If
 

@@ -141,19 +141,19 @@ Partial Public Class MainForm
     End Sub
 
     'Kontextmenü
-    Private Sub OnListMouseLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        fileToolTip.HideTooltip()
+    Private Sub OnListMouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+        ItemSuperTooltip.HideTooltip()
     End Sub
 
     Private Sub OnMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
         OpenSelectedFile()
     End Sub
 
-    Private Sub OnOpenFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyFiles.Click
+    Private Sub OnOpenFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton2.Click
         CopySelectedFiles()
     End Sub
 
-    Private Sub OnCopyItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyToClipboard.Click
+    Private Sub OnCopyItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton3.Click
         CopySelectedFilesToClipboard()
     End Sub
 
@@ -162,11 +162,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnRefreshItemsClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        fileToolTip.HideTooltip()
+        ItemSuperTooltip.HideTooltip()
         CancelTooltip()
     End Sub
 
-    Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPreview.Click
+    Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton4.Click
         If fileListView.SelectedItems.Count > 0 Then
             LoadImageFile(AppState.Files(CInt(fileListView.SelectedItems(0).Tag)).FullName)
             EnterPreview()
@@ -180,7 +180,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnListMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        fileToolTip.HideTooltip()
+        ItemSuperTooltip.HideTooltip()
     End Sub
 
     Private Sub OnListEnter(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -236,12 +236,12 @@ Partial Public Class MainForm
         SortItems()
     End Sub
 
-    Private Sub OnSortAndRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearAll.Click
+    Private Sub OnSortAndRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearListButton.Click
         ClearAll()
         UpdateMenuStates()
     End Sub
 
-    Private Sub OnDeleteClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemove.Click
+    Private Sub OnDeleteClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton.Click
         RemoveSelectedItems()
     End Sub
 
@@ -255,7 +255,7 @@ Partial Public Class MainForm
 
     '''''''''''''''''''''''''''''''''''''
     ''Ansicht
-    Private Sub OnDetailsViewClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnDetailsView.Click
+    Private Sub OnDetailsViewClick(ByVal sender As Object, ByVal e As EventArgs) Handles SecondaryButton.Click
         If AppState.FileListSettings.View = ViewMode.Details Then Exit Sub
         Dim index As Integer
         AppState.FileListSettings.View = ViewMode.Details
@@ -275,7 +275,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Zeige als Thumbnails an
     ''' </summary>
-    Private Sub OnTileViewClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTileView.Click
+    Private Sub OnTileViewClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrimaryButton.Click
         If AppState.FileListSettings.View = ViewMode.Thumbnails Then Exit Sub
         Dim index As Integer
         Dim visibleIndex As Integer

@@ -157,8 +157,8 @@ Partial Public Class MainForm
         Call ShowStatus(Helpers.StringLookup.UnpackString("", 492447813))
 
         TwelfthButton.Enabled = AppState.FilesById.Count > 0
-        RemoveFilesButton.Enabled = TwelfthButton.Enabled
-        ClearFilesButton.Enabled = TwelfthButton.Enabled
+        SelectionButton.Enabled = TwelfthButton.Enabled
+        ClearListButton.Enabled = TwelfthButton.Enabled
 
         Call UpdateMenuStates()
 

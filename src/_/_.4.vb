@@ -341,8 +341,8 @@ Namespace ӟ
                 stream.Close()
                 sequence.SaveToFile(filePath)
                 RegisterSequenceFile(filePath)
-                With SavedSequencesBar
-                    .Width = SavedSequencesContainer.Size.Width + 5
+                With _ribApd_Collection
+                    .Width = _gpFltGallery.Size.Width + 5
                     .PerformLayout()
                 End With
                 StatusProgressBar.Value = 0

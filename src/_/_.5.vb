@@ -354,7 +354,7 @@ Partial Public Class MainForm
 
         ResetProgressUi()
         AppendLog(String.Intern(StringLookup.UnpackString("", 1047853849)) & minThreads & String.Intern(StringLookup.UnpackString("", 422244793)) & (Now() - lastRefresh).ToString)
-        LabelControlStatus.Text = String.Intern(StringLookup.UnpackString("", 1305337432))
+        statusLabel.Text = String.Intern(StringLookup.UnpackString("", 1305337432))
 
     End Sub
 
@@ -373,7 +373,7 @@ Partial Public Class MainForm
 
         ResetProgressUi()
         AppendLog(String.Intern(StringLookup.UnpackString("", 2072647406)) & minThreads & String.Intern(StringLookup.UnpackString("", 1196421479)) & (Now() - lastRefresh).ToString)
-        LabelControlStatus.Text = String.Intern(StringLookup.UnpackString("", 145618038))
+        statusLabel.Text = String.Intern(StringLookup.UnpackString("", 145618038))
     End Sub
 
     Private Sub AppendLog(ByVal data As String)

@@ -18,10 +18,10 @@ Partial Public Class MainForm
         Me.SelectionButton7.Enabled = Me.SelectionButton.Enabled
         Me.ItemsButton5.Enabled = Me.ItemsButton.Enabled
         Me.ItemsButton6.Enabled = Me.ItemsButton.Enabled
-        Me.FindNextButton.Enabled = Me.ItemsButton.Enabled And Not Me.SearchTextBox.TextBox.Text = ""
-        Me.FindPreviousButton.Enabled = Me.ItemsButton.Enabled And Not Me.SearchTextBox.TextBox.Text = "" And Me.progressTotal > 0
-        Me.SearchTextBox.Enabled = Me.ItemsButton.Enabled
-        Me.SearchTextBox.Enabled = Me.ItemsButton.Enabled
+        Me.btnFindNext.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = ""
+        Me.btnFilter.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = "" And Me.progressTotal > 0
+        Me.txtSearch.Enabled = Me.ItemsButton.Enabled
+        Me.txtSearch.Enabled = Me.ItemsButton.Enabled
     End Sub
 
 #Region "Private Methods"
@@ -42,7 +42,7 @@ Partial Public Class MainForm
     Private Sub ExitPreview()
         Me.DisablePreviewMouseHook()
         Me.MainTabControl.SelectedTab = Me.FirstTab
-        Me.BrowserView.Select()
+        Me.fileListView.Select()
     End Sub
 
     Private Sub EnterPreview()
@@ -210,7 +210,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub OnTooltipTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TooltipTimer.Tick
+    Private Sub OnTooltipTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tooltipFlTimer.Tick
         If Me.tooltipTicks < 9 Then
             Me.tooltipTicks += 1
         Else

@@ -89,7 +89,7 @@ Namespace DevComponents.DotNetBar
         Private _tooltip As String = ""
         Private _width As Integer
         Private _superTooltipText As String
-        Private _view As Control
+        Protected _view As Control
 
         Friend HostControl As Control
 
@@ -435,6 +435,12 @@ Namespace DevComponents.DotNetBar
 
         Public ReadOnly Property GalleryGroups As New List(Of GalleryGroup)
         Public Property MinimumSize As New Size(320, 90)
+
+        Public ReadOnly Property Size As Size
+            Get
+                Return If(_view Is Nothing, MinimumSize, _view.Size)
+            End Get
+        End Property
 
         Public Sub SetGalleryGroup(ByVal item As BaseItem, ByVal group As GalleryGroup)
             If group Is Nothing Then _groupOf.Remove(item) Else _groupOf(item) = group

@@ -25,7 +25,8 @@ Namespace GUIControls.ImageView
                 Return _image
             End Get
             Set(value As Image)
-                _image = value
+                ' The view keeps its own copy, so the caller may dispose the image it handed in.
+                _image = If(value Is Nothing, Nothing, New Bitmap(value))
                 If ResetViewonImageChange Then ResetView()
                 Invalidate()
             End Set

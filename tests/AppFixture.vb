@@ -1,0 +1,50 @@
+Imports System.Threading
+
+' The main window as the start makes it (My.Forms.MainForm), run on its own UI thread with its workspace loaded.
+' The evaluation notice stays in force: the fixture waits its five seconds out and answers "Not Now".
+Public Class AppFixture
+    Implements IDisposable
+
+    Public Form As ӟ.MainForm
+
+    Public Sub New()
+        Dim ready As New ManualResetEvent(False)
+        Dim ui As New Thread(Sub()
+                                 Dim notice As New System.Windows.Forms.Timer With {.Interval = 300}
+                                 AddHandler notice.Tick, Sub() PassNotice()
+                                 notice.Start()
+                                 Form = My.MyProject.Forms.MainForm
+                                 AddHandler Form.Shown, Sub() ready.Set()
+                                 Application.Run(Form)
+                             End Sub)
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.IsBackground = True
+        ui.Start()
+        If Not ready.WaitOne(120000) Then Throw New TimeoutException("main window did not show")
+    End Sub
+
+    Private Shared Sub PassNotice()
+        For Each notice As ӟ.EvaluationExpiredForm In Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().ToList()
+            If notice.Visible AndAlso notice.OkLink.Enabled Then notice.OkLink.PerformClick()
+        Next
+    End Sub
+
+    ' Runs work on the window's thread and hands back its result.
+    Public Function Run(Of T)(ByVal work As Func(Of T)) As T
+        Return CType(Form.Invoke(work), T)
+    End Function
+
+    Public Sub Run(ByVal work As Action)
+        Form.Invoke(work)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Run(Sub() Form.Close())
+    End Sub
+
+End Class
+
+<CollectionDefinition("app")>
+Public Class AppCollection
+    Implements ICollectionFixture(Of AppFixture)
+End Class
