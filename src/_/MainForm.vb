@@ -182,6 +182,8 @@ Namespace ӟ
 
 
         Private Sub ProcessStartupFiles()
+            ' The saved sequences' folder is named by a hidden string; without its text the folder is not found.
+            If Not My.Computer.FileSystem.DirectoryExists(Application.StartupPath & Helpers.StringLookup.UnpackString("", 1725362739)) Then Exit Sub
             For Each ActionToLoad As String In My.Computer.FileSystem.GetFiles(Application.StartupPath & Helpers.StringLookup.UnpackString("", 1725362739), FileIO.SearchOption.SearchAllSubDirectories, "*.act")
                 RegisterSequenceFile(ActionToLoad)
             Next
