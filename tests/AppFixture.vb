@@ -25,8 +25,13 @@ Public Class AppFixture
 
     Private Shared Sub PassNotice()
         For Each notice As ӟ.EvaluationExpiredForm In Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().ToList()
-            If notice.Visible AndAlso notice.OkLink.Enabled Then notice.OkLink.PerformClick()
+            If notice.Visible AndAlso notice.OkLink.Enabled Then Click(notice.OkLink)
         Next
+    End Sub
+
+    ' Clicks a control as the user does: its Click event runs its handlers.
+    Public Shared Sub Click(ByVal target As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
     End Sub
 
     ' Runs work on the window's thread and hands back its result.

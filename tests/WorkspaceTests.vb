@@ -1,0 +1,22 @@
+' Job 1 (start): the main window as the start makes it, with its workspace loaded behind the evaluation notice.
+<Collection("app")>
+Public Class WorkspaceTests
+
+    Private ReadOnly App As AppFixture
+
+    Public Sub New(ByVal app As AppFixture)
+        Me.App = app
+    End Sub
+
+    <Fact>
+    Public Sub Start_LoadsPluginsActionsAndFormats()
+        Assert.Contains(ӟ.AppState.Encoders.Values, Function(encoder) encoder.Name.Contains("JPEG") OrElse encoder.DefaultExtension = ".jpg")
+        Assert.NotNull(ӟ.AppState.DefaultEncoder)
+        Assert.Contains(ӟ.AppState.ActionTypes.Values, Function(type) type Is GetType(Actions.Layers.Layer))
+        Dim galleryNames As List(Of String) = App.Run(Function() App.Form.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(item) item.Text).ToList())
+        Assert.True(galleryNames.Count >= 2)
+        Assert.True(App.Run(Function() App.Form.EleventhComboBox.Items.Count) > 1)
+        Assert.False(App.Run(Function() Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().Any(Function(notice) notice.Visible)))
+    End Sub
+
+End Class
