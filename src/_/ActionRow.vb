@@ -1,17 +1,16 @@
 Namespace ӟ
 
-    ' A row of the action sequence grid as a tooltip target: the form keeps the row's tooltip under it,
-    ' and Show, called after the hover delay, raises ShowTooltip for whoever shows that tooltip.
+    ' A row of the action sequence grid as a tooltip target: the form keeps the row's tooltip under it
+    ' in HelpTooltip, and Show, called after the hover delay, shows that tooltip at the mouse.
     Public Class ActionRow
         Public ReadOnly Property Row As DataGridViewRow
-        Public Event ShowTooltip As EventHandler
 
         Public Sub New(ByVal row As DataGridViewRow)
             Me.Row = row
         End Sub
 
         Public Sub Show()
-            RaiseEvent ShowTooltip(Me, EventArgs.Empty)
+            CType(Row.DataGridView.FindForm(), MainForm).HelpTooltip.ShowTooltip(Me, Cursor.Position)
         End Sub
     End Class
 

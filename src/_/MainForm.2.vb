@@ -422,6 +422,7 @@ Namespace ӟ
 					AppState.Files.Remove(CInt(lvitem.Tag))
 
 					AppState.NamesById.Remove(CInt(lvitem.Tag))
+					AppState.FileIds.Remove(CInt(lvitem.Tag))
 					AppState.Thumbnails.Remove(CInt(lvitem.Tag))
 				Next lvitem
 
@@ -445,6 +446,7 @@ Namespace ӟ
 
 			AppState.Files.Clear()
 			AppState.NamesById.Clear()
+			AppState.FileIds.Clear()
 			AppState.Thumbnails.Clear()
 			AppState.KnownPaths.Clear()
 

@@ -79,6 +79,22 @@ Partial Public Class MainForm
         Loop
     End Sub
 
+    ' The file list draws its selection in the active window's colours.
+    Private Sub OnFormActivated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
+        fileListView.Invalidate()
+    End Sub
+
+    ' Closing stops the scan and the processing threads and keeps the settings.
+    Private Sub OnFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If FileScanner.IsBusy Then FileScanner.CancelAsync()
+        If workerThreads IsNot Nothing Then
+            For Each worker As Threading.Thread In workerThreads
+                If worker IsNot Nothing AndAlso worker.IsAlive Then worker.Abort()
+            Next
+        End If
+        My.Settings.Save()
+    End Sub
+
 #Region "Folder scan"
 
     Private Sub StartScan()

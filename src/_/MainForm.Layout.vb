@@ -261,7 +261,7 @@ Partial Public Class MainForm
         Me.useColumn = New DataGridViewCheckBoxColumn With {.Width = 30}
         Me.iconColumn = New DataGridViewImageColumn With {.Width = 24, .ReadOnly = True}
         Me.nameColumn = New DataGridViewTextBoxColumn With {.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill, .ReadOnly = True}
-        Me.ItemsDataGrid = New DevComponents.DotNetBar.Controls.DataGridViewX With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .RowHeadersVisible = False, .ColumnHeadersVisible = False,
+        Me.ItemsDataGrid = New DevComponents.DotNetBar.Controls.DataGridViewX With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False, .RowHeadersVisible = False, .ColumnHeadersVisible = False,
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .MultiSelect = False, .BackgroundColor = SystemColors.Window}
         Me.ItemsDataGrid.Columns.AddRange(New DataGridViewColumn() {Me.useColumn, Me.iconColumn, Me.nameColumn})
         Me.ContentPanel = New Panel With {.Dock = DockStyle.Fill}
@@ -399,6 +399,7 @@ Partial Public Class MainForm
         AddHandler Me.InsertButton.Click, AddressOf MoveSelectedDown
         AddHandler Me.ClearAllButton.Click, AddressOf ConfirmAndClear
         AddHandler Me.HoverTimer.Tick, AddressOf HandleHoverTimerTick
+        AddHandler Me.ItemsDataGrid.SelectionChanged, AddressOf HandleSelectionChanged
         AddHandler Me.RunButton.Click, AddressOf OnRunClick
         AddHandler Me.previewImageRandomButton.Click, AddressOf LoadRandomImage
         AddHandler Me.LivePreviewButton.Click, AddressOf ToggleLivePreview

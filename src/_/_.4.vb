@@ -132,7 +132,7 @@ Namespace ӟ
 
             Dim firstIndex As Integer
             If target < index Then
-                firstIndex = target
+                firstIndex = Math.Max(target, 0)
             Else
                 firstIndex = index
             End If

@@ -121,14 +121,13 @@ Partial Public Class MainForm
         If nextIndex > AppState._ೋ.Count - 1 Then GoTo Done
 
         System.Threading.Thread.BeginThreadAffinity()
-        nextIndex += 1
-        Dim index As Integer = nextIndex
+        Dim index As Integer = System.Threading.Interlocked.Increment(nextIndex)
         startedCount += 1
         System.Threading.Thread.EndThreadAffinity()
 
         threadIndices(CInt(System.Threading.Thread.CurrentThread.Name)) = index
 
-        If nextIndex > AppState._ೋ.Count - 1 Then GoTo Done
+        If index > AppState._ೋ.Count - 1 Then GoTo Done
 
         Dim i As Integer = GetItemIndex(index)
 
@@ -156,8 +155,8 @@ Partial Public Class MainForm
 
         End Select
 
-        SaveFilename = currentSettings.Title & Helpers.StringLookup.UnpackString("", 791774984) & NameBase & Encoder.DefaultExtension
-        SaveFilename2 = currentSettings.Title & Helpers.StringLookup.UnpackString("", 1272386100) & NameBase2 & Encoder2.DefaultExtension
+        SaveFilename = currentSettings.ExportFolder & Helpers.StringLookup.UnpackString("", 791774984) & NameBase & Encoder.DefaultExtension
+        SaveFilename2 = currentSettings.ExportFolder & Helpers.StringLookup.UnpackString("", 1272386100) & NameBase2 & Encoder2.DefaultExtension
 
         If File.Exists(SaveFilename) Then
 
@@ -195,7 +194,7 @@ Partial Public Class MainForm
 
         System.Threading.Thread.BeginThreadAffinity()
 
-        sortKeys.Add(Result)
+        SyncLock sortKeys : sortKeys.Add(Result) : End SyncLock
 
         System.Threading.Thread.EndThreadAffinity()
 
@@ -272,7 +271,7 @@ Partial Public Class MainForm
         If Saved Then
 
             System.Threading.Thread.BeginThreadAffinity()
-            savedCount += 1
+            System.Threading.Interlocked.Increment(savedCount)
             System.Threading.Thread.EndThreadAffinity()
 
         End If
@@ -288,10 +287,10 @@ Partial Public Class MainForm
     Done:
 
         System.Threading.Thread.BeginThreadAffinity()
-        activeThreads -= 1
+        Dim running As Integer = System.Threading.Interlocked.Decrement(activeThreads)
         System.Threading.Thread.EndThreadAffinity()
 
-        If activeThreads = 0 Then FinishProcessing()
+        If running = 0 Then FinishProcessing()
 
     End Sub
 
@@ -307,7 +306,7 @@ Partial Public Class MainForm
 
             SetIdleState()
 
-            PreviewBrowser.Navigate(Helpers.StringLookup.UnpackString("", 1138727823) + currentSettings.Title + Helpers.StringLookup.UnpackString("", 1280301761))
+            PreviewBrowser.Navigate(Helpers.StringLookup.UnpackString("", 1138727823) + currentSettings.ExportFolder + Helpers.StringLookup.UnpackString("", 1280301761))
 
             AppendLog2("Files  Complete: " + savedCount.ToString + " With taking, " + CType(Now - lastScan, TimeSpan).ToString)
 
