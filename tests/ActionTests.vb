@@ -1,20 +1,15 @@
-' Jobs 7 and 8 (action sequence, saved sequences) and the plug-in library: codecs, the Resize action, sequence XML.
+' Jobs 7 and 8 (action sequence, saved sequences) and the plug-in library: its codecs and Resize action (its sequence XML: SavedSequenceItem_...).
 <Collection("app")>
 Public Class ActionTests
 
-    Private ReadOnly App As AppFixture
+    Private ReadOnly App As AppFixture, F As ӟ.MainForm
     Private Shared ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
     Private Shared ReadOnly ResizeType As Type = GetType(Actions.ResizeAction), LayerType As Type = GetType(Actions.Layers.Layer)
 
     Public Sub New(ByVal app As AppFixture)
         Me.App = app
+        F = app.Form
     End Sub
-
-    Private ReadOnly Property F As ӟ.MainForm
-        Get
-            Return App.Form
-        End Get
-    End Property
 
     Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
         Return GetType(ӟ.MainForm).GetMethod(name, Flags).Invoke(F, args)
@@ -38,10 +33,11 @@ Public Class ActionTests
         Return Sequence().Last().Action
     End Function
 
+    ' As a click on the row does under Mono: the current cell moves first, then the row is selected.
     Private Sub SelectRow(ByVal index As Integer)
-        F.ItemsDataGrid.CurrentCell = Nothing
-        F.ItemsDataGrid.Rows(index).Selected = True
         F.ItemsDataGrid.CurrentCell = F.ItemsDataGrid.Rows(index).Cells(2)
+        F.ItemsDataGrid.ClearSelection()
+        F.ItemsDataGrid.Rows(index).Selected = True
     End Sub
 
     Private Function Page() As Control.ControlCollection
@@ -79,22 +75,31 @@ Public Class ActionTests
         F.EndInvoke(pending)
     End Sub
 
+    ' An action from the gallery joins the sequence with its options page and shows in the live preview; its in-use tick takes it out.
     <Fact>
-    Public Sub Gallery_AddsActionWithIconSummaryOptionsPageAndLivePreview()
+    Public Sub Gallery_AddsActionToSequenceAndLivePreview_TickTakesItOut()
         OnForm(Sub()
+            Dim live As Boolean = F.LivePreviewButton.Checked, runUnused As Boolean = ӟ.AppState.ConfirmDelete
+            ӟ.AppState.ConfirmDelete = False
             F.DefaultImageButton.PerformClick()
-            F.LivePreviewButton.PerformClick()
+            If Not live Then F.LivePreviewButton.PerformClick()
+            F.ApplyAllButton.PerformClick()
             Try
                 Dim resize As Actions.IAction = Add(ResizeType)
                 Assert.Equal({True, resize.Options.OptionsSummary, True}, {CBool(F.ItemsDataGrid.Rows(0).Cells(0).Value), Texts()(0), F.ItemsDataGrid.Rows(0).Cells(1).Value IsNot Nothing})
                 Assert.Equal(2, Page().OfType(Of NumericUpDown)().Count)
                 Assert.StartsWith("Resize", F.SidePanel.TitleText)
                 Assert.Equal(New Size(600, 600), F.LeftImageView.Image.Size)
+                F.ItemsDataGrid.Rows(0).Cells(0).Value = False
+                Assert.False(Sequence()(0).InUse)
+                Assert.NotEqual(New Size(600, 600), F.LeftImageView.Image.Size)
                 Add(LayerType)
                 Assert.Equal({resize.Options.OptionsSummary, "Layer: 1 action"}, Texts())
                 Assert.Equal("2 actions", F.actionsCountLabel.Text)
             Finally
-                F.LivePreviewButton.PerformClick()
+                F.ApplyCurrentButton.PerformClick()
+                If Not live Then F.LivePreviewButton.PerformClick()
+                ӟ.AppState.ConfirmDelete = runUnused
             End Try
         End Sub)
     End Sub
@@ -173,25 +178,6 @@ Public Class ActionTests
         ClickAndAnswer(Sub() F.ClearAllButton.PerformClick(), "Yes")
         Assert.Equal(0, App.Run(Function() F.ItemsDataGrid.Rows.Count + Sequence().Count))
         Assert.False(App.Run(Function() F.ClearAllButton.Enabled))
-    End Sub
-
-    <Fact>
-    Public Sub InUseTick_LeavesActionOutOfThePreview()
-        OnForm(Sub()
-            F.DefaultImageButton.PerformClick()
-            F.LivePreviewButton.PerformClick()
-            F.ApplyAllButton.PerformClick()
-            Try
-                Add(ResizeType)
-                Assert.Equal(New Size(600, 600), F.LeftImageView.Image.Size)
-                F.ItemsDataGrid.Rows(0).Cells(0).Value = False
-                Assert.False(Sequence()(0).InUse)
-                Assert.NotEqual(New Size(600, 600), F.LeftImageView.Image.Size)
-            Finally
-                F.ApplyCurrentButton.PerformClick()
-                F.LivePreviewButton.PerformClick()
-            End Try
-        End Sub)
     End Sub
 
     ' A layer holds the ActionsCount rows after it: they show it in their text while the layer is ticked.
@@ -290,7 +276,7 @@ Public Class ActionTests
         Next
         Assert.Same(ӟ.AppState.DefaultEncoder, ӟ.CodecRegistry.GetEncoder("xyz"))
         ӟ.CodecRegistry.GetEncoder(Nothing).Encoder.Encode(Path.Combine(folder, "default.bmp"), source)
-        Assert.Equal(Imaging.ImageFormat.Bmp.Guid, ӟ.AppState.ImageDecoderSystemDefault.Decoder.Decode(Path.Combine(folder, "default.bmp")).RawFormat.Guid)
+        Assert.Equal("BM", Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(folder, "default.bmp")), 0, 2))
         Assert.Same(ӟ.AppState.ImageDecoderSystemDefault, ӟ.CodecRegistry.GetDecoder("xyz"))
         File.WriteAllText(Path.Combine(folder, "not.png"), "not an image")
         Assert.Null(ӟ.CodecRegistry.GetDecoder(".png").Decoder.Decode(Path.Combine(folder, "not.png")))
@@ -309,26 +295,6 @@ Public Class ActionTests
         Dim refused As Actions.ActionResult = resize.Apply(source)
         Assert.False(refused.Succeded)
         Assert.Same(source, refused.Image)
-    End Sub
-
-    ' A sequence step keeps its action, tick and options (of each plug-in's own type) through the XmlSerializer.
-    <Fact>
-    Public Sub SequenceItems_SurviveXmlSerializer()
-        Dim items As New List(Of Actions.SerializableActionSequenceItem) From {
-            New Actions.SerializableActionSequenceItem With {.ActionName = "Layer", .ActionType = LayerType.FullName, .ActionAssembly = LayerType.Assembly.FullName,
-                .ActionOptions = New Actions.Layers.LayerOptions With {.ActionsCount = 4}},
-            New Actions.SerializableActionSequenceItem With {.InUse = True, .ActionName = "Resize", .ActionType = ResizeType.FullName, .ActionAssembly = ResizeType.Assembly.FullName,
-                .ActionOptions = New Actions.ResizeOptions With {.Width = 321, .Height = 123, .KeepAspect = False}}}
-        Dim serializer As New Xml.Serialization.XmlSerializer(items.GetType(), "urn:sequence")
-        Dim data As New MemoryStream
-        serializer.Serialize(data, items)
-        data.Position = 0
-        Dim read As List(Of Actions.SerializableActionSequenceItem) = CType(serializer.Deserialize(data), List(Of Actions.SerializableActionSequenceItem))
-        Dim describe As Func(Of Actions.SerializableActionSequenceItem, String) = Function(item) item.ActionType & item.ActionName & item.ActionAssembly & item.InUse
-        Assert.Equal(items.Select(describe), read.Select(describe))
-        Assert.Equal(4, CType(read(0).ActionOptions, Actions.Layers.LayerOptions).ActionsCount)
-        Dim size As Actions.ResizeOptions = CType(read(1).ActionOptions, Actions.ResizeOptions)
-        Assert.Equal({"321", "123", "False"}, {size.Width.ToString(), size.Height.ToString(), size.KeepAspect.ToString()})
     End Sub
 
 End Class

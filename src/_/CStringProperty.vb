@@ -21,22 +21,22 @@ Namespace ӟ
             Dim myRegex As String = ""
 
             If StartsWithN.Checked Then
-                myRegex = "N"
+                myRegex = "^<chars>"
             End If
             If StartsWithNN.Checked Then
-                myRegex = "NN"
+                myRegex = "^(?!<chars>)"
             End If
             If ContainsN.Checked Then
-                myRegex = "N"
+                myRegex = "<chars>"
             End If
             If ContainsNN.Checked Then
-                myRegex = "NN"
+                myRegex = "^(?!.*<chars>)"
             End If
             If EndsWithN.Checked Then
-                myRegex = "N"
+                myRegex = "<chars>$"
             End If
             If EndsWithNN.Checked Then
-                myRegex = "NN"
+                myRegex = "(?<!<chars>)$"
             End If
 
             Dim myCType As String = ""
@@ -47,13 +47,13 @@ Namespace ӟ
                 myCType = "[0-9]"
             End If
             If AlphaNumericCheck.Checked Then
-                myCType = "["
+                myCType = "[a-z0-9]"
             End If
             If SpecialCheck.Checked Then
-                myCType = ""
+                myCType = "[^a-z0-9]"
             End If
             If AllValidCheck.Checked Then
-                myCType = ""
+                myCType = "."
             End If
             If CustomCharsCheck.Checked Then
                 myCType = ImageHelpers.NormalizeText(CustomCharsBox.Text)
@@ -61,13 +61,13 @@ Namespace ӟ
 
             Dim sMax As String = ""
             If OptionalCheck.Checked Then
-                sMax = ""
+                sMax = "*"
             End If
             If OnceCheck.Checked Then
                 sMax = ""
             End If
             If AtLeastOnceCheck.Checked Then
-                sMax = ""
+                sMax = "+"
             End If
             If CustomQuantifierCheck.Checked Then
                 sMax = "{" & MinInput.Value & "," & MaxInput.Value & "}"

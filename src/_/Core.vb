@@ -285,6 +285,7 @@ Partial Public Class MainForm
 
         AddThumbnailButtons(1, True)
         _panImage.TitleText = String.Intern(Helpers.StringLookup.UnpackString("", 1214019777))
+        UpdateSnapshotButtons()
     End Sub
 
     Private Sub RevertToSnapshot(ByVal index As Integer)

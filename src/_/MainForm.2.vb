@@ -452,6 +452,7 @@ Namespace ӟ
 
 			FileListView.Items.Clear()
 			FileListView.Groups.Clear()
+			groupKeys.Clear()
 			fileCache.Clear()
 
 			TwelfthButton.Enabled = False

@@ -68,7 +68,7 @@ Partial Public Class MainForm
                 Dim source As Image = CodecRegistry.GetDecoder(Path.GetExtension(job.Path)).Decoder.Decode(job.Path)
                 If source IsNot Nothing Then
                     entry.ImageSize = source.Size
-                    entry.Thumbnail = CodecHelper.CreateThumbnail(source, selectedIndex, selectedIndex)
+                    entry.Thumbnail = ImageHelpers.PadImage(source, selectedIndex, selectedIndex, Color.Transparent)
                 End If
             Catch ex As Exception
             End Try

@@ -114,6 +114,15 @@ Partial Public Class MainForm
         Me.sp1 = New DevComponents.DotNetBar.ButtonItem("sp1", "Create gallery")
         Me.btnAbout = New DevComponents.DotNetBar.ButtonItem("btnAbout", "About")
         Me.helpPdfToolStripMenuItem = New DevComponents.DotNetBar.ButtonItem("helpPdfToolStripMenuItem", "Help")
+        Me.bhUG = New DevComponents.DotNetBar.ButtonItem("bhUG", "User guide")
+        Me.bhWebsite = New DevComponents.DotNetBar.ButtonItem("bhWebsite", "Website")
+        Me.bhAbout = New DevComponents.DotNetBar.ButtonItem("bhAbout", "Version info")
+        Me.bContact = New DevComponents.DotNetBar.ButtonItem("bContact", "Contact")
+        Me._buyButton = New DevComponents.DotNetBar.ButtonItem("_buyButton", "Buy")
+        Me.bMoreActions = New DevComponents.DotNetBar.ButtonItem("bMoreActions", "More actions")
+        Me.bMoreTemplates = New DevComponents.DotNetBar.ButtonItem("bMoreTemplates", "More templates")
+        Me.bRequest = New DevComponents.DotNetBar.ButtonItem("bRequest", "Updates")
+        Me.ExitButton = New DevComponents.DotNetBar.ButtonItem("ExitButton", "Exit")
         Me.ItemsButton2 = New DevComponents.DotNetBar.ButtonItem()
         Me.ItemsButton3 = New DevComponents.DotNetBar.ButtonItem()
         Me.ItemsButton4 = New DevComponents.DotNetBar.ButtonItem()
@@ -165,7 +174,8 @@ Partial Public Class MainForm
         Me.FifthRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ButtonItem7, Me.btnContinueWithErrors, Me.btnLinkImages, Me.btnToggleBackgroundColor})
         Me.SixthRibbonBar2.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnProcessThreadsNList, Me.btnProcessThreads2, Me.btnProcessThreads4, Me.btnProcessThreadsNMax})
         Me.SixthRibbonBar.Items.Add(Me.sp1)
-        Me.SeventhRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnAbout, Me.helpPdfToolStripMenuItem})
+        Me.SeventhRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnAbout, Me.helpPdfToolStripMenuItem, Me.bhUG, Me.bhWebsite, Me.bhAbout,
+            Me.bContact, Me._buyButton, Me.bMoreActions, Me.bMoreTemplates, Me.bRequest, Me.ExitButton})
 
         Me.ribbonPanel1 = New DevComponents.DotNetBar.RibbonPanel With {.Dock = DockStyle.Fill}
         Me.ribbonPanel2 = New DevComponents.DotNetBar.RibbonPanel With {.Dock = DockStyle.Fill}
@@ -278,7 +288,7 @@ Partial Public Class MainForm
         Me.LeftViewPanel.Controls.Add(Me.ImageExpandablePanel)
         Me._panImage = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Original", .Dock = DockStyle.Fill}
         Me._panImage.Controls.Add(Me.RightImageView)
-        Me.SplitExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Compare", .Dock = DockStyle.Right, .Width = 440}
+        Me.SplitExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Compare", .Dock = DockStyle.Right, .Width = 440, .Expanded = False}
         Me.SplitExpandablePanel.Controls.Add(Me._panImage)
         Me.SecondExpandableSplitter = New DevComponents.DotNetBar.ExpandableSplitter With {.Dock = DockStyle.Right, .ExpandableControl = Me.SplitExpandablePanel}
         Me.SecondExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Preview", .Dock = DockStyle.Fill}
@@ -297,11 +307,12 @@ Partial Public Class MainForm
         Me.PreviewView = New FolderSelector With {.Location = New Point(80, 166), .Width = 250}
         Me.keepNameCheck = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Original names", .Location = New Point(4, 218), .Width = 200, .CheckBoxStyle = DevComponents.DotNetBar.eCheckBoxStyle.RadioButton, .Checked = True}
         Me.nameNewCheck = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "New names", .Location = New Point(4, 244), .Width = 100, .CheckBoxStyle = DevComponents.DotNetBar.eCheckBoxStyle.RadioButton}
-        Me.uteNameNew = New DevComponents.DotNetBar.Controls.MaskedTextBoxAdv With {.Location = New Point(110, 244), .Width = 220}
+        Me.uteNameNew = New DevComponents.DotNetBar.Controls.MaskedTextBoxAdv With {.Location = New Point(110, 244), .Width = 190}
+        Me.NameMaskButton = New DevComponents.DotNetBar.ButtonX With {.Text = "...", .Location = New Point(304, 243), .Size = New Size(26, 22)}
         Me.CheckBox1 = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Show tips bar", .Location = New Point(4, 274), .Width = 200}
         Me.groupPanel1 = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Output", .Dock = DockStyle.Left, .Width = 340}
         Me.groupPanel1.Controls.AddRange(New Control() {New Label With {.Text = "Format", .Location = New Point(4, 5), .AutoSize = True}, Me.EleventhComboBox, Me.PanelEx3,
-            New Label With {.Text = "Folder", .Location = New Point(4, 169), .AutoSize = True}, Me.PreviewView, Me.keepNameCheck, Me.nameNewCheck, Me.uteNameNew, Me.CheckBox1})
+            New Label With {.Text = "Folder", .Location = New Point(4, 169), .AutoSize = True}, Me.PreviewView, Me.keepNameCheck, Me.nameNewCheck, Me.uteNameNew, Me.NameMaskButton, Me.CheckBox1})
         Me.tgTitle = New DevComponents.DotNetBar.Controls.TextBoxX With {.Location = New Point(110, 2), .Width = 220}
         Me.cbgStyle = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(110, 28), .Width = 220, .DropDownStyle = ComboBoxStyle.DropDownList}
         Me.cbgStyle.Items.AddRange(New Object() {"Plain", "Style 1", "Style 2"})
@@ -383,6 +394,7 @@ Partial Public Class MainForm
         AddHandler Me.fileListView.MouseLeave, AddressOf OnListMouseLeave
         AddHandler Me.fileListView.KeyDown, AddressOf OnListKeyDown
         AddHandler Me.flOpenButton.Click, AddressOf OnPropertiesClick
+        AddHandler Me._flAddButton.Click, AddressOf AddFiles
         AddHandler Me.ItemsButton.Click, AddressOf OnNewItemClick
         AddHandler Me.SelectionButton5.Click, AddressOf OnOpenFileClick
         AddHandler Me.SelectionButton6.Click, AddressOf OnPasteClick
@@ -404,7 +416,16 @@ Partial Public Class MainForm
         AddHandler Me.previewImageRandomButton.Click, AddressOf LoadRandomImage
         AddHandler Me.LivePreviewButton.Click, AddressOf ToggleLivePreview
         AddHandler Me.previewRefreshButton.Click, AddressOf RefreshPreviewClick
+        AddHandler Me.saveImageButton.Click, AddressOf SaveImageAs
+        AddHandler Me.ThirdButton.Click, Sub() RemoveSnapshot(selectedIndex2)
         AddHandler Me.SecondExpandablePanel.Resize, AddressOf ResizeSplitPanes
+        AddHandler Me.bhUG.Click, AddressOf StartupModule.OpenSupportPage
+        AddHandler Me.bhWebsite.Click, AddressOf StartupModule.OpenForumPage
+        AddHandler Me.bContact.Click, AddressOf StartupModule.OpenContactPage
+        AddHandler Me._buyButton.Click, AddressOf StartupModule.OpenPurchasePage
+        AddHandler Me.bMoreActions.Click, Sub() StartupModule.OpenItemPage(1)
+        AddHandler Me.bMoreTemplates.Click, Sub() StartupModule.OpenItemPage(2)
+        AddHandler Me.ExitButton.Click, AddressOf StartupModule.ExitApplication
         Me.ResumeLayout(False)
     End Sub
 

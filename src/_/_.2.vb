@@ -168,6 +168,7 @@ Partial Public Class MainForm
 
     Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton4.Click
         If fileListView.SelectedItems.Count > 0 Then
+            pageNumber = fileListView.SelectedItems(0).Index
             LoadImageFile(AppState.Files(CInt(fileListView.SelectedItems(0).Tag)).FullName)
             EnterPreview()
         End If

@@ -62,7 +62,7 @@ Partial Public Class MainForm
         Dim _iL As Int32, total As Int32
         isFileListDirty = True
 
-        Dim groupCount As Int32 = -1
+        Dim groupCount As Int32 = groupKeys.Count - 1
         Dim foundIndex As Int32 = -1
         Dim groupIndex As Int32 = -1
         _iL = -1
@@ -157,7 +157,7 @@ Partial Public Class MainForm
         Call ShowStatus(Helpers.StringLookup.UnpackString("", 492447813))
 
         TwelfthButton.Enabled = AppState.FilesById.Count > 0
-        SelectionButton.Enabled = TwelfthButton.Enabled
+        btnExport.Enabled = TwelfthButton.Enabled
         ClearListButton.Enabled = TwelfthButton.Enabled
 
         Call UpdateMenuStates()

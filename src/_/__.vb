@@ -49,7 +49,7 @@ Partial Public Class MainForm
         _tracker.Hook()
         AddHandler _tracker.MouseAction, AddressOf HandleMouseButton
         Me.isDragging = True
-        Me.MainTabControl.SelectedTab = Me.ThirdTab
+        Me.MainTabControl.SelectedTab = Me.SecondTab
         Me.PreviewView.Select()
     End Sub
 
@@ -334,7 +334,7 @@ Partial Public Class MainForm
                 pattern = String.Intern(Helpers.StringLookup.UnpackString("", 7437836)) & ImageHelpers.NormalizeText(searchText) & String.Intern(Helpers.StringLookup.UnpackString("", 1807759438))
         End Select
         Dim matcher As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        If Me.progressTotal - 1 <= 0 Then
+        If Me.progressTotal - 1 < 0 Then
             Me.progressTotal = 0
         End If
         Dim index As Integer
@@ -363,10 +363,8 @@ Partial Public Class MainForm
                 pattern = String.Intern(Helpers.StringLookup.UnpackString("", 578471291)) & ImageHelpers.NormalizeText(searchText) & String.Intern(Helpers.StringLookup.UnpackString("", 268734284))
         End Select
         Dim matcher As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        If Me.progressTotal + 1 >= Me.fileListView.Items.Count - 1 Then
-            Me.progressTotal = 0
-        End If
-        Dim index As Integer = Me.progressTotal + 1
+        If Me.progressTotal >= Me.fileListView.Items.Count Then Me.progressTotal = 0
+        Dim index As Integer = (Me.progressTotal + 1) Mod Me.fileListView.Items.Count
         Dim lastIndex As Integer = Me.fileListView.Items.Count - 1
         For index = index To lastIndex
             Dim candidate As ListViewItem = Me.fileListView.Items(index)

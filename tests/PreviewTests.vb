@@ -1,0 +1,320 @@
+Imports System.Drawing.Imaging
+Imports System.Reflection
+
+' Jobs 9 to 11: the preview, its snapshots and the slideshow, on images the tests make.
+<Collection("app")>
+Public Class PreviewTests
+
+    Private ReadOnly App As AppFixture
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "previewtests-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New(ByVal app As AppFixture)
+        Me.App = app
+        Directory.CreateDirectory(Dir)
+    End Sub
+
+    Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
+        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.Form, args)
+    End Function
+
+    Private Function FormField(ByVal name As String) As FieldInfo
+        Return GetType(ӟ.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
+    ' A picture of one colour with another at its top-left pixel (the copy makes that colour transparent).
+    Private Function MakeImage(ByVal name As String, ByVal width As Integer, ByVal height As Integer) As String
+        Dim file As String = Path.Combine(Dir, name)
+        Using picture As New Bitmap(width, height), g As Graphics = Graphics.FromImage(picture)
+            g.Clear(Color.SteelBlue)
+            picture.SetPixel(0, 0, Color.White)
+            picture.Save(file, If(name.EndsWith(".jpg"), ImageFormat.Jpeg, ImageFormat.Png))
+        End Using
+        Return file
+    End Function
+
+    ' The files join the list as a scan adds them (runs on the window's thread).
+    Private Sub ListFiles(ParamArray files() As String)
+        CallForm("ClearAll")
+        Dim added As New Dictionary(Of Integer, FileInfo)
+        For Each file As String In files
+            added.Add(CInt(CallForm("RegisterFile", New FileInfo(file), "")), New FileInfo(file))
+        Next
+        CallForm("AddFilesToList", added)
+    End Sub
+
+    Private Function ItemOf(ByVal name As String) As ListViewItem
+        Return App.Form.fileListView.Items.Cast(Of ListViewItem)().First(Function(item) ӟ.AppState.Files(CInt(item.Tag)).Name = name)
+    End Function
+
+    Private Function Shown(ByVal view As GUIControls.ImageView.ImageView) As Size
+        Return App.Run(Function() view.Image.Size)
+    End Function
+
+    Private Sub WaitFor(ByVal done As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(60)
+        Do Until App.Run(done)
+            If Now > until Then Throw New TimeoutException()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    Private Sub Reset()
+        App.Run(Sub()
+                    CallForm("ClearActions")
+                    CallForm("ClearAll")
+                    ӟ.AppState.PreviewSettings.ApplyForAll = False
+                    If App.Form.LivePreviewButton.Checked Then App.Form.LivePreviewButton.PerformClick()
+                    If App.Form.SyncViewButton.Checked Then App.Form.SyncViewButton.PerformClick()
+                    App.Form.SingleViewButton.PerformClick()
+                    App.Form.MainTabControl.SelectedTab = App.Form.FirstTab
+                End Sub)
+    End Sub
+
+    ' An action that widens the image by 10 pixels and counts its runs.
+    Private Class WidenAction
+        Implements Actions.IAction
+        Public Runs As Integer
+        Public Event OptionsChanged() Implements Actions.IAction.OptionsChanged
+        Public ReadOnly Property Name As String = "Widen" Implements Actions.IAction.Name
+        Public ReadOnly Property Description As String = "" Implements Actions.IAction.Description
+        Public ReadOnly Property Category As String = "Test" Implements Actions.IAction.Category
+        Public ReadOnly Property DisplayIcon As Image Implements Actions.IAction.DisplayIcon
+        Public ReadOnly Property HasOptions As Boolean Implements Actions.IAction.HasOptions
+        Public Property Options As Object Implements Actions.IAction.Options
+        Public ReadOnly Property OptionsPage As UserControl Implements Actions.IAction.OptionsPage
+
+        Public Function Apply(ByVal image As Image) As Actions.ActionResult Implements Actions.IAction.Apply
+            Runs += 1
+            Return New Actions.ActionResult(True, New Bitmap(image, image.Width + 10, image.Height), "")
+        End Function
+
+        Public Sub Change()
+            RaiseEvent OptionsChanged()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Preview_ShowsListedDefaultAndRandomImagesAndCopiesThem()
+        Dim files As String() = {MakeImage("a.png", 40, 30), MakeImage("b.jpg", 30, 50), MakeImage("c.png", 20, 20)}
+        Try
+            App.Run(Sub()
+                        FormField("currentImage").SetValue(App.Form, Nothing)
+                        App.Form.LeftImageView.Image = Nothing
+                        Clipboard.Clear()
+                        App.Form.previewRefreshButton.PerformClick()
+                        App.Form.copyImageToolStripMenuItem.PerformClick()
+                        Assert.Null(App.Form.LeftImageView.Image)
+                        Assert.False(Clipboard.ContainsImage())
+                        ListFiles(files)
+                        ItemOf("b.jpg").Selected = True
+                        App.Form.SelectionButton4.PerformClick()
+                        Assert.Same(App.Form.SecondTab, App.Form.MainTabControl.SelectedTab)
+                    End Sub)
+            Assert.Equal(New Size(30, 50), Shown(App.Form.LeftImageView))
+            Dim after As Integer = (App.Run(Function() ItemOf("b.jpg").Index) + 1) Mod 3
+            App.Run(Sub() App.Form.NextButton.PerformClick())
+            Assert.Equal(after, App.Run(Function() App.Form.fileListView.SelectedItems(0).Index))
+            Assert.Equal(App.Run(Function() Image.FromFile(ӟ.AppState.Files(CInt(App.Form.fileListView.Items(after).Tag)).FullName).Size), Shown(App.Form.LeftImageView))
+            App.Run(Sub() App.Form.PreviousButton.PerformClick())
+            Assert.Equal(New Size(30, 50), Shown(App.Form.LeftImageView))
+            App.Run(Sub()
+                        App.Form.copyImageToolStripMenuItem.PerformClick()
+                        Assert.True(Clipboard.ContainsImage())
+                        App.Form.DefaultImageButton.PerformClick()
+                    End Sub)
+            Dim defaultImage As Image = CType(GetType(ӟ.MainForm).Assembly.GetType("My.Resources.Resources").GetProperty("defaultimage", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Image)
+            Assert.Equal(defaultImage.Size, Shown(App.Form.LeftImageView))
+            App.Run(Sub() App.Form.previewImageRandomButton.PerformClick())
+            Assert.Contains(Shown(App.Form.LeftImageView), {New Size(40, 30), New Size(30, 50), New Size(20, 20)})
+            Assert.Equal(1, App.Run(Function() App.Form.SnapshotPanel.Items.Count))
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Apply_CurrentOrAllActions_OnRequestOrLive()
+        Dim a As New WidenAction, b As New WidenAction
+        Try
+            App.Run(Sub()
+                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                        CallForm("AddAction", a, True)
+                        CallForm("AddAction", b, True)
+                        App.Form.ApplyCurrentButton.PerformClick()
+                    End Sub)
+            Assert.Equal(New Size(50, 30), Shown(App.Form.LeftImageView))
+            Assert.Equal({0, 1}, {a.Runs, b.Runs})
+            App.Run(Sub() App.Form.ApplyAllButton.PerformClick())
+            Assert.Equal(New Size(60, 30), Shown(App.Form.LeftImageView))
+            App.Run(Sub() b.Change())
+            Assert.Equal(2, b.Runs)
+            App.Run(Sub()
+                        App.Form.LivePreviewButton.PerformClick()
+                        b.Change()
+                    End Sub)
+            Assert.Equal(3, b.Runs)
+            Assert.Equal(New Size(60, 30), Shown(App.Form.LeftImageView))
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+    ' Apply all starts after the last step it has kept; a change to a step runs it and those after it again.
+    <Fact>
+    Public Sub ApplyAll_ReusesTheStepsBeforeTheChangedOne()
+        Dim a As New WidenAction, b As New WidenAction
+        Try
+            App.Run(Sub()
+                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                        CallForm("AddAction", a, True)
+                        CallForm("AddAction", b, True)
+                        App.Form.ApplyAllButton.PerformClick()
+                        App.Form.LivePreviewButton.PerformClick()
+                        b.Change()
+                    End Sub)
+            Assert.Equal({1, 2}, {a.Runs, b.Runs})
+            Assert.Equal(New Size(60, 30), Shown(App.Form.LeftImageView))
+            App.Run(Sub()
+                        FormField("actionIndex").SetValue(App.Form, 0)
+                        a.Change()
+                    End Sub)
+            Assert.Equal({2, 3}, {a.Runs, b.Runs})
+            App.Run(Sub() CallForm("LoadImageFile", MakeImage("b.png", 20, 20)))
+            Assert.Equal({3, 4}, {a.Runs, b.Runs})
+            Assert.Equal(New Size(40, 20), Shown(App.Form.LeftImageView))
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+    ' The original beside the result; zoom follows always, the origin only while both are the same size.
+    <Fact>
+    Public Sub SplitView_ShowsOriginalAndKeepsZoomAndOriginInStep()
+        Try
+            App.Run(Sub()
+                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                        App.Form.SplitViewButton.PerformClick()
+                        Assert.True(App.Form.SplitExpandablePanel.Expanded)
+                        Assert.True(App.Form.SyncViewButton.Enabled)
+                        App.Form.SyncViewButton.PerformClick()
+                        App.Form.LeftImageView.ZoomFactor = 2
+                        App.Form.LeftImageView.Origin = New Point(3, 4)
+                        Assert.Equal(2, App.Form.RightImageView.ZoomFactor)
+                        Assert.Equal(New Point(3, 4), App.Form.RightImageView.Origin)
+                        App.Form.RightImageView.ZoomFactor = 0.5
+                        Assert.Equal(0.5, App.Form.LeftImageView.ZoomFactor)
+                        CallForm("AddAction", New WidenAction, True)
+                        App.Form.ApplyAllButton.PerformClick()
+                        Dim origin As Point = App.Form.RightImageView.Origin
+                        App.Form.LeftImageView.Origin = New Point(9, 9)
+                        Assert.Equal(origin, App.Form.RightImageView.Origin)
+                        App.Form.LeftImageView.ZoomFactor = 1.5
+                        Assert.Equal(1.5, App.Form.RightImageView.ZoomFactor)
+                    End Sub)
+            Assert.Equal(New Size(40, 30), Shown(App.Form.RightImageView))
+            Assert.Equal(New Size(50, 30), Shown(App.Form.LeftImageView))
+            App.Run(Sub()
+                        App.Form.SingleViewButton.PerformClick()
+                        Assert.False(App.Form.SplitExpandablePanel.Expanded)
+                        Assert.False(App.Form.SyncViewButton.Enabled)
+                        App.Form.LeftImageView.ZoomFactor = 3
+                        Assert.Equal(1.5, App.Form.RightImageView.ZoomFactor)
+                    End Sub)
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Snapshots_SaveShowAndDelete()
+        Try
+            App.Run(Sub()
+                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                        Assert.False(App.Form.ThirdButton.Enabled)
+                        CallForm("AddAction", New WidenAction, True)
+                        App.Form.ApplyAllButton.PerformClick()
+                        App.Form._btnSaveSnapshot.PerformClick()
+                        Assert.Equal(2, App.Form.SnapshotPanel.Items.Count)
+                        App.Form.SnapshotPanel.Items(1).PerformClick()
+                        Assert.True(App.Form.ThirdButton.Enabled)
+                    End Sub)
+            Assert.Equal(New Size(50, 30), Shown(App.Form.RightImageView))
+            App.Run(Sub()
+                        App.Form.ThirdButton.PerformClick()
+                        Assert.Equal(1, App.Form.SnapshotPanel.Items.Count)
+                        Assert.False(App.Form.ThirdButton.Enabled)
+                    End Sub)
+            Assert.Equal(New Size(40, 30), Shown(App.Form.RightImageView))
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+    ' A new image starts again from its original snapshot alone, with nothing to delete.
+    <Fact>
+    Public Sub Snapshots_NewImageKeepsOnlyItsOriginal()
+        Try
+            App.Run(Sub()
+                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                        App.Form._btnSaveSnapshot.PerformClick()
+                        App.Form.SnapshotPanel.Items(1).PerformClick()
+                        CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
+                        Assert.Equal(1, App.Form.SnapshotPanel.Items.Count)
+                        Assert.False(App.Form.ThirdButton.Enabled)
+                    End Sub)
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Slideshow_ShowsEachImageWithATransition_StepsAndChangesSpeed()
+        Dim a As String = MakeImage("a.png", 40, 30), b As String = MakeImage("b.jpg", 30, 50)
+        Dim shows As New List(Of String)
+        Dim canvas As New List(Of Size)
+        Dim window As ӟ.PreviewForm = Nothing
+        Dim timer As Timer = CType(FormField("refreshTimer").GetValue(App.Form), Timer)
+        Dim press As Action(Of Keys) = Sub(key) GetType(ӟ.PreviewForm).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, {New KeyEventArgs(key)})
+        Try
+            App.Run(Sub()
+                        ListFiles(a)
+                        App.Form.miSlideshow.PerformClick()
+                        Assert.False(timer.Enabled OrElse Application.OpenForms.OfType(Of ӟ.PreviewForm)().Any(Function(f) f.Visible))
+                        ListFiles(a, b)
+                        App.Form.miSlideshow.PerformClick()
+                        window = CType(FormField("progressInfo").GetValue(App.Form), ӟ.PreviewForm)
+                        AddHandler CType(FormField("processor").GetValue(App.Form), ӟ.ImageTransitionControl).Completed, Sub()
+                                                                                                                         shows.Add(window.Text)
+                                                                                                                         canvas.Add(window.Canvas.Size)
+                                                                                                                     End Sub
+                        For i As Integer = 1 To 60
+                            press(Keys.Down)
+                        Next
+                        Assert.Equal(30000, timer.Interval)
+                        Assert.True(window.Visible AndAlso window.SlideshowActive AndAlso timer.Enabled)
+                    End Sub)
+            WaitFor(Function() shows.Count = 1)
+            Assert.Equal("1 / 2 - a.png", shows(0))
+            Assert.Equal(New Size(40, 30), canvas(0))
+            App.Run(Sub() press(Keys.Right))
+            WaitFor(Function() shows.Count = 2)
+            Assert.Equal("2 / 2 - b.jpg", shows(1))
+            Assert.Equal(New Size(30, 50), canvas(1))
+            Assert.False(App.Run(Function() window.SlideshowActive OrElse timer.Enabled))
+            App.Run(Sub() press(Keys.Left))
+            WaitFor(Function() shows.Count = 3)
+            Assert.Equal("1 / 2 - a.png", shows(2))
+            App.Run(Sub()
+                        For i As Integer = 1 To 70
+                            press(Keys.Up)
+                        Next
+                        Assert.Equal(600, timer.Interval)
+                        press(Keys.Escape)
+                        Assert.False(window.Visible OrElse timer.Enabled)
+                    End Sub)
+        Finally
+            Reset()
+        End Try
+    End Sub
+
+End Class

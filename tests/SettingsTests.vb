@@ -1,0 +1,190 @@
+Imports System.Reflection
+
+' Jobs 14 to 18: settings kept in My.Settings, the tips bar, help links, about box and update dialog, the error report, the regex name builder.
+<Collection("app")>
+Public Class SettingsTests
+
+    Private ReadOnly App As AppFixture
+
+    Public Sub New(ByVal app As AppFixture)
+        Me.App = app
+    End Sub
+
+    Private ReadOnly Property F As ӟ.MainForm
+        Get
+            Return App.Form
+        End Get
+    End Property
+
+    Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
+        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, Type.GetTypeArray(args), Nothing).Invoke(F, args)
+    End Function
+
+    ' Clicks on the window's thread something that opens a modal box, lets answer() work the box once it shows, and hands back
+    ' what the click threw after the box closed (Nothing if it threw nothing).
+    Private Function ClickAndAnswer(Of T As Form)(ByVal click As Action, ByVal answer As Action(Of T)) As Exception
+        Dim pending As IAsyncResult = F.BeginInvoke(click)
+        Dim box As T = Nothing
+        For tries As Integer = 1 To 100
+            Threading.Thread.Sleep(100)
+            box = App.Run(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(b) b.Visible))
+            If box IsNot Nothing Then Exit For
+        Next
+        If box IsNot Nothing Then App.Run(Sub() answer(box))
+        Try
+            F.EndInvoke(pending)
+        Catch ex As Exception
+            Return Innermost(ex)
+        End Try
+        Return Nothing
+    End Function
+
+    Private Shared Function Innermost(ByVal ex As Exception) As Exception
+        Do While TypeOf ex Is TargetInvocationException AndAlso ex.InnerException IsNot Nothing
+            ex = ex.InnerException
+        Loop
+        Return ex
+    End Function
+
+    ' Job 14: the settings buttons write AppState and My.Settings to disk; the next start (LoadSettingsToMenu) reads them back.
+    <Fact>
+    Public Sub SettingsButtons_AreSavedAndComeBackAtTheNextStart()
+        Dim before() As Object = {My.Settings.ProcContinueOnError, My.Settings.ProcNotInUseActions, My.Settings.UIImageTips, My.Settings.BGColor}
+        App.Run(Sub()
+                    F.btnContinueWithErrors.PerformClick()
+                    F.ButtonItem7.PerformClick()
+                    F.btnLinkImages.PerformClick()
+                    F.btnToggleBackgroundColor.SelectedColor = Color.Tomato
+                    CallForm("OnBackColorChanged", F.btnToggleBackgroundColor, EventArgs.Empty)
+                End Sub)
+        Dim toggled() As Object = {Not CBool(before(0)), Not CBool(before(1)), Not CBool(before(2)), Color.Tomato}
+        Try
+            My.Settings.Reload()
+            ӟ.AppState.ShowFileNames = CBool(before(0))
+            ӟ.AppState.ConfirmDelete = CBool(before(1))
+            ӟ.AppState.ShowThumbnails = CBool(before(2))
+            F.btnToggleBackgroundColor.SelectedColor = Color.Empty
+            App.Run(Sub() CallForm("LoadSettingsToMenu"))
+            Assert.Equal(toggled, New Object() {My.Settings.ProcContinueOnError, My.Settings.ProcNotInUseActions, My.Settings.UIImageTips, My.Settings.BGColor})
+            Assert.Equal(toggled, New Object() {ӟ.AppState.ShowFileNames, ӟ.AppState.ConfirmDelete, ӟ.AppState.ShowThumbnails, ӟ.AppState.BackgroundColor})
+            Assert.Equal(toggled, App.Run(Function() New Object() {F.btnContinueWithErrors.Checked, F.ButtonItem7.Checked, F.btnLinkImages.Checked, F.btnToggleBackgroundColor.SelectedColor}))
+        Finally
+            App.Run(Sub()
+                        F.btnContinueWithErrors.PerformClick()
+                        F.ButtonItem7.PerformClick()
+                        F.btnLinkImages.PerformClick()
+                        F.btnToggleBackgroundColor.SelectedColor = CType(before(3), Color)
+                        CallForm("OnBackColorChanged", F.btnToggleBackgroundColor, EventArgs.Empty)
+                    End Sub)
+        End Try
+    End Sub
+
+    ' Job 15: the ribbon tab hands its section's tips to the bar; next and previous go round past both ends; close hides the
+    ' bar, which stays hidden (My.Settings.ShowTips) until the "Show tips bar" box brings it back.
+    <Fact>
+    Public Sub TipsBar_CyclesPastBothEnds_CloseHidesItAndIsKept()
+        Dim section() As String = Startup.StartupModule.Sections(1)
+        Startup.StartupModule.Sections(1) = {"one", "two", "three"}
+        Try
+            Dim shown As List(Of String) = App.Run(Function()
+                                                       F.RibbonBar2.SelectedRibbonTabItem = F.rtiHome
+                                                       Do Until F.TipBar.TipLabel.Text = "one"
+                                                           F.TipBar.NextButton.PerformClick()
+                                                       Loop
+                                                       Dim seen As New List(Of String)
+                                                       For Each button As DevComponents.DotNetBar.ButtonItem In {F.TipBar.PrevButton, F.TipBar.NextButton, F.TipBar.NextButton, F.TipBar.NextButton}
+                                                           button.PerformClick()
+                                                           seen.Add(F.TipBar.TipLabel.Text)
+                                                       Next
+                                                       Return seen
+                                                   End Function)
+            Assert.Equal({"three", "one", "two", "three"}, shown)
+            App.Run(Sub() F.TipBar.CloseButton.PerformClick())
+            Assert.Equal({False, False, False}, App.Run(Function() New Boolean() {F.PanelEx7.Visible, F.CheckBox1.Checked, My.Settings.ShowTips}))
+            My.Settings.Reload()
+            Assert.False(My.Settings.ShowTips)
+            App.Run(Sub() F.CheckBox1.Checked = True)
+            Assert.Equal({True, True, True}, App.Run(Function() New Boolean() {F.PanelEx7.Visible, F.TipBar.Visible, My.Settings.ShowTips}))
+        Finally
+            Startup.StartupModule.Sections(1) = section
+            App.Run(Sub() F.RibbonBar2.SelectedRibbonTabItem = F.rtiFile)
+        End Try
+    End Sub
+
+    ' Job 16: each help bar link runs its StartupModule page; Process.Start of a URL fails here (no browser under Mono), so
+    ' the click ends in that Win32Exception, thrown from the page's method.
+    <Fact>
+    Public Sub HelpLinks_RunTheirPages_WhichFailWithoutABrowser()
+        Dim links As New Dictionary(Of DevComponents.DotNetBar.ButtonItem, String) From {
+            {F.bhUG, "OpenSupportPage"}, {F.bhWebsite, "OpenForumPage"}, {F.bContact, "OpenContactPage"},
+            {F._buyButton, "OpenPurchasePage"}, {F.bMoreActions, "OpenItemPage"}, {F.bMoreTemplates, "OpenItemPage"}}
+        For Each link As KeyValuePair(Of DevComponents.DotNetBar.ButtonItem, String) In links
+            Dim thrown As Exception = Innermost(Record.Exception(Sub() App.Run(Sub() link.Key.PerformClick())))
+            Assert.IsType(Of ComponentModel.Win32Exception)(thrown)
+            Assert.Contains("StartupModule." & link.Value, thrown.StackTrace)
+        Next
+    End Sub
+
+    ' Job 16: the about box shows the program's version; the update dialog offers its two pages and opens the chosen one.
+    <Fact>
+    Public Sub AboutBoxAndUpdateDialog_OpenFromTheHelpBar()
+        Dim version As String = ""
+        Assert.Null(ClickAndAnswer(Of Dialogs.AboutBox)(Sub() F.bhAbout.PerformClick(), Sub(box)
+                                                                                            version = box.VersionLabel.Text
+                                                                                            AppFixture.Click(box.OkButton)
+                                                                                        End Sub))
+        Assert.Contains(GetType(ӟ.MainForm).Assembly.GetName().Version.ToString(), version)
+        Dim items As Integer
+        Dim thrown As Exception = ClickAndAnswer(Of UI.UpdateDialog)(Sub() F.bRequest.PerformClick(), Sub(dialog)
+                                                                                                        items = dialog.Items.Count
+                                                                                                        AppFixture.Click(dialog.Items(0))
+                                                                                                    End Sub)
+        Assert.Equal(2, items)
+        Assert.IsType(Of ComponentModel.Win32Exception)(thrown)
+        Assert.Contains("StartupModule.OpenDownloadPage", thrown.StackTrace)
+    End Sub
+
+    ' Job 17: an unhandled error goes to ErrorReporter.SendErrorReport, which asks WMI for the computer id before it posts;
+    ' Mono's WMI is not implemented, so the report stops there and the report server (the listener) receives nothing.
+    <Fact>
+    Public Sub UnhandledError_IsReported_ButWmiStopsTheReportBeforeItIsPosted()
+        Dim url As String = My.Settings.ErrorReportUrl
+        Dim listener As New Stubs.ReportListener(url.Substring(0, url.LastIndexOf("/"c) + 1))
+        listener.Start()
+        Try
+            Dim unhandled As Exception = Nothing
+            Try
+                Throw New InvalidOperationException("unhandled")
+            Catch ex As Exception
+                unhandled = ex
+            End Try
+            Dim handler As MethodInfo = GetType(My.MyApplication).GetMethod("ReportUnhandledError", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim thrown As Exception = Innermost(Record.Exception(Sub() handler.Invoke(My.MyProject.Application, {Nothing, New ApplicationServices.UnhandledExceptionEventArgs(True, unhandled)})))
+            Assert.IsType(Of NotImplementedException)(thrown)
+            Assert.Contains("ErrorReporter.GetComputerId", thrown.StackTrace)
+            Threading.Thread.Sleep(500)
+            Assert.Empty(listener.Reports)
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
+    ' Job 18: the regex builder opens from the name mask; two choices (ends with, numbers only) make the pattern it hands back.
+    <Fact>
+    Public Sub RegexBuilder_OpensFromNameMask_AndHandsBackThePatternOfTwoChoices()
+        Try
+            Assert.Null(ClickAndAnswer(Of ӟ.CStringProperty)(Sub() AppFixture.Click(F.NameMaskButton), Sub(builder)
+                                                                                                        AppFixture.Click(builder.EndsWithN)
+                                                                                                        AppFixture.Click(builder.NumbersCheck)
+                                                                                                        AppFixture.Click(builder.OkButton)
+                                                                                                    End Sub))
+            Dim pattern As String = App.Run(Function() F.uteNameNew.Text)
+            Assert.Equal("[0-9]$", pattern)
+            Assert.True(Text.RegularExpressions.Regex.IsMatch("pic07", pattern))
+            Assert.False(Text.RegularExpressions.Regex.IsMatch("07pic", pattern))
+        Finally
+            App.Run(Sub() F.uteNameNew.Text = "")
+        End Try
+    End Sub
+
+End Class
