@@ -84,25 +84,26 @@ Public Class FileListTests
         Dim a As String = MakeImage("a.png", 20, 20), b As String = MakeImage("sub/b.png", 20, 20)
         MakeImage("c.jpg", 20, 20)
         Dim options As New Search With {.Folder = Folder, .Subfolders = True, .FileType = "*.png;*.gif"}
-        ' StartScan stops at CollectFileOptions (the type combo is read through a hidden member name): the worker runs as StartScan sets it up.
-        App.Run(Sub()
-                    App.Form.FileScanner.WorkerReportsProgress = True
-                    App.Form.FileScanner.WorkerSupportsCancellation = True
-                    App.Form.FileScanner.RunWorkerAsync(options)
-                End Sub)
-        WaitUntil(Function() Not App.Form.FileScanner.IsBusy)
+        Dim scan = Sub(cancel As Boolean)
+                       App.Run(Sub()
+                                   ' StartScan stops at CollectFileOptions (it reads the type combo through a hidden member name): the worker starts as StartScan starts it.
+                                   CType(FormField("addedFiles"), List(Of FileInfo)).Clear()
+                                   App.Form.FileScanner.WorkerReportsProgress = True
+                                   App.Form.FileScanner.WorkerSupportsCancellation = True
+                                   App.Form.FileScanner.RunWorkerAsync(options)
+                                   If cancel Then AppFixture.Click(App.Form.btnScan)
+                               End Sub)
+                       WaitUntil(Function() Not App.Form.FileScanner.IsBusy)
+                   End Sub
+        scan(False)
         Assert.Equal({a, b}, Listed().OrderBy(Function(file) file))
         App.Run(Sub() CallForm("ClearAll"))
-        For index As Integer = 1 To 100
-            File.WriteAllText(Path.Combine(Folder, "sub", index & ".txt"), "")
+        For index As Integer = 1 To 40
+            MakeImage("sub/" & index & ".png", 1000, 1000)
         Next
-        options.FileType = ""
-        App.Run(Sub()
-                    App.Form.FileScanner.RunWorkerAsync(options)
-                    AppFixture.Click(App.Form.btnScan)
-                End Sub)
-        WaitUntil(Function() Not App.Form.FileScanner.IsBusy)
-        Assert.InRange(Listed().Count, 0, 50)
+        options.Width = True
+        scan(True)
+        Assert.InRange(Listed().Count, 0, 20)
     End Sub
 
     Private Shared Function M(ByVal file As String, ByVal options As Search) As Boolean

@@ -13,8 +13,14 @@ Public Class PreviewTests
         Directory.CreateDirectory(Dir)
     End Sub
 
+    Private ReadOnly Property Form As ӟ.MainForm
+        Get
+            Return App.Form
+        End Get
+    End Property
+
     Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.Form, args)
+        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, args)
     End Function
 
     Private Function FormField(ByVal name As String) As FieldInfo
@@ -32,7 +38,7 @@ Public Class PreviewTests
         Return file
     End Function
 
-    ' The files join the list as a scan adds them (runs on the window's thread).
+    ' The files join the list as a scan adds them (on the window's thread).
     Private Sub ListFiles(ParamArray files() As String)
         CallForm("ClearAll")
         Dim added As New Dictionary(Of Integer, FileInfo)
@@ -43,7 +49,7 @@ Public Class PreviewTests
     End Sub
 
     Private Function ItemOf(ByVal name As String) As ListViewItem
-        Return App.Form.fileListView.Items.Cast(Of ListViewItem)().First(Function(item) ӟ.AppState.Files(CInt(item.Tag)).Name = name)
+        Return Form.fileListView.Items.Cast(Of ListViewItem)().First(Function(item) ӟ.AppState.Files(CInt(item.Tag)).Name = name)
     End Function
 
     Private Function Shown(ByVal view As GUIControls.ImageView.ImageView) As Size
@@ -58,16 +64,21 @@ Public Class PreviewTests
         Loop
     End Sub
 
+    ' Back to the form as the start leaves it: no files, actions or image; single view, apply current, no live or sync.
     Private Sub Reset()
         App.Run(Sub()
-                    CallForm("ClearActions")
-                    CallForm("ClearAll")
-                    ӟ.AppState.PreviewSettings.ApplyForAll = False
-                    If App.Form.LivePreviewButton.Checked Then App.Form.LivePreviewButton.PerformClick()
-                    If App.Form.SyncViewButton.Checked Then App.Form.SyncViewButton.PerformClick()
-                    App.Form.SingleViewButton.PerformClick()
-                    App.Form.MainTabControl.SelectedTab = App.Form.FirstTab
-                End Sub)
+            CallForm("ClearActions")
+            CallForm("ClearAll")
+            ӟ.AppState.PreviewSettings.ApplyForAll = False
+            If Form.LivePreviewButton.Checked Then Form.LivePreviewButton.PerformClick()
+            If Form.SyncViewButton.Checked Then Form.SyncViewButton.PerformClick()
+            Form.SingleViewButton.PerformClick()
+            Form.MainTabControl.SelectedTab = Form.FirstTab
+            CallForm("ClearSnapshots", True)
+            FormField("currentImage").SetValue(Form, Nothing)
+            Form.LeftImageView.Image = Nothing
+            Form.RightImageView.Image = Nothing
+        End Sub)
     End Sub
 
     ' An action that widens the image by 10 pixels and counts its runs.
@@ -96,37 +107,36 @@ Public Class PreviewTests
     <Fact>
     Public Sub Preview_ShowsListedDefaultAndRandomImagesAndCopiesThem()
         Dim files As String() = {MakeImage("a.png", 40, 30), MakeImage("b.jpg", 30, 50), MakeImage("c.png", 20, 20)}
+        Reset()
         Try
             App.Run(Sub()
-                        FormField("currentImage").SetValue(App.Form, Nothing)
-                        App.Form.LeftImageView.Image = Nothing
-                        Clipboard.Clear()
-                        App.Form.previewRefreshButton.PerformClick()
-                        App.Form.copyImageToolStripMenuItem.PerformClick()
-                        Assert.Null(App.Form.LeftImageView.Image)
-                        Assert.False(Clipboard.ContainsImage())
-                        ListFiles(files)
-                        ItemOf("b.jpg").Selected = True
-                        App.Form.SelectionButton4.PerformClick()
-                        Assert.Same(App.Form.SecondTab, App.Form.MainTabControl.SelectedTab)
-                    End Sub)
-            Assert.Equal(New Size(30, 50), Shown(App.Form.LeftImageView))
+                Clipboard.Clear()
+                Form.previewRefreshButton.PerformClick()
+                Form.copyImageToolStripMenuItem.PerformClick()
+                Assert.Null(Form.LeftImageView.Image)
+                Assert.False(Clipboard.ContainsImage())
+                ListFiles(files)
+                ItemOf("b.jpg").Selected = True
+                Form.SelectionButton4.PerformClick()
+                Assert.Same(Form.SecondTab, Form.MainTabControl.SelectedTab)
+            End Sub)
+            Assert.Equal(New Size(30, 50), Shown(Form.LeftImageView))
             Dim after As Integer = (App.Run(Function() ItemOf("b.jpg").Index) + 1) Mod 3
-            App.Run(Sub() App.Form.NextButton.PerformClick())
-            Assert.Equal(after, App.Run(Function() App.Form.fileListView.SelectedItems(0).Index))
-            Assert.Equal(App.Run(Function() Image.FromFile(ӟ.AppState.Files(CInt(App.Form.fileListView.Items(after).Tag)).FullName).Size), Shown(App.Form.LeftImageView))
-            App.Run(Sub() App.Form.PreviousButton.PerformClick())
-            Assert.Equal(New Size(30, 50), Shown(App.Form.LeftImageView))
+            App.Run(Sub() Form.NextButton.PerformClick())
+            Assert.Equal(after, App.Run(Function() Form.fileListView.SelectedItems(0).Index))
+            Assert.Equal(App.Run(Function() Image.FromFile(ӟ.AppState.Files(CInt(Form.fileListView.Items(after).Tag)).FullName).Size), Shown(Form.LeftImageView))
+            App.Run(Sub() Form.PreviousButton.PerformClick())
+            Assert.Equal(New Size(30, 50), Shown(Form.LeftImageView))
             App.Run(Sub()
-                        App.Form.copyImageToolStripMenuItem.PerformClick()
-                        Assert.True(Clipboard.ContainsImage())
-                        App.Form.DefaultImageButton.PerformClick()
-                    End Sub)
+                Form.copyImageToolStripMenuItem.PerformClick()
+                Assert.True(Clipboard.ContainsImage())
+                Form.DefaultImageButton.PerformClick()
+            End Sub)
             Dim defaultImage As Image = CType(GetType(ӟ.MainForm).Assembly.GetType("My.Resources.Resources").GetProperty("defaultimage", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Image)
-            Assert.Equal(defaultImage.Size, Shown(App.Form.LeftImageView))
-            App.Run(Sub() App.Form.previewImageRandomButton.PerformClick())
-            Assert.Contains(Shown(App.Form.LeftImageView), {New Size(40, 30), New Size(30, 50), New Size(20, 20)})
-            Assert.Equal(1, App.Run(Function() App.Form.SnapshotPanel.Items.Count))
+            Assert.Equal(defaultImage.Size, Shown(Form.LeftImageView))
+            App.Run(Sub() Form.previewImageRandomButton.PerformClick())
+            Assert.Contains(Shown(Form.LeftImageView), {New Size(40, 30), New Size(30, 50), New Size(20, 20)})
+            Assert.Equal(1, App.Run(Function() Form.SnapshotPanel.Items.Count))
         Finally
             Reset()
         End Try
@@ -137,23 +147,23 @@ Public Class PreviewTests
         Dim a As New WidenAction, b As New WidenAction
         Try
             App.Run(Sub()
-                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                        CallForm("AddAction", a, True)
-                        CallForm("AddAction", b, True)
-                        App.Form.ApplyCurrentButton.PerformClick()
-                    End Sub)
-            Assert.Equal(New Size(50, 30), Shown(App.Form.LeftImageView))
+                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                CallForm("AddAction", a, True)
+                CallForm("AddAction", b, True)
+                Form.ApplyCurrentButton.PerformClick()
+            End Sub)
+            Assert.Equal(New Size(50, 30), Shown(Form.LeftImageView))
             Assert.Equal({0, 1}, {a.Runs, b.Runs})
-            App.Run(Sub() App.Form.ApplyAllButton.PerformClick())
-            Assert.Equal(New Size(60, 30), Shown(App.Form.LeftImageView))
+            App.Run(Sub() Form.ApplyAllButton.PerformClick())
+            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
             App.Run(Sub() b.Change())
             Assert.Equal(2, b.Runs)
             App.Run(Sub()
-                        App.Form.LivePreviewButton.PerformClick()
-                        b.Change()
-                    End Sub)
+                Form.LivePreviewButton.PerformClick()
+                b.Change()
+            End Sub)
             Assert.Equal(3, b.Runs)
-            Assert.Equal(New Size(60, 30), Shown(App.Form.LeftImageView))
+            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
         Finally
             Reset()
         End Try
@@ -165,23 +175,23 @@ Public Class PreviewTests
         Dim a As New WidenAction, b As New WidenAction
         Try
             App.Run(Sub()
-                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                        CallForm("AddAction", a, True)
-                        CallForm("AddAction", b, True)
-                        App.Form.ApplyAllButton.PerformClick()
-                        App.Form.LivePreviewButton.PerformClick()
-                        b.Change()
-                    End Sub)
+                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                CallForm("AddAction", a, True)
+                CallForm("AddAction", b, True)
+                Form.ApplyAllButton.PerformClick()
+                Form.LivePreviewButton.PerformClick()
+                b.Change()
+            End Sub)
             Assert.Equal({1, 2}, {a.Runs, b.Runs})
-            Assert.Equal(New Size(60, 30), Shown(App.Form.LeftImageView))
+            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
             App.Run(Sub()
-                        FormField("actionIndex").SetValue(App.Form, 0)
-                        a.Change()
-                    End Sub)
+                FormField("actionIndex").SetValue(Form, 0)
+                a.Change()
+            End Sub)
             Assert.Equal({2, 3}, {a.Runs, b.Runs})
             App.Run(Sub() CallForm("LoadImageFile", MakeImage("b.png", 20, 20)))
             Assert.Equal({3, 4}, {a.Runs, b.Runs})
-            Assert.Equal(New Size(40, 20), Shown(App.Form.LeftImageView))
+            Assert.Equal(New Size(40, 20), Shown(Form.LeftImageView))
         Finally
             Reset()
         End Try
@@ -192,34 +202,32 @@ Public Class PreviewTests
     Public Sub SplitView_ShowsOriginalAndKeepsZoomAndOriginInStep()
         Try
             App.Run(Sub()
-                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                        App.Form.SplitViewButton.PerformClick()
-                        Assert.True(App.Form.SplitExpandablePanel.Expanded)
-                        Assert.True(App.Form.SyncViewButton.Enabled)
-                        App.Form.SyncViewButton.PerformClick()
-                        App.Form.LeftImageView.ZoomFactor = 2
-                        App.Form.LeftImageView.Origin = New Point(3, 4)
-                        Assert.Equal(2, App.Form.RightImageView.ZoomFactor)
-                        Assert.Equal(New Point(3, 4), App.Form.RightImageView.Origin)
-                        App.Form.RightImageView.ZoomFactor = 0.5
-                        Assert.Equal(0.5, App.Form.LeftImageView.ZoomFactor)
-                        CallForm("AddAction", New WidenAction, True)
-                        App.Form.ApplyAllButton.PerformClick()
-                        Dim origin As Point = App.Form.RightImageView.Origin
-                        App.Form.LeftImageView.Origin = New Point(9, 9)
-                        Assert.Equal(origin, App.Form.RightImageView.Origin)
-                        App.Form.LeftImageView.ZoomFactor = 1.5
-                        Assert.Equal(1.5, App.Form.RightImageView.ZoomFactor)
-                    End Sub)
-            Assert.Equal(New Size(40, 30), Shown(App.Form.RightImageView))
-            Assert.Equal(New Size(50, 30), Shown(App.Form.LeftImageView))
+                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                Form.SplitViewButton.PerformClick()
+                Assert.True(Form.SplitExpandablePanel.Expanded AndAlso Form.SyncViewButton.Enabled)
+                Form.SyncViewButton.PerformClick()
+                Form.LeftImageView.ZoomFactor = 2
+                Form.LeftImageView.Origin = New Point(3, 4)
+                Assert.Equal(2, Form.RightImageView.ZoomFactor)
+                Assert.Equal(New Point(3, 4), Form.RightImageView.Origin)
+                Form.RightImageView.ZoomFactor = 0.5
+                Assert.Equal(0.5, Form.LeftImageView.ZoomFactor)
+                CallForm("AddAction", New WidenAction, True)
+                Form.ApplyAllButton.PerformClick()
+                Dim origin As Point = Form.RightImageView.Origin
+                Form.LeftImageView.Origin = New Point(9, 9)
+                Assert.Equal(origin, Form.RightImageView.Origin)
+                Form.LeftImageView.ZoomFactor = 1.5
+                Assert.Equal(1.5, Form.RightImageView.ZoomFactor)
+            End Sub)
+            Assert.Equal(New Size(40, 30), Shown(Form.RightImageView))
+            Assert.Equal(New Size(50, 30), Shown(Form.LeftImageView))
             App.Run(Sub()
-                        App.Form.SingleViewButton.PerformClick()
-                        Assert.False(App.Form.SplitExpandablePanel.Expanded)
-                        Assert.False(App.Form.SyncViewButton.Enabled)
-                        App.Form.LeftImageView.ZoomFactor = 3
-                        Assert.Equal(1.5, App.Form.RightImageView.ZoomFactor)
-                    End Sub)
+                Form.SingleViewButton.PerformClick()
+                Assert.False(Form.SplitExpandablePanel.Expanded OrElse Form.SyncViewButton.Enabled)
+                Form.LeftImageView.ZoomFactor = 3
+                Assert.Equal(1.5, Form.RightImageView.ZoomFactor)
+            End Sub)
         Finally
             Reset()
         End Try
@@ -229,22 +237,21 @@ Public Class PreviewTests
     Public Sub Snapshots_SaveShowAndDelete()
         Try
             App.Run(Sub()
-                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                        Assert.False(App.Form.ThirdButton.Enabled)
-                        CallForm("AddAction", New WidenAction, True)
-                        App.Form.ApplyAllButton.PerformClick()
-                        App.Form._btnSaveSnapshot.PerformClick()
-                        Assert.Equal(2, App.Form.SnapshotPanel.Items.Count)
-                        App.Form.SnapshotPanel.Items(1).PerformClick()
-                        Assert.True(App.Form.ThirdButton.Enabled)
-                    End Sub)
-            Assert.Equal(New Size(50, 30), Shown(App.Form.RightImageView))
+                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                CallForm("AddAction", New WidenAction, True)
+                Form.ApplyAllButton.PerformClick()
+                Form._btnSaveSnapshot.PerformClick()
+                Assert.Equal(2, Form.SnapshotPanel.Items.Count)
+                Form.SnapshotPanel.Items(1).PerformClick()
+                Assert.True(Form.ThirdButton.Enabled)
+            End Sub)
+            Assert.Equal(New Size(50, 30), Shown(Form.RightImageView))
             App.Run(Sub()
-                        App.Form.ThirdButton.PerformClick()
-                        Assert.Equal(1, App.Form.SnapshotPanel.Items.Count)
-                        Assert.False(App.Form.ThirdButton.Enabled)
-                    End Sub)
-            Assert.Equal(New Size(40, 30), Shown(App.Form.RightImageView))
+                Form.ThirdButton.PerformClick()
+                Assert.Equal(1, Form.SnapshotPanel.Items.Count)
+                Assert.False(Form.ThirdButton.Enabled)
+            End Sub)
+            Assert.Equal(New Size(40, 30), Shown(Form.RightImageView))
         Finally
             Reset()
         End Try
@@ -255,44 +262,45 @@ Public Class PreviewTests
     Public Sub Snapshots_NewImageKeepsOnlyItsOriginal()
         Try
             App.Run(Sub()
-                        CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                        App.Form._btnSaveSnapshot.PerformClick()
-                        App.Form.SnapshotPanel.Items(1).PerformClick()
-                        CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
-                        Assert.Equal(1, App.Form.SnapshotPanel.Items.Count)
-                        Assert.False(App.Form.ThirdButton.Enabled)
-                    End Sub)
+                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                Form._btnSaveSnapshot.PerformClick()
+                Form.SnapshotPanel.Items(1).PerformClick()
+                CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
+                Assert.Equal(1, Form.SnapshotPanel.Items.Count)
+                Assert.False(Form.ThirdButton.Enabled)
+            End Sub)
         Finally
             Reset()
         End Try
     End Sub
 
+    ' Needs two files; each image comes in by a transition that completes; keys step, change the speed and close.
     <Fact>
     Public Sub Slideshow_ShowsEachImageWithATransition_StepsAndChangesSpeed()
         Dim a As String = MakeImage("a.png", 40, 30), b As String = MakeImage("b.jpg", 30, 50)
-        Dim shows As New List(Of String)
-        Dim canvas As New List(Of Size)
+        Dim shows As New List(Of String), canvas As New List(Of Size)
         Dim window As ӟ.PreviewForm = Nothing
-        Dim timer As Timer = CType(FormField("refreshTimer").GetValue(App.Form), Timer)
+        Dim timer As Timer = CType(FormField("refreshTimer").GetValue(Form), Timer)
         Dim press As Action(Of Keys) = Sub(key) GetType(ӟ.PreviewForm).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, {New KeyEventArgs(key)})
+        Dim completed As EventHandler = Sub(sender, e)
+            shows.Add(window.Text)
+            canvas.Add(window.Canvas.Size)
+        End Sub
         Try
             App.Run(Sub()
-                        ListFiles(a)
-                        App.Form.miSlideshow.PerformClick()
-                        Assert.False(timer.Enabled OrElse Application.OpenForms.OfType(Of ӟ.PreviewForm)().Any(Function(f) f.Visible))
-                        ListFiles(a, b)
-                        App.Form.miSlideshow.PerformClick()
-                        window = CType(FormField("progressInfo").GetValue(App.Form), ӟ.PreviewForm)
-                        AddHandler CType(FormField("processor").GetValue(App.Form), ӟ.ImageTransitionControl).Completed, Sub()
-                                                                                                                         shows.Add(window.Text)
-                                                                                                                         canvas.Add(window.Canvas.Size)
-                                                                                                                     End Sub
-                        For i As Integer = 1 To 60
-                            press(Keys.Down)
-                        Next
-                        Assert.Equal(30000, timer.Interval)
-                        Assert.True(window.Visible AndAlso window.SlideshowActive AndAlso timer.Enabled)
-                    End Sub)
+                ListFiles(a)
+                Form.miSlideshow.PerformClick()
+                Assert.False(timer.Enabled OrElse Application.OpenForms.OfType(Of ӟ.PreviewForm)().Any(Function(f) f.Visible))
+                ListFiles(a, b)
+                Form.miSlideshow.PerformClick()
+                window = CType(FormField("progressInfo").GetValue(Form), ӟ.PreviewForm)
+                AddHandler CType(FormField("processor").GetValue(Form), ӟ.ImageTransitionControl).Completed, completed
+                For i As Integer = 1 To 60
+                    press(Keys.Down)
+                Next
+                Assert.Equal(30000, timer.Interval)
+                Assert.True(window.Visible AndAlso window.SlideshowActive AndAlso timer.Enabled)
+            End Sub)
             WaitFor(Function() shows.Count = 1)
             Assert.Equal("1 / 2 - a.png", shows(0))
             Assert.Equal(New Size(40, 30), canvas(0))
@@ -305,13 +313,13 @@ Public Class PreviewTests
             WaitFor(Function() shows.Count = 3)
             Assert.Equal("1 / 2 - a.png", shows(2))
             App.Run(Sub()
-                        For i As Integer = 1 To 70
-                            press(Keys.Up)
-                        Next
-                        Assert.Equal(600, timer.Interval)
-                        press(Keys.Escape)
-                        Assert.False(window.Visible OrElse timer.Enabled)
-                    End Sub)
+                For i As Integer = 1 To 70
+                    press(Keys.Up)
+                Next
+                Assert.Equal(600, timer.Interval)
+                press(Keys.Escape)
+                Assert.False(window.Visible OrElse timer.Enabled)
+            End Sub)
         Finally
             Reset()
         End Try
