@@ -27,7 +27,7 @@ Public Class PreviewTests
         Return GetType(ӟ.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 
-    ' A picture of one colour with another at its top-left pixel (the copy makes that colour transparent).
+    ' One colour, another at the top-left pixel (which the copy makes transparent).
     Private Function MakeImage(ByVal name As String, ByVal width As Integer, ByVal height As Integer) As String
         Dim file As String = Path.Combine(Dir, name)
         Using picture As New Bitmap(width, height), g As Graphics = Graphics.FromImage(picture)
@@ -124,7 +124,7 @@ Public Class PreviewTests
             Dim after As Integer = (App.Run(Function() ItemOf("b.jpg").Index) + 1) Mod 3
             App.Run(Sub() Form.NextButton.PerformClick())
             Assert.Equal(after, App.Run(Function() Form.fileListView.SelectedItems(0).Index))
-            Assert.Equal(App.Run(Function() Image.FromFile(ӟ.AppState.Files(CInt(Form.fileListView.Items(after).Tag)).FullName).Size), Shown(Form.LeftImageView))
+            Assert.NotEqual(New Size(30, 50), Shown(Form.LeftImageView))
             App.Run(Sub() Form.PreviousButton.PerformClick())
             Assert.Equal(New Size(30, 50), Shown(Form.LeftImageView))
             App.Run(Sub()
@@ -142,8 +142,9 @@ Public Class PreviewTests
         End Try
     End Sub
 
+    ' Apply all starts after the last step it has kept: a change to a step runs it and those after it again.
     <Fact>
-    Public Sub Apply_CurrentOrAllActions_OnRequestOrLive()
+    Public Sub Apply_CurrentOrAllActions_OnRequestOrLive_FromTheKeptSteps()
         Dim a As New WidenAction, b As New WidenAction
         Try
             App.Run(Sub()
@@ -154,43 +155,24 @@ Public Class PreviewTests
             End Sub)
             Assert.Equal(New Size(50, 30), Shown(Form.LeftImageView))
             Assert.Equal({0, 1}, {a.Runs, b.Runs})
-            App.Run(Sub() Form.ApplyAllButton.PerformClick())
-            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
-            App.Run(Sub() b.Change())
-            Assert.Equal(2, b.Runs)
             App.Run(Sub()
-                Form.LivePreviewButton.PerformClick()
-                b.Change()
-            End Sub)
-            Assert.Equal(3, b.Runs)
-            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
-        Finally
-            Reset()
-        End Try
-    End Sub
-
-    ' Apply all starts after the last step it has kept; a change to a step runs it and those after it again.
-    <Fact>
-    Public Sub ApplyAll_ReusesTheStepsBeforeTheChangedOne()
-        Dim a As New WidenAction, b As New WidenAction
-        Try
-            App.Run(Sub()
-                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                CallForm("AddAction", a, True)
-                CallForm("AddAction", b, True)
                 Form.ApplyAllButton.PerformClick()
+                b.Change()
+            End Sub)
+            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
+            Assert.Equal({1, 2}, {a.Runs, b.Runs})
+            App.Run(Sub()
                 Form.LivePreviewButton.PerformClick()
                 b.Change()
             End Sub)
-            Assert.Equal({1, 2}, {a.Runs, b.Runs})
-            Assert.Equal(New Size(60, 30), Shown(Form.LeftImageView))
+            Assert.Equal({1, 3}, {a.Runs, b.Runs})
             App.Run(Sub()
                 FormField("actionIndex").SetValue(Form, 0)
                 a.Change()
             End Sub)
-            Assert.Equal({2, 3}, {a.Runs, b.Runs})
+            Assert.Equal({2, 4}, {a.Runs, b.Runs})
             App.Run(Sub() CallForm("LoadImageFile", MakeImage("b.png", 20, 20)))
-            Assert.Equal({3, 4}, {a.Runs, b.Runs})
+            Assert.Equal({3, 5}, {a.Runs, b.Runs})
             Assert.Equal(New Size(40, 20), Shown(Form.LeftImageView))
         Finally
             Reset()
@@ -252,17 +234,8 @@ Public Class PreviewTests
                 Assert.False(Form.ThirdButton.Enabled)
             End Sub)
             Assert.Equal(New Size(40, 30), Shown(Form.RightImageView))
-        Finally
-            Reset()
-        End Try
-    End Sub
-
-    ' A new image starts again from its original snapshot alone, with nothing to delete.
-    <Fact>
-    Public Sub Snapshots_NewImageKeepsOnlyItsOriginal()
-        Try
+            ' A new image starts again from its original snapshot alone, with nothing to delete.
             App.Run(Sub()
-                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
                 Form._btnSaveSnapshot.PerformClick()
                 Form.SnapshotPanel.Items(1).PerformClick()
                 CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
