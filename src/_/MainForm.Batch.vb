@@ -82,16 +82,8 @@ Partial Public Class MainForm
         Try
             Dim original As Image = CodecRegistry.GetDecoder(file.Extension).Decoder.Decode(file.FullName)
             If original Is Nothing Then Throw New IO.InvalidDataException("Cannot decode " & file.Name)
-            Dim work As Image = CType(original.Clone(), Image)
-            For Each item As Actions.ActionSequenceItem In actionSequence
-                If AppState.ConfirmDelete OrElse item.InUse Then work = item.Action.Apply(work).Image
-            Next
-            For Each prop As System.Drawing.Imaging.PropertyItem In original.PropertyItems
-                Try
-                    work.SetPropertyItem(prop)
-                Catch
-                End Try
-            Next
+            Dim work As Image = RunActionSequence(actionSequence, 0, CType(original.Clone(), Image), AppState.ConfirmDelete, AddressOf IgnoreStepProgress)
+            Formats.DefaultDecoder.CopyProperties(original, work)
             original.Dispose()
             Dim encoder As Formats.EncoderInfo = If(batchEncoder, CodecRegistry.GetEncoder(file.Extension))
             Dim name As String = If(batchMask Is Nothing, IO.Path.GetFileNameWithoutExtension(file.Name), _renamer.NewName(batchMask, index + 1))

@@ -78,7 +78,7 @@ Namespace Formats
         End Function
 
         ''' <summary>Copies the metadata (EXIF, ...) of one image to another.</summary>
-        Friend Shared Sub CopyProperties(ByVal source As Image, ByVal target As Image)
+        Public Shared Sub CopyProperties(ByVal source As Image, ByVal target As Image)
             For Each item As Imaging.PropertyItem In source.PropertyItems
                 ' Under libgdiplus some tags (PNG, TIFF) cannot be set on a memory bitmap: those are left out.
                 Try
