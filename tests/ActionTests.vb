@@ -11,10 +11,6 @@ Public Class ActionTests
         F = app.Form
     End Sub
 
-    Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(ӟ.MainForm).GetMethod(name, Flags).Invoke(F, args)
-    End Function
-
     Private Function FormField(Of T)(ByVal name As String) As T
         Return CType(GetType(ӟ.MainForm).GetField(name, Flags).GetValue(F), T)
     End Function
@@ -54,7 +50,7 @@ Public Class ActionTests
                     Try
                         work()
                     Finally
-                        CallForm("ClearActions")
+                        App.CallForm("ClearActions")
                     End Try
                 End Sub)
     End Sub
@@ -120,8 +116,8 @@ Public Class ActionTests
             F.TenthButton.PerformClick()
             F.InsertButton.PerformClick()
             Assert.Same(first, Sequence()(0).Action)
-            CallForm("MoveActionItem", 0, -1)
-            CallForm("MoveActionItem", 1, 1)
+            App.CallForm("MoveActionItem", 0, -1)
+            App.CallForm("MoveActionItem", 1, 1)
             Assert.Equal({first, layer}, Sequence().Select(Function(item) item.Action))
             Assert.Equal(2, F.ItemsDataGrid.Rows.Count)
         End Sub)
@@ -187,12 +183,12 @@ Public Class ActionTests
             Add(LayerType)
             Dim summary As String = Add(ResizeType).Options.OptionsSummary
             Add(ResizeType)
-            Assert.Equal({0, -1}, {CallForm("FindEnclosingLayerIndex", 1), CallForm("FindEnclosingLayerIndex", 2)})
+            Assert.Equal({0, -1}, {App.CallForm("FindEnclosingLayerIndex", 1), App.CallForm("FindEnclosingLayerIndex", 2)})
             Assert.True(Texts()(1) <> summary AndAlso Texts()(1).EndsWith(summary))
             Assert.Equal(summary, Texts()(2))
             SelectRow(0)
             Page().OfType(Of NumericUpDown)().Single().Value = 2
-            Assert.Equal(0, CallForm("FindEnclosingLayerIndex", 2))
+            Assert.Equal(0, App.CallForm("FindEnclosingLayerIndex", 2))
             Assert.Equal(Texts()(1), Texts()(2))
             F.ItemsDataGrid.Rows(0).Cells(0).Value = False
             Assert.Equal({summary, summary}, Texts().Skip(1))
@@ -220,7 +216,7 @@ Public Class ActionTests
                 Assert.Equal("Act test", GalleryItem(key).Text)
                 Assert.NotNull(GalleryItem(key).Image)
             Finally
-                CallForm("DeleteSavedSequence", key, True)
+                App.CallForm("DeleteSavedSequence", key, True)
             End Try
         End Sub)
     End Sub
@@ -237,17 +233,17 @@ Public Class ActionTests
             F.ItemsDataGrid.Rows(0).Cells(0).Value = False
             Dim data As New MemoryStream
             Dim serializer As New Xml.Serialization.XmlSerializer(GetType(List(Of Actions.SerializableActionSequenceItem)), Helpers.StringLookup.UnpackString("", 2059519991))
-            serializer.Serialize(data, CallForm("ToSerializableItems", Sequence()))
+            serializer.Serialize(data, App.CallForm("ToSerializableItems", Sequence()))
             Dim file As New ӟ.SavedSequence("Kept", "Tests", Helpers.CodecHelper.EncodeImage(New Bitmap(20, 10))) With {.SequenceData = data.ToArray()}
             file.SaveToFile(Path.Combine(folder, "kept.act"))
-            CallForm("RegisterSequenceFile", file.FilePath)
+            App.CallForm("RegisterSequenceFile", file.FilePath)
             Dim key As Integer = CInt(F._gpFltGallery.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Last().Tag)
             Add(ResizeType)
-            CallForm("OnGalleryItemMouseDown", GalleryItem(key), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            App.CallForm("OnGalleryItemMouseDown", GalleryItem(key), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
             Assert.Equal({LayerType, ResizeType}, Sequence().Select(Function(item) item.Action.GetType()))
             Assert.Equal({False, True}, Sequence().Select(Function(item) item.InUse))
             Assert.Equal({"Layer: 3 actions", resize.Options.OptionsSummary}, Texts())
-            CallForm("OnGalleryItemMouseDown", GalleryItem(key), New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+            App.CallForm("OnGalleryItemMouseDown", GalleryItem(key), New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
             F._btnPreviewSequence.PerformClick()
             Assert.Equal(4, Sequence().Count)
             F._btnLoadSequence.PerformClick()

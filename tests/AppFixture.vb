@@ -34,6 +34,20 @@ Public Class AppFixture
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
     End Sub
 
+    ' Calls one of the window's own methods (most are Private), as its buttons and events do.
+    Public Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
+        Return GetType(ӟ.MainForm).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly).Invoke(Form, args)
+    End Function
+
+    ' Waits, a minute at most, until done holds on the window's thread.
+    Public Sub WaitFor(ByVal done As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(60)
+        Do Until Run(done)
+            If Now > until Then Throw New TimeoutException()
+            Thread.Sleep(50)
+        Loop
+    End Sub
+
     ' Runs work on the window's thread and hands back its result.
     Public Function Run(Of T)(ByVal work As Func(Of T)) As T
         Return CType(Form.Invoke(work), T)

@@ -18,10 +18,6 @@ Public Class BatchTests
         ThreadMode = ӟ.AppState.ViewMode
     End Sub
 
-    Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.Form, args)
-    End Function
-
     Private Function FormField(ByVal name As String) As FieldInfo
         Return GetType(ӟ.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
@@ -38,31 +34,23 @@ Public Class BatchTests
     ' The files join the list as a scan adds them; the sequence gets one resize step; continue on error and threads as given.
     Private Sub Prepare(ByVal files As String(), ByVal threadButton As DevComponents.DotNetBar.ButtonItem, ByVal continueOnError As Boolean)
         App.Run(Sub()
-                    CallForm("ClearAll")
+                    App.CallForm("ClearAll")
                     Dim added As New Dictionary(Of Integer, FileInfo)
                     For Each file As String In files
-                        added.Add(CInt(CallForm("RegisterFile", New FileInfo(file), "")), New FileInfo(file))
+                        added.Add(CInt(App.CallForm("RegisterFile", New FileInfo(file), "")), New FileInfo(file))
                     Next
-                    CallForm("AddFilesToList", added)
+                    App.CallForm("AddFilesToList", added)
                     Dim resize As New Actions.ResizeAction With {.Options = New Actions.ResizeOptions With {.Width = 32, .Height = 24, .KeepAspect = False}}
-                    CallForm("AddAction", resize, True)
+                    App.CallForm("AddAction", resize, True)
                     threadButton.PerformClick()
                     If App.Form.btnContinueWithErrors.Checked <> continueOnError Then App.Form.btnContinueWithErrors.PerformClick()
                 End Sub)
     End Sub
 
-    Private Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(60)
-        Do Until App.Run(done)
-            If Now > until Then Throw New TimeoutException()
-            Threading.Thread.Sleep(100)
-        Loop
-    End Sub
-
     Private Sub CleanUp()
         App.Run(Sub()
-                    CallForm("ClearAll")
-                    CallForm("ClearActions")
+                    App.CallForm("ClearAll")
+                    App.CallForm("ClearActions")
                     App.Form.keepNameCheck.Checked = True
                     App.Form.EleventhComboBox.SelectedIndex = 0
                     If App.Form.btnContinueWithErrors.Checked <> ContinueOnError Then App.Form.btnContinueWithErrors.PerformClick()
@@ -90,7 +78,7 @@ Public Class BatchTests
                                                      Return App.Form.PanelEx3.Controls(0)
                                                  End Function)
             Assert.IsType(Of Formats.JpegOptionsPage)(optionsPage)
-            WaitFor(Function() App.Form.statusLabel.Text = P(145618038))
+            App.WaitFor(Function() App.Form.statusLabel.Text = P(145618038))
             Assert.Equal({"pic_01.jpg", "pic_02.jpg", "pic_03.jpg"}, Directory.GetFiles(out).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             For Each written As String In Directory.GetFiles(out)
                 Using picture As Image = Image.FromFile(written)
@@ -126,7 +114,7 @@ Public Class BatchTests
                             App.Form.PreviewView.FolderPath = out
                             App.Form.SuperTabItem4.PerformClick()
                         End Sub)
-                WaitFor(Function() App.Form.statusLabel.Text = P(If(continueOnError, 145618038, 1305337432)))
+                App.WaitFor(Function() App.Form.statusLabel.Text = P(If(continueOnError, 145618038, 1305337432)))
                 Threading.Thread.Sleep(500)
                 Dim written As String() = Directory.GetFiles(out).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
                 Assert.Equal(If(continueOnError, {"a_good.png", "c_good.png"}, {"a_good.png"}), written)
@@ -134,7 +122,7 @@ Public Class BatchTests
                     Assert.Equal(ImageFormat.Png.Guid, picture.RawFormat.Guid)
                 End Using
                 Assert.Equal("Cannot decode b_bad.png", App.Run(Function() App.Form.logTableModel.Rows(1).Cells(3).Text))
-                App.Run(Sub() CallForm("ClearActions"))
+                App.Run(Sub() App.CallForm("ClearActions"))
             Next
         Finally
             CleanUp()
@@ -160,7 +148,7 @@ Public Class BatchTests
                         App.Form.cbgPageForImage.Checked = True
                         App.Form.sp1.PerformClick()
                     End Sub)
-            WaitFor(Function() App.Form.statusLabel.Text = "Procesing Complete.")
+            App.WaitFor(Function() App.Form.statusLabel.Text = "Procesing Complete.")
             For index As Integer = 0 To 2
                 Using picture As Image = Image.FromFile(folder & P(791774984) & P(1635879693) & index & ".bmp"), thumb As Image = Image.FromFile(folder & P(1272386100) & P(1834555716) & index & ".png")
                     Assert.Equal(New Size(32, 24), picture.Size)
@@ -192,7 +180,7 @@ Public Class BatchTests
                         For rank As Integer = 1 To 4
                             keys.Add(New ӟ.AppState.SortKey With {.PrimaryKey = "p" & rank, .SecondaryKey = "s" & rank, .TertiaryKey = "t" & rank, .Label = "", .Rank = rank})
                         Next
-                        CallForm("WriteExportFiles")
+                        App.CallForm("WriteExportFiles")
                         keys.Clear()
                     End Sub)
             Assert.Equal(1, Directory.GetFiles(folder).Length)

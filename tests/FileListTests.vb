@@ -17,7 +17,7 @@ Public Class FileListTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Run(Sub() CallForm("ClearAll"))
+        Run(Sub() App.CallForm("ClearAll"))
         Directory.Delete(Folder, True)
     End Sub
 
@@ -34,10 +34,6 @@ Public Class FileListTests
     Private Sub Run(work As Action)
         App.Run(work)
     End Sub
-
-    Private Function CallForm(name As String, ParamArray args() As Object) As Object
-        Return GetType(MainForm).GetMethod(name, Flags).Invoke(F, args)
-    End Function
 
     Private Function FormField(name As String) As Object
         Return GetType(MainForm).GetField(name, Flags).GetValue(F)
@@ -60,10 +56,10 @@ Public Class FileListTests
         Run(Sub()
                 Dim added As New Dictionary(Of Integer, FileInfo)
                 For Each file As String In files
-                    Dim id As Integer = CInt(CallForm("RegisterFile", New FileInfo(file), ""))
+                    Dim id As Integer = CInt(App.CallForm("RegisterFile", New FileInfo(file), ""))
                     If id > -1 Then added.Add(id, New FileInfo(file))
                 Next
-                CallForm("AddFilesToList", added)
+                App.CallForm("AddFilesToList", added)
             End Sub)
     End Sub
 
@@ -111,7 +107,7 @@ Public Class FileListTests
                    End Sub
         scan(False)
         Assert.Equal({a, b}, Listed().OrderBy(Function(file) file))
-        Run(Sub() CallForm("ClearAll"))
+        Run(Sub() App.CallForm("ClearAll"))
         For index As Integer = 1 To 40
             MakeImage("sub/" & index & ".png", 1000, 1000)
         Next
@@ -175,11 +171,11 @@ Public Class FileListTests
         Dim a = MakeImage("a.png", 10, 10), b = MakeImage("b.png", 10, 10), listFile = Path.Combine(Folder, "files.lst")
         AddToList(a, b)
         Run(Sub()
-                CallForm("BeginLabelEdit", F.fileListView, New LabelEditEventArgs(1))
+                App.CallForm("BeginLabelEdit", F.fileListView, New LabelEditEventArgs(1))
                 Dim editor As TextBox = F.ThirdExpandablePanel.Controls.OfType(Of TextBox)().Single()
                 editor.Text = "Beach"
                 RaiseOn(editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-                CallForm("SaveListToFile", listFile)
+                App.CallForm("SaveListToFile", listFile)
             End Sub)
         Assert.Empty(Run(Function() F.ThirdExpandablePanel.Controls.OfType(Of TextBox)()))
         Dim saved As String() = File.ReadAllLines(listFile, Text.Encoding.UTF32)
@@ -187,7 +183,7 @@ Public Class FileListTests
         ' The loader splits on its own hidden separator (not the one the saver writes), so the test writes the list with it.
         Dim separator As String = Helpers.X("FB6F1F15")
         File.WriteAllLines(listFile, {b & separator & "Sea", Path.Combine(Folder, "gone.png") & separator & "x"}, Text.Encoding.UTF32)
-        Run(Sub() CallForm("LoadFromFile", listFile))
+        Run(Sub() App.CallForm("LoadFromFile", listFile))
         Assert.Equal({b}, Listed())
         Assert.Equal("Sea", AppState.NamesById.Values.Single())
     End Sub

@@ -19,10 +19,6 @@ Public Class PreviewTests
         End Get
     End Property
 
-    Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, args)
-    End Function
-
     Private Function FormField(ByVal name As String) As FieldInfo
         Return GetType(ӟ.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
@@ -40,12 +36,12 @@ Public Class PreviewTests
 
     ' The files join the list as a scan adds them (on the window's thread).
     Private Sub ListFiles(ParamArray files() As String)
-        CallForm("ClearAll")
+        App.CallForm("ClearAll")
         Dim added As New Dictionary(Of Integer, FileInfo)
         For Each file As String In files
-            added.Add(CInt(CallForm("RegisterFile", New FileInfo(file), "")), New FileInfo(file))
+            added.Add(CInt(App.CallForm("RegisterFile", New FileInfo(file), "")), New FileInfo(file))
         Next
-        CallForm("AddFilesToList", added)
+        App.CallForm("AddFilesToList", added)
     End Sub
 
     Private Function ItemOf(ByVal name As String) As ListViewItem
@@ -56,25 +52,17 @@ Public Class PreviewTests
         Return App.Run(Function() view.Image.Size)
     End Function
 
-    Private Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(60)
-        Do Until App.Run(done)
-            If Now > until Then Throw New TimeoutException()
-            Threading.Thread.Sleep(50)
-        Loop
-    End Sub
-
     ' Back to the form as the start leaves it: no files, actions or image; single view, apply current, no live or sync.
     Private Sub Reset()
         App.Run(Sub()
-            CallForm("ClearActions")
-            CallForm("ClearAll")
+            App.CallForm("ClearActions")
+            App.CallForm("ClearAll")
             ӟ.AppState.PreviewSettings.ApplyForAll = False
             If Form.LivePreviewButton.Checked Then Form.LivePreviewButton.PerformClick()
             If Form.SyncViewButton.Checked Then Form.SyncViewButton.PerformClick()
             Form.SingleViewButton.PerformClick()
             Form.MainTabControl.SelectedTab = Form.FirstTab
-            CallForm("ClearSnapshots", True)
+            App.CallForm("ClearSnapshots", True)
             FormField("currentImage").SetValue(Form, Nothing)
             Form.LeftImageView.Image = Nothing
             Form.RightImageView.Image = Nothing
@@ -148,9 +136,9 @@ Public Class PreviewTests
         Dim a As New WidenAction, b As New WidenAction
         Try
             App.Run(Sub()
-                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                CallForm("AddAction", a, True)
-                CallForm("AddAction", b, True)
+                App.CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                App.CallForm("AddAction", a, True)
+                App.CallForm("AddAction", b, True)
                 Form.ApplyCurrentButton.PerformClick()
             End Sub)
             Assert.Equal(New Size(50, 30), Shown(Form.LeftImageView))
@@ -171,7 +159,7 @@ Public Class PreviewTests
                 a.Change()
             End Sub)
             Assert.Equal({2, 4}, {a.Runs, b.Runs})
-            App.Run(Sub() CallForm("LoadImageFile", MakeImage("b.png", 20, 20)))
+            App.Run(Sub() App.CallForm("LoadImageFile", MakeImage("b.png", 20, 20)))
             Assert.Equal({3, 5}, {a.Runs, b.Runs})
             Assert.Equal(New Size(40, 20), Shown(Form.LeftImageView))
         Finally
@@ -184,7 +172,7 @@ Public Class PreviewTests
     Public Sub SplitView_ShowsOriginalAndKeepsZoomAndOriginInStep()
         Try
             App.Run(Sub()
-                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                App.CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
                 Form.SplitViewButton.PerformClick()
                 Assert.True(Form.SplitExpandablePanel.Expanded AndAlso Form.SyncViewButton.Enabled)
                 Form.SyncViewButton.PerformClick()
@@ -194,7 +182,7 @@ Public Class PreviewTests
                 Assert.Equal(New Point(3, 4), Form.RightImageView.Origin)
                 Form.RightImageView.ZoomFactor = 0.5
                 Assert.Equal(0.5, Form.LeftImageView.ZoomFactor)
-                CallForm("AddAction", New WidenAction, True)
+                App.CallForm("AddAction", New WidenAction, True)
                 Form.ApplyAllButton.PerformClick()
                 Dim origin As Point = Form.RightImageView.Origin
                 Form.LeftImageView.Origin = New Point(9, 9)
@@ -219,8 +207,8 @@ Public Class PreviewTests
     Public Sub Snapshots_SaveShowAndDelete()
         Try
             App.Run(Sub()
-                CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
-                CallForm("AddAction", New WidenAction, True)
+                App.CallForm("LoadImageFile", MakeImage("a.png", 40, 30))
+                App.CallForm("AddAction", New WidenAction, True)
                 Form.ApplyAllButton.PerformClick()
                 Form._btnSaveSnapshot.PerformClick()
                 Assert.Equal(2, Form.SnapshotPanel.Items.Count)
@@ -238,7 +226,7 @@ Public Class PreviewTests
             App.Run(Sub()
                 Form._btnSaveSnapshot.PerformClick()
                 Form.SnapshotPanel.Items(1).PerformClick()
-                CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
+                App.CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
                 Assert.Equal(1, Form.SnapshotPanel.Items.Count)
                 Assert.False(Form.ThirdButton.Enabled)
             End Sub)
@@ -274,16 +262,16 @@ Public Class PreviewTests
                 Assert.Equal(30000, timer.Interval)
                 Assert.True(window.Visible AndAlso window.SlideshowActive AndAlso timer.Enabled)
             End Sub)
-            WaitFor(Function() shows.Count = 1)
+            App.WaitFor(Function() shows.Count = 1)
             Assert.Equal("1 / 2 - a.png", shows(0))
             Assert.Equal(New Size(40, 30), canvas(0))
             App.Run(Sub() press(Keys.Right))
-            WaitFor(Function() shows.Count = 2)
+            App.WaitFor(Function() shows.Count = 2)
             Assert.Equal("2 / 2 - b.jpg", shows(1))
             Assert.Equal(New Size(30, 50), canvas(1))
             Assert.False(App.Run(Function() window.SlideshowActive OrElse timer.Enabled))
             App.Run(Sub() press(Keys.Left))
-            WaitFor(Function() shows.Count = 3)
+            App.WaitFor(Function() shows.Count = 3)
             Assert.Equal("1 / 2 - a.png", shows(2))
             App.Run(Sub()
                 For i As Integer = 1 To 70

@@ -16,10 +16,6 @@ Public Class SettingsTests
         End Get
     End Property
 
-    Private Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(ӟ.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, Type.GetTypeArray(args), Nothing).Invoke(F, args)
-    End Function
-
     ' Clicks on the window's thread something that opens a modal box, lets answer() work the box once it shows, and hands back
     ' what the click threw after the box closed (Nothing if it threw nothing).
     Private Function ClickAndAnswer(Of T As Form)(ByVal click As Action, ByVal answer As Action(Of T)) As Exception
@@ -55,7 +51,7 @@ Public Class SettingsTests
                     F.ButtonItem7.PerformClick()
                     F.btnLinkImages.PerformClick()
                     F.btnToggleBackgroundColor.SelectedColor = Color.Tomato
-                    CallForm("OnBackColorChanged", F.btnToggleBackgroundColor, EventArgs.Empty)
+                    App.CallForm("OnBackColorChanged", F.btnToggleBackgroundColor, EventArgs.Empty)
                 End Sub)
         Dim toggled() As Object = {Not CBool(before(0)), Not CBool(before(1)), Not CBool(before(2)), Color.Tomato}
         Try
@@ -64,7 +60,7 @@ Public Class SettingsTests
             ӟ.AppState.ConfirmDelete = CBool(before(1))
             ӟ.AppState.ShowThumbnails = CBool(before(2))
             F.btnToggleBackgroundColor.SelectedColor = Color.Empty
-            App.Run(Sub() CallForm("LoadSettingsToMenu"))
+            App.Run(Sub() App.CallForm("LoadSettingsToMenu"))
             Assert.Equal(toggled, New Object() {My.Settings.ProcContinueOnError, My.Settings.ProcNotInUseActions, My.Settings.UIImageTips, My.Settings.BGColor})
             Assert.Equal(toggled, New Object() {ӟ.AppState.ShowFileNames, ӟ.AppState.ConfirmDelete, ӟ.AppState.ShowThumbnails, ӟ.AppState.BackgroundColor})
             Assert.Equal(toggled, App.Run(Function() New Object() {F.btnContinueWithErrors.Checked, F.ButtonItem7.Checked, F.btnLinkImages.Checked, F.btnToggleBackgroundColor.SelectedColor}))
@@ -74,7 +70,7 @@ Public Class SettingsTests
                         F.ButtonItem7.PerformClick()
                         F.btnLinkImages.PerformClick()
                         F.btnToggleBackgroundColor.SelectedColor = CType(before(3), Color)
-                        CallForm("OnBackColorChanged", F.btnToggleBackgroundColor, EventArgs.Empty)
+                        App.CallForm("OnBackColorChanged", F.btnToggleBackgroundColor, EventArgs.Empty)
                     End Sub)
         End Try
     End Sub
