@@ -451,41 +451,20 @@ Namespace DevComponents.DotNetBar
         End Function
     End Class
 
+    ' A slider and a progress bar over the range 0 to 100.
     Public Class SliderItem
         Inherits BaseItem
 
-        Private _minimum As Integer
-        Private _maximum As Integer = 100
         Private _value As Integer
 
         Public Event ValueChanged As EventHandler
-
-        Public Property Minimum As Integer
-            Get
-                Return _minimum
-            End Get
-            Set(ByVal value As Integer)
-                _minimum = value
-                Refresh()
-            End Set
-        End Property
-
-        Public Property Maximum As Integer
-            Get
-                Return _maximum
-            End Get
-            Set(ByVal value As Integer)
-                _maximum = value
-                Refresh()
-            End Set
-        End Property
 
         Public Property Value As Integer
             Get
                 Return _value
             End Get
             Set(ByVal value As Integer)
-                value = Math.Max(_minimum, Math.Min(_maximum, value))
+                value = Math.Max(0, Math.Min(100, value))
                 If value = _value Then Return
                 _value = value
                 Refresh()
@@ -494,16 +473,13 @@ Namespace DevComponents.DotNetBar
         End Property
 
         Protected Overrides Function CreateView() As Control
-            Dim t As New TrackBar() With {.AutoSize = False, .Height = 24, .Width = 100, .TickStyle = TickStyle.None}
+            Dim t As New TrackBar() With {.AutoSize = False, .Height = 24, .Width = 100, .TickStyle = TickStyle.None, .Maximum = 100}
             AddHandler t.ValueChanged, Sub() Value = t.Value
             Return t
         End Function
 
         Protected Overrides Sub UpdateView(ByVal view As Control)
-            Dim t As TrackBar = CType(view, TrackBar)
-            t.Minimum = _minimum
-            t.Maximum = Math.Max(_minimum, _maximum)
-            t.Value = _value
+            CType(view, TrackBar).Value = _value
             MyBase.UpdateView(view)
         End Sub
     End Class
@@ -511,29 +487,7 @@ Namespace DevComponents.DotNetBar
     Public Class ProgressBarItem
         Inherits BaseItem
 
-        Private _minimum As Integer
-        Private _maximum As Integer = 100
         Private _value As Integer
-
-        Public Property Minimum As Integer
-            Get
-                Return _minimum
-            End Get
-            Set(ByVal value As Integer)
-                _minimum = value
-                Refresh()
-            End Set
-        End Property
-
-        Public Property Maximum As Integer
-            Get
-                Return _maximum
-            End Get
-            Set(ByVal value As Integer)
-                _maximum = value
-                Refresh()
-            End Set
-        End Property
 
         Public Property Value As Integer
             Get
@@ -550,10 +504,7 @@ Namespace DevComponents.DotNetBar
         End Function
 
         Protected Overrides Sub UpdateView(ByVal view As Control)
-            Dim p As ProgressBar = CType(view, ProgressBar)
-            p.Minimum = _minimum
-            p.Maximum = Math.Max(_minimum, _maximum)
-            p.Value = Math.Max(p.Minimum, Math.Min(p.Maximum, _value))
+            CType(view, ProgressBar).Value = Math.Max(0, Math.Min(100, _value))
             MyBase.UpdateView(view)
         End Sub
     End Class
