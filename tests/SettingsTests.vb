@@ -140,10 +140,10 @@ Public Class SettingsTests
         Assert.Contains("StartupModule.OpenDownloadPage", thrown.StackTrace)
     End Sub
 
-    ' Job 17: an unhandled error goes to ErrorReporter.SendErrorReport, which asks WMI for the computer id before it posts;
-    ' Mono's WMI is not implemented, so the report stops there and the report server (the listener) receives nothing.
+    ' Job 17: an unhandled error goes to ErrorReporter.SendErrorReport, which posts its report to the report server that the
+    ' ErrorReportUrl setting names (the listener on this machine); the computer id comes from the WMI stand-in.
     <Fact>
-    Public Sub UnhandledError_IsReported_ButWmiStopsTheReportBeforeItIsPosted()
+    Public Sub UnhandledError_IsPostedToTheReportServer()
         Dim url As String = My.Settings.ErrorReportUrl
         Dim listener As New Stubs.ReportListener(url.Substring(0, url.LastIndexOf("/"c) + 1))
         listener.Start()
@@ -155,11 +155,12 @@ Public Class SettingsTests
                 unhandled = ex
             End Try
             Dim handler As MethodInfo = GetType(My.MyApplication).GetMethod("ReportUnhandledError", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Dim thrown As Exception = Innermost(Record.Exception(Sub() handler.Invoke(My.MyProject.Application, {Nothing, New ApplicationServices.UnhandledExceptionEventArgs(True, unhandled)})))
-            Assert.IsType(Of NotImplementedException)(thrown)
-            Assert.Contains("ErrorReporter.GetComputerId", thrown.StackTrace)
-            Threading.Thread.Sleep(500)
-            Assert.Empty(listener.Reports)
+            handler.Invoke(My.MyProject.Application, {Nothing, New ApplicationServices.UnhandledExceptionEventArgs(True, unhandled)})
+            Dim report As String = Assert.Single(listener.Reports)
+            Assert.Contains("Location: " & unhandled.TargetSite.Name & "Event: " & unhandled.Source & "Message: " & unhandled.StackTrace, report)
+            Assert.Matches("CID: [0-9A-F]{20}OS_Full: ", report)
+            Dim info As New Devices.ComputerInfo
+            Assert.Contains("OS_Full: " & info.OSFullName & "OS_Ver: " & info.OSVersion & "Physical_Mem: ", report)
         Finally
             listener.Stop()
         End Try
