@@ -48,6 +48,32 @@ Public Class AppFixture
         Loop
     End Sub
 
+    ' Clicks on the window's thread something that opens a modal box, lets answer() work the box once it shows, and hands back
+    ' what the click threw after the box closed (Nothing if it threw nothing).
+    Public Function ClickAndAnswer(Of T As Form)(ByVal click As Action, ByVal answer As Action(Of T)) As Exception
+        Dim pending As IAsyncResult = Form.BeginInvoke(click)
+        Dim box As T = Nothing
+        For tries As Integer = 1 To 100
+            Threading.Thread.Sleep(100)
+            box = Run(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(b) b.Visible))
+            If box IsNot Nothing Then Exit For
+        Next
+        If box IsNot Nothing Then Run(Sub() answer(box))
+        Try
+            Form.EndInvoke(pending)
+        Catch ex As Exception
+            Return Innermost(ex)
+        End Try
+        Return Nothing
+    End Function
+
+    Public Shared Function Innermost(ByVal ex As Exception) As Exception
+        Do While TypeOf ex Is Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing
+            ex = ex.InnerException
+        Loop
+        Return ex
+    End Function
+
     ' Runs work on the window's thread and hands back its result.
     Public Function Run(Of T)(ByVal work As Func(Of T)) As T
         Return CType(Form.Invoke(work), T)

@@ -94,30 +94,57 @@ Public Class FileListTests
         Dim a = MakeImage("a.png", 20, 20), b = MakeImage("sub/b.png", 20, 20)
         MakeImage("c.jpg", 20, 20)
         Dim options As New Search With {.Folder = Folder, .Subfolders = True, .FileType = "*.png;*.gif"}
-        ' StartScan stops at CollectFileOptions (hidden member name): the worker starts as StartScan starts it.
-        Dim scan = Sub(cancel As Boolean)
-                       Run(Sub()
-                               CType(FormField("addedFiles"), List(Of FileInfo)).Clear()
-                               F.FileScanner.WorkerReportsProgress = True
-                               F.FileScanner.WorkerSupportsCancellation = True
-                               F.FileScanner.RunWorkerAsync(options)
-                               If cancel Then AppFixture.Click(F.btnScan)
-                           End Sub)
-                       WaitUntil(Function() Not F.FileScanner.IsBusy)
-                   End Sub
-        scan(False)
+        Scan(options, False)
         Assert.Equal({a, b}, Listed().OrderBy(Function(file) file))
         Run(Sub() App.CallForm("ClearAll"))
         For index As Integer = 1 To 40
             MakeImage("sub/" & index & ".png", 1000, 1000)
         Next
         options.Width = True
-        scan(True)
+        Scan(options, True)
         Assert.InRange(Listed().Count, 0, 20)
     End Sub
 
-    Private Shared Function M(file As String, options As Search) As Boolean
-        Return MainForm.MatchesSearch(New FileInfo(file), options)
+    ' StartScan stops at CollectFileOptions (hidden member name): the worker starts as StartScan starts it.
+    Private Sub Scan(options As Search, cancel As Boolean)
+        Run(Sub()
+                CType(FormField("addedFiles"), List(Of FileInfo)).Clear()
+                F.FileScanner.WorkerReportsProgress = True
+                F.FileScanner.WorkerSupportsCancellation = True
+                F.FileScanner.RunWorkerAsync(options)
+                If cancel Then AppFixture.Click(F.btnScan)
+            End Sub)
+        WaitUntil(Function() Not F.FileScanner.IsBusy)
+    End Sub
+
+    ' The regex builder opens from the search's name box with its pattern; Cancel keeps the box's text, OK hands back the
+    ' pattern of two choices (starts with, numbers only), which the scan matches each file's name with.
+    <Fact>
+    Public Sub NameRegexBuilder_PatternFiltersTheScan_CancelKeepsTheBox()
+        Dim a = MakeImage("7a.png", 10, 10)
+        MakeImage("b7.png", 10, 10)
+        MakeImage("c.png", 10, 10)
+        Dim opened As String = ""
+        Dim build = Sub(ok As Boolean)
+                        Assert.Null(App.ClickAndAnswer(Of CStringProperty)(Sub() AppFixture.Click(F.FileNameRegexButton), Sub(builder)
+                                                                                                                              opened = builder.RegExTextBox.Text
+                                                                                                                              AppFixture.Click(builder.StartsWithN)
+                                                                                                                              AppFixture.Click(builder.NumbersCheck)
+                                                                                                                              AppFixture.Click(If(ok, builder.OkButton, builder.CancelButton))
+                                                                                                                          End Sub))
+                    End Sub
+        Run(Sub() F.NinthComboBox.Text = "b")
+        build(False)
+        Assert.Equal({"b", "b"}, {opened, Run(Function() F.NinthComboBox.Text)})
+        build(True)
+        Assert.Equal("^[0-9]", Run(Function() F.NinthComboBox.Text))
+        Scan(New Search With {.Folder = Folder, .FileName = Run(Function() F.NinthComboBox.Text)}, False)
+        Assert.Equal({a}, Listed())
+        Run(Sub() F.NinthComboBox.Text = "")
+    End Sub
+
+    Private Function M(file As String, options As Search) As Boolean
+        Return F.MatchesSearch(New FileInfo(file), options)
     End Function
 
     ' Each filter with its combo's comparer (0 >, 1 >=, 2 =, 3 <=, 4 <).
@@ -127,7 +154,6 @@ Public Class FileListTests
         File.WriteAllBytes(text, New Byte(4999) {})
         File.SetLastWriteTime(b, New Date(2020, 1, 1))
         File.SetAttributes(b, FileAttributes.ReadOnly)
-        Assert.True(M(a, New Search With {.FileName = "A"}))
         Assert.False(M(a, New Search With {.FileType = "*.jpg"}))
         Assert.True(M(text, New Search With {.Size = True, .SizeValue = 4}))
         Assert.True(M(a, New Search With {.Width = True, .WidthValue = 300, .WidthComparer = 1}))

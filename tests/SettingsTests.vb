@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Jobs 14 to 18: settings kept in My.Settings, the tips bar, help links, about box and update dialog, the error report, the regex name builder.
+' Jobs 14 to 17: settings kept in My.Settings, the tips bar, help links, about box and update dialog, the error report.
 <Collection("app")>
 Public Class SettingsTests
 
@@ -15,32 +15,6 @@ Public Class SettingsTests
             Return App.Form
         End Get
     End Property
-
-    ' Clicks on the window's thread something that opens a modal box, lets answer() work the box once it shows, and hands back
-    ' what the click threw after the box closed (Nothing if it threw nothing).
-    Private Function ClickAndAnswer(Of T As Form)(ByVal click As Action, ByVal answer As Action(Of T)) As Exception
-        Dim pending As IAsyncResult = F.BeginInvoke(click)
-        Dim box As T = Nothing
-        For tries As Integer = 1 To 100
-            Threading.Thread.Sleep(100)
-            box = App.Run(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(b) b.Visible))
-            If box IsNot Nothing Then Exit For
-        Next
-        If box IsNot Nothing Then App.Run(Sub() answer(box))
-        Try
-            F.EndInvoke(pending)
-        Catch ex As Exception
-            Return Innermost(ex)
-        End Try
-        Return Nothing
-    End Function
-
-    Private Shared Function Innermost(ByVal ex As Exception) As Exception
-        Do While TypeOf ex Is TargetInvocationException AndAlso ex.InnerException IsNot Nothing
-            ex = ex.InnerException
-        Loop
-        Return ex
-    End Function
 
     ' Job 14: the settings buttons write AppState and My.Settings to disk; the next start (LoadSettingsToMenu) reads them back.
     <Fact>
@@ -115,7 +89,7 @@ Public Class SettingsTests
             {F.bhUG, "OpenSupportPage"}, {F.bhWebsite, "OpenForumPage"}, {F.bContact, "OpenContactPage"},
             {F._buyButton, "OpenPurchasePage"}, {F.bMoreActions, "OpenItemPage"}, {F.bMoreTemplates, "OpenItemPage"}}
         For Each link As KeyValuePair(Of DevComponents.DotNetBar.ButtonItem, String) In links
-            Dim thrown As Exception = Innermost(Record.Exception(Sub() App.Run(Sub() link.Key.PerformClick())))
+            Dim thrown As Exception = AppFixture.Innermost(Record.Exception(Sub() App.Run(Sub() link.Key.PerformClick())))
             Assert.IsType(Of ComponentModel.Win32Exception)(thrown)
             Assert.Contains("StartupModule." & link.Value, thrown.StackTrace)
         Next
@@ -125,13 +99,13 @@ Public Class SettingsTests
     <Fact>
     Public Sub AboutBoxAndUpdateDialog_OpenFromTheHelpBar()
         Dim version As String = ""
-        Assert.Null(ClickAndAnswer(Of Dialogs.AboutBox)(Sub() F.bhAbout.PerformClick(), Sub(box)
+        Assert.Null(App.ClickAndAnswer(Of Dialogs.AboutBox)(Sub() F.bhAbout.PerformClick(), Sub(box)
                                                                                             version = box.VersionLabel.Text
                                                                                             AppFixture.Click(box.OkButton)
                                                                                         End Sub))
         Assert.Contains(GetType(ӟ.MainForm).Assembly.GetName().Version.ToString(), version)
         Dim items As Integer
-        Dim thrown As Exception = ClickAndAnswer(Of UI.UpdateDialog)(Sub() F.bRequest.PerformClick(), Sub(dialog)
+        Dim thrown As Exception = App.ClickAndAnswer(Of UI.UpdateDialog)(Sub() F.bRequest.PerformClick(), Sub(dialog)
                                                                                                         items = dialog.Items.Count
                                                                                                         AppFixture.Click(dialog.Items(0))
                                                                                                     End Sub)
@@ -163,24 +137,6 @@ Public Class SettingsTests
             Assert.Contains("OS_Full: " & info.OSFullName & "OS_Ver: " & info.OSVersion & "Physical_Mem: ", report)
         Finally
             listener.Stop()
-        End Try
-    End Sub
-
-    ' Job 18: the regex builder opens from the name mask; two choices (ends with, numbers only) make the pattern it hands back.
-    <Fact>
-    Public Sub RegexBuilder_OpensFromNameMask_AndHandsBackThePatternOfTwoChoices()
-        Try
-            Assert.Null(ClickAndAnswer(Of ӟ.CStringProperty)(Sub() AppFixture.Click(F.NameMaskButton), Sub(builder)
-                                                                                                        AppFixture.Click(builder.EndsWithN)
-                                                                                                        AppFixture.Click(builder.NumbersCheck)
-                                                                                                        AppFixture.Click(builder.OkButton)
-                                                                                                    End Sub))
-            Dim pattern As String = App.Run(Function() F.uteNameNew.Text)
-            Assert.Equal("[0-9]$", pattern)
-            Assert.True(Text.RegularExpressions.Regex.IsMatch("pic07", pattern))
-            Assert.False(Text.RegularExpressions.Regex.IsMatch("07pic", pattern))
-        Finally
-            App.Run(Sub() F.uteNameNew.Text = "")
         End Try
     End Sub
 

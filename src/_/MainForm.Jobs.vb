@@ -110,6 +110,7 @@ Partial Public Class MainForm
     Private Sub OnScanDoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles FileScanner.DoWork
         Dim options As MideBex.FileOptions = CType(e.Argument, MideBex.FileOptions)
         Dim depth As SearchOption = If(options.Subfolders, SearchOption.AllDirectories, SearchOption.TopDirectoryOnly)
+        fileNameRegex = If(options.FileName = "", Nothing, New System.Text.RegularExpressions.Regex(options.FileName, System.Text.RegularExpressions.RegexOptions.IgnoreCase))
         scanCount = 0
         For Each filePath As String In Directory.GetFiles(options.Folder, "*", depth)
             If FileScanner.CancellationPending Then
@@ -137,9 +138,9 @@ Partial Public Class MainForm
     End Sub
 
     ' A file joins the scan's results when it passes every filter that is switched on.
-    Friend Shared Function MatchesSearch(ByVal file As FileInfo, ByVal options As MideBex.FileOptions) As Boolean
+    Friend Function MatchesSearch(ByVal file As FileInfo, ByVal options As MideBex.FileOptions) As Boolean
         With options
-            If .FileName <> "" AndAlso Not file.Name.ToLower Like "*" & .FileName.ToLower & "*" Then Return False
+            If fileNameRegex IsNot Nothing AndAlso Not fileNameRegex.IsMatch(file.Name) Then Return False
             If .FileType <> "" AndAlso Not Array.Exists(.FileType.ToLower.Split(";"c), Function(mask) file.Name.ToLower Like mask.Trim) Then Return False
             If .Size AndAlso Not CompareBy(file.Length / If(.SizeType = 1, 1048576, 1024), .SizeValue, .SizeComparer) Then Return False
             If .CreatedDate AndAlso Not CompareBy(file.CreationTime.Date.Ticks, .CreatedDateValue.Date.Ticks, .CreatedDateComparer) Then Return False

@@ -194,10 +194,11 @@ Partial Public Class MainForm
         Me.RibbonBar2.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.rtiFile, Me.rtiHome, Me.rtiView, Me.RibbonTab})
 
         Me.ItemSelector = New FolderSelector With {.Location = New Point(4, 2), .Width = 310}
-        Me.NinthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 52), .Width = 224}
+        Me.NinthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 52), .Width = 194}
+        Me.FileNameRegexButton = New DevComponents.DotNetBar.ButtonX With {.Text = "...", .Location = New Point(288, 52), .Size = New Size(26, 22)}
         Me.TenthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 78), .Width = 224, .DropDownStyle = ComboBoxStyle.DropDownList}
         Me.FirstGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Folder", .Dock = DockStyle.Top, .Height = 124}
-        Me.FirstGroupPanel.Controls.AddRange(New Control() {Me.ItemSelector, New Label With {.Text = "Name", .Location = New Point(4, 55), .AutoSize = True}, Me.NinthComboBox,
+        Me.FirstGroupPanel.Controls.AddRange(New Control() {Me.ItemSelector, New Label With {.Text = "Name", .Location = New Point(4, 55), .AutoSize = True}, Me.NinthComboBox, Me.FileNameRegexButton,
             New Label With {.Text = "Type", .Location = New Point(4, 81), .AutoSize = True}, Me.TenthComboBox})
         Me.SizeCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Size", .Location = New Point(4, 2), .Width = 86}
         Me.EighthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 2), .Width = 50}
@@ -307,12 +308,11 @@ Partial Public Class MainForm
         Me.PreviewView = New FolderSelector With {.Location = New Point(80, 166), .Width = 250}
         Me.keepNameCheck = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Original names", .Location = New Point(4, 218), .Width = 200, .CheckBoxStyle = DevComponents.DotNetBar.eCheckBoxStyle.RadioButton, .Checked = True}
         Me.nameNewCheck = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "New names", .Location = New Point(4, 244), .Width = 100, .CheckBoxStyle = DevComponents.DotNetBar.eCheckBoxStyle.RadioButton}
-        Me.uteNameNew = New DevComponents.DotNetBar.Controls.MaskedTextBoxAdv With {.Location = New Point(110, 244), .Width = 190}
-        Me.NameMaskButton = New DevComponents.DotNetBar.ButtonX With {.Text = "...", .Location = New Point(304, 243), .Size = New Size(26, 22)}
+        Me.uteNameNew = New DevComponents.DotNetBar.Controls.MaskedTextBoxAdv With {.Location = New Point(110, 244), .Width = 220}
         Me.CheckBox1 = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Show tips bar", .Location = New Point(4, 274), .Width = 200}
         Me.groupPanel1 = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Output", .Dock = DockStyle.Left, .Width = 340}
         Me.groupPanel1.Controls.AddRange(New Control() {New Label With {.Text = "Format", .Location = New Point(4, 5), .AutoSize = True}, Me.EleventhComboBox, Me.PanelEx3,
-            New Label With {.Text = "Folder", .Location = New Point(4, 169), .AutoSize = True}, Me.PreviewView, Me.keepNameCheck, Me.nameNewCheck, Me.uteNameNew, Me.NameMaskButton, Me.CheckBox1})
+            New Label With {.Text = "Folder", .Location = New Point(4, 169), .AutoSize = True}, Me.PreviewView, Me.keepNameCheck, Me.nameNewCheck, Me.uteNameNew, Me.CheckBox1})
         Me.tgTitle = New DevComponents.DotNetBar.Controls.TextBoxX With {.Location = New Point(110, 2), .Width = 220}
         Me.cbgStyle = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(110, 28), .Width = 220, .DropDownStyle = ComboBoxStyle.DropDownList}
         Me.cbgStyle.Items.AddRange(New Object() {"Plain", "Style 1", "Style 2"})

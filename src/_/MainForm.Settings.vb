@@ -1,8 +1,8 @@
-' The tips bar shown or hidden (kept in My.Settings), the help bar's about box and update dialog, and the name mask's regex builder.
+' The tips bar shown or hidden (kept in My.Settings), the help bar's about box and update dialog, and the search name's regex builder.
 Namespace ӟ
 Partial Public Class MainForm
 
-    Friend WithEvents NameMaskButton As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents FileNameRegexButton As DevComponents.DotNetBar.ButtonX
 
     Private Sub OnShowTipsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CheckBox1.CheckedChanged
         PanelEx7.Visible = CheckBox1.Checked
@@ -32,11 +32,11 @@ Partial Public Class MainForm
         End Using
     End Sub
 
-    ' The regex builder opens from the name mask and hands its pattern back to it.
-    Private Sub OnNameMaskBuilderClick(ByVal sender As Object, ByVal e As EventArgs) Handles NameMaskButton.Click
+    ' The regex builder opens from the search's name box with the box's pattern; OK hands the new pattern back to it.
+    Private Sub OnFileNameRegexClick(ByVal sender As Object, ByVal e As EventArgs) Handles FileNameRegexButton.Click
         Using builder As New CStringProperty
-            builder.ShowDialog(Me)
-            uteNameNew.Text = builder.Pattern
+            builder.RegExTextBox.Text = NinthComboBox.Text
+            If builder.ShowDialog(Me) = DialogResult.OK Then NinthComboBox.Text = builder.Pattern
         End Using
     End Sub
 
