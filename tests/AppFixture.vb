@@ -1,21 +1,30 @@
 Imports System.Threading
 
-' The main window as the start makes it (My.Forms.MainForm), run on its own UI thread with its workspace loaded.
-' The evaluation notice stays in force: the fixture waits its five seconds out and answers "Not Now".
+' The program started as its start runs it (My.MyApplication: visual styles, splash, then My.Forms.MainForm), on its own UI
+' thread. The evaluation notice stays in force: it shows at every start, and the fixture answers "Not Now" once that link is
+' enabled (with no window manager the notice is never activated, so its five-second wait does not run) and notes that it did.
 Public Class AppFixture
     Implements IDisposable
 
     Public Form As ӟ.MainForm
+    Public NoticeAnswered As Boolean
+    ' The first ribbon tab's tips and the tip on the tips bar when the main window showed.
+    Public FirstTabTips() As String
+    Public TipAtStart As String
 
     Public Sub New()
         Dim ready As New ManualResetEvent(False)
         Dim ui As New Thread(Sub()
                                  Dim notice As New System.Windows.Forms.Timer With {.Interval = 300}
-                                 AddHandler notice.Tick, Sub() PassNotice()
+                                 AddHandler notice.Tick, AddressOf PassNotice
                                  notice.Start()
                                  Form = My.MyProject.Forms.MainForm
-                                 AddHandler Form.Shown, Sub() ready.Set()
-                                 Application.Run(Form)
+                                 AddHandler Form.Shown, Sub()
+                                                            FirstTabTips = Startup.StartupModule.Sections(0)
+                                                            TipAtStart = Form.TipBar.TipLabel.Text
+                                                            ready.Set()
+                                                        End Sub
+                                 My.MyProject.Application.Run(New String() {})
                              End Sub)
         ui.SetApartmentState(ApartmentState.STA)
         ui.IsBackground = True
@@ -23,9 +32,12 @@ Public Class AppFixture
         If Not ready.WaitOne(120000) Then Throw New TimeoutException("main window did not show")
     End Sub
 
-    Private Shared Sub PassNotice()
+    Private Sub PassNotice(ByVal sender As Object, ByVal e As EventArgs)
         For Each notice As ӟ.EvaluationExpiredForm In Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().ToList()
-            If notice.Visible AndAlso notice.OkLink.Enabled Then Click(notice.OkLink)
+            If notice.Visible AndAlso notice.OkLink.Enabled Then
+                Click(notice.OkLink)
+                NoticeAnswered = True
+            End If
         Next
     End Sub
 

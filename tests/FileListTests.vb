@@ -274,6 +274,12 @@ Public Class FileListTests
         AddToList(b)
         AddToList(c)
         Assert.Equal({Path.GetDirectoryName(b) & "=1", Path.GetDirectoryName(c) & "=1"}, groups())
+        ' Regrouping files that already have a group ends in Mono's list layout (README), so the format grouping starts afresh.
+        Run(Sub()
+                F.btnGroupNone.PerformClick()
+                F.ClearListButton.PerformClick()
+            End Sub)
+        AddToList(b, c)
         Run(Sub() F.btnGroupByType.PerformClick())
         Assert.Equal(2, Run(Function() F.fileListView.Groups.Cast(Of ListViewGroup)().Single().Items.Count))
         Run(Sub() F.btnGroupNone.PerformClick())

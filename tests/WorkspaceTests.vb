@@ -1,4 +1,5 @@
-' Job 1 (start): the main window as the start makes it, with its workspace loaded behind the evaluation notice.
+' Job 1 (start): the main window as the start makes it, with its workspace loaded behind the evaluation notice and the
+' first tab's tips on the tips bar.
 <Collection("app")>
 Public Class WorkspaceTests
 
@@ -16,7 +17,9 @@ Public Class WorkspaceTests
         Dim galleryNames As List(Of String) = App.Run(Function() App.Form.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(item) item.Text).ToList())
         Assert.True(galleryNames.Count >= 2)
         Assert.True(App.Run(Function() App.Form.EleventhComboBox.Items.Count) > 1)
+        Assert.True(App.NoticeAnswered)
         Assert.False(App.Run(Function() Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().Any(Function(notice) notice.Visible)))
+        Assert.Contains(App.TipAtStart, App.FirstTabTips)
     End Sub
 
 End Class

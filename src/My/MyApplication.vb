@@ -5,6 +5,7 @@ Namespace My
 
         Public Sub New()
             MyBase.New(ApplicationServices.AuthenticationMode.Windows)
+            Me.EnableVisualStyles = True
             Me.SaveMySettingsOnExit = True
         End Sub
 

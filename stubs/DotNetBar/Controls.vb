@@ -61,11 +61,6 @@ Namespace DevComponents.DotNetBar
         ImageAndText
     End Enum
 
-    Public Enum eOrientation
-        Horizontal
-        Vertical
-    End Enum
-
     ' The look values that designer files assign; kept, not drawn.
     Public Class ElementStyle
         Public Property [Class] As String = ""
@@ -127,14 +122,6 @@ Namespace DevComponents.DotNetBar
 
     Public Class MarkupLinkClickEventArgs
         Inherits EventArgs
-
-        Public ReadOnly Name As String
-        Public ReadOnly HRef As String
-
-        Public Sub New(ByVal name As String, ByVal href As String)
-            Me.Name = name
-            Me.HRef = href
-        End Sub
     End Class
 
     ' A label whose text may hold markup: drawn without the tags; a click on a label with a link raises MarkupLinkClick.
@@ -169,10 +156,7 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnClick(ByVal e As EventArgs)
             MyBase.OnClick(e)
             Dim link As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(Text, "<a\b([^>]*)>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            If Not link.Success Then Return
-            Dim href As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(link.Groups(1).Value, "href\s*=\s*[""']?([^""'\s]*)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            Dim name As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(link.Groups(1).Value, "name\s*=\s*[""']?([^""'\s]*)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            RaiseEvent MarkupLinkClick(Me, New MarkupLinkClickEventArgs(name.Groups(1).Value, href.Groups(1).Value))
+            If link.Success Then RaiseEvent MarkupLinkClick(Me, New MarkupLinkClickEventArgs())
         End Sub
     End Class
 
@@ -182,12 +166,6 @@ Namespace DevComponents.DotNetBar
 
     Public Class ExpandedChangeEventArgs
         Inherits EventArgs
-
-        Public ReadOnly NewExpandedValue As Boolean
-
-        Public Sub New(ByVal newExpandedValue As Boolean)
-            Me.NewExpandedValue = newExpandedValue
-        End Sub
     End Class
 
     ' A panel with a title bar; the arrow at the right end of the title collapses it to the title and opens it again.
@@ -243,7 +221,7 @@ Namespace DevComponents.DotNetBar
                 Else
                     Height = _openSize.Height
                 End If
-                RaiseEvent ExpandedChanged(Me, New ExpandedChangeEventArgs(value))
+                RaiseEvent ExpandedChanged(Me, New ExpandedChangeEventArgs())
             End Set
         End Property
 
@@ -301,19 +279,14 @@ Namespace DevComponents.DotNetBar
         Public Property HeaderText As String
         Public Property FooterText As String
         Public Property BodyText As String
-        Public Property BodyImage As Image
-        Public Property FooterImage As Image
         Public Property Color As eTooltipColor
         Public Property HeaderVisible As Boolean = True
         Public Property FooterVisible As Boolean = True
-        Public Property CustomSize As Size
 
         Public Sub New(ByVal headerText As String, ByVal footerText As String, ByVal bodyText As String, ByVal bodyImage As Image, ByVal footerImage As Image, ByVal color As eTooltipColor)
             Me.HeaderText = headerText
             Me.FooterText = footerText
             Me.BodyText = bodyText
-            Me.BodyImage = bodyImage
-            Me.FooterImage = footerImage
             Me.Color = color
         End Sub
 
@@ -322,7 +295,6 @@ Namespace DevComponents.DotNetBar
             Me.New(headerText, footerText, bodyText, bodyImage, footerImage, color)
             Me.HeaderVisible = headerVisible
             Me.FooterVisible = footerVisible
-            Me.CustomSize = customSize
         End Sub
 
         ' The tip as plain text: header, body and footer on their own lines.
@@ -375,15 +347,10 @@ Namespace DevComponents.DotNetBar
             End If
         End Sub
 
-        Public Function GetSuperTooltip(ByVal target As Object) As SuperTooltipInfo
-            Dim info As SuperTooltipInfo = Nothing
-            _infos.TryGetValue(target, info)
-            Return info
-        End Function
-
         ' Shows the tip kept for the target at a point on the screen, over the active form.
         Public Sub ShowTooltip(ByVal target As Object, ByVal screenLocation As Point)
-            Dim info As SuperTooltipInfo = GetSuperTooltip(target)
+            Dim info As SuperTooltipInfo = Nothing
+            _infos.TryGetValue(target, info)
             Dim f As Form = Form.ActiveForm
             If info Is Nothing OrElse f Is Nothing Then Return
             _shownOn = f

@@ -310,7 +310,8 @@ Namespace DevComponents.DotNetBar
 
         Protected Overrides Sub UpdateView(ByVal view As Control)
             Dim b As Button = CType(view, Button)
-            Dim imageOnly As Boolean = _image IsNot Nothing AndAlso _buttonStyle = eButtonStyle.Default
+            ' With an image, the default style draws the image alone, but a ribbon bar's button keeps its text beside or under it.
+            Dim imageOnly As Boolean = _image IsNot Nothing AndAlso _buttonStyle = eButtonStyle.Default AndAlso Not TypeOf HostControl Is RibbonBar
             b.Text = If(imageOnly, "", Markup.Plain(Text))
             b.Image = _image
             b.TextImageRelation = If(_imagePosition = eImagePosition.Top, TextImageRelation.ImageAboveText,
@@ -328,10 +329,6 @@ Namespace DevComponents.DotNetBar
             End If
             MyBase.UpdateView(view)
         End Sub
-    End Class
-
-    Public Class Office2007StartButton
-        Inherits ButtonItem
     End Class
 
     ' A button that opens a colour dialog and keeps the colour chosen.
@@ -394,28 +391,15 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ' Items laid out in a row (or a column).
+    ' Items laid out in a row.
     Public Class ItemContainer
         Inherits BaseItem
-
-        Private _orientation As eOrientation
-
-        Public Property LayoutOrientation As eOrientation
-            Get
-                Return _orientation
-            End Get
-            Set(ByVal value As eOrientation)
-                _orientation = value
-                Refresh()
-            End Set
-        End Property
 
         Protected Overrides Function CreateView() As Control
             Return New FlowLayoutPanel() With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
         End Function
 
         Protected Overrides Sub UpdateView(ByVal view As Control)
-            CType(view, FlowLayoutPanel).FlowDirection = If(_orientation = eOrientation.Vertical, FlowDirection.TopDown, FlowDirection.LeftToRight)
             ItemViews.Fill(view, SubItems, HostControl)
             MyBase.UpdateView(view)
         End Sub

@@ -79,8 +79,14 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
+        ' The first tab is selected once the form has loaded, so that the form's handler of the change finds what Load set up.
         Protected Overrides Sub OnCreateControl()
             MyBase.OnCreateControl()
+            Dim form As Form = FindForm()
+            If form Is Nothing Then SelectFirstTab() Else AddHandler form.Load, Sub() SelectFirstTab()
+        End Sub
+
+        Private Sub SelectFirstTab()
             If _selected Is Nothing Then
                 Dim tabs As List(Of RibbonTabItem) = Items.OfType(Of RibbonTabItem)().ToList()
                 SelectedRibbonTabItem = If(tabs.FirstOrDefault(Function(t) t.Checked), tabs.FirstOrDefault())

@@ -126,18 +126,9 @@ Namespace XPTable.Models
         Friend Row As Row
         Private _text As String = ""
         Private _data As Object
-        Private _image As Image
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(text As String)
             _text = text
-        End Sub
-
-        Public Sub New(text As String, image As Image)
-            _text = text
-            _image = image
         End Sub
 
         Public Property Text As String
@@ -156,16 +147,6 @@ Namespace XPTable.Models
             End Get
             Set(value As Object)
                 _data = value
-                OnChanged()
-            End Set
-        End Property
-
-        Public Property Image As Image
-            Get
-                Return _image
-            End Get
-            Set(value As Image)
-                _image = value
                 OnChanged()
             End Set
         End Property

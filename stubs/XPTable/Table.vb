@@ -114,14 +114,7 @@ Namespace XPTable.Models
                 TextRenderer.DrawText(g, value & "%", Font, rc, ForeColor, flags Or TextFormatFlags.HorizontalCenter)
                 Return
             End If
-            Dim textRect As Rectangle = rc
-            If TypeOf col Is ImageColumn AndAlso cell.Image IsNot Nothing Then
-                Dim s As Integer = rc.Height - 4
-                Dim w As Integer = Math.Min(rc.Width - 4, s * cell.Image.Width \ Math.Max(1, cell.Image.Height))
-                g.DrawImage(cell.Image, rc.X + 2, rc.Y + 2, w, s)
-                textRect = New Rectangle(rc.X + w + 4, rc.Y, Math.Max(0, rc.Width - w - 4), rc.Height)
-            End If
-            TextRenderer.DrawText(g, cell.Text, Font, textRect, ForeColor, flags)
+            TextRenderer.DrawText(g, cell.Text, Font, rc, ForeColor, flags)
         End Sub
     End Class
 

@@ -17,7 +17,7 @@ Namespace Actions.Layers
 
         Public ReadOnly Property Description As String Implements IAction.Description
             Get
-                Return "Groups the actions that follow it, so they can be switched on and off together."
+                Return "Marks the actions that follow it in the sequence as one group; the image passes through it as it is."
             End Get
         End Property
 
