@@ -116,6 +116,7 @@ Public Class BatchTests
                         End Sub)
                 App.WaitFor(Function() App.Form.statusLabel.Text = P(If(continueOnError, 145618038, 1305337432)))
                 Threading.Thread.Sleep(500)
+                Assert.Equal(0, App.Run(Function() App.Form.StatusProgressBar.Value))
                 Dim written As String() = Directory.GetFiles(out).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
                 Assert.Equal(If(continueOnError, {"a_good.png", "c_good.png"}, {"a_good.png"}), written)
                 Using picture As Image = Image.FromFile(Path.Combine(out, "a_good.png"))
@@ -129,11 +130,12 @@ Public Class BatchTests
         End Try
     End Sub
 
-    ' The gallery button: images and thumbnails through the sequence, a page per image and the pages of rows x columns.
-    ' Its file names are made of hidden strings: they are what the code makes of the placeholders.
+    ' The gallery button: images and thumbnails through the sequence, a page per image and the pages of rows x columns; a
+    ' file that cannot be decoded gets no entry. Its file names are made of hidden strings: what the code makes of the placeholders.
     <Fact>
     Public Sub Gallery_WritesImagesThumbnailsAndPages()
-        Prepare({MakeImage("a.png", 60, 40, ImageFormat.Png), MakeImage("b.jpg", 50, 50, ImageFormat.Jpeg), MakeImage("c.png", 80, 20, ImageFormat.Png)}, App.Form.btnProcessThreads2, True)
+        File.WriteAllText(Path.Combine(Dir, "d_bad.png"), "not an image")
+        Prepare({MakeImage("a.png", 60, 40, ImageFormat.Png), MakeImage("b.jpg", 50, 50, ImageFormat.Jpeg), MakeImage("c.png", 80, 20, ImageFormat.Png), Path.Combine(Dir, "d_bad.png")}, App.Form.btnProcessThreads2, True)
         Dim folder As String = Path.Combine(Dir, "out") & Path.DirectorySeparatorChar
         Try
             App.Run(Sub()
@@ -162,6 +164,7 @@ Public Class BatchTests
             Assert.Contains(P(1464602360) & "Holiday" & P(1267871659) & "1", page1)
             Assert.True(File.Exists(folder & P(1159463156) & "2" & P(987350345)))
             Assert.False(File.Exists(folder & P(1159463156) & "3" & P(987350345)))
+            Assert.False(File.Exists(folder & P(470240874) & "4" & P(1642092012)))
             Assert.Contains("Files  Complete: 3", App.Run(Function() App.Form.TitleTextBox.Text))
         Finally
             CleanUp()

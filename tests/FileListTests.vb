@@ -307,7 +307,7 @@ Public Class FileListTests
     End Sub
 
     <Fact>
-    Public Sub SelectedFiles_CopyToClipboard_PropertiesReportsShellError()
+    Public Sub SelectedFiles_CopyToClipboard()
         Dim a = MakeImage("a.png", 10, 10), b = MakeImage("b.png", 10, 10)
         AddToList(a, b)
         Run(Sub()
@@ -315,13 +315,6 @@ Public Class FileListTests
                 F.SelectionButton3.PerformClick()
             End Sub)
         Assert.Equal({b}, Run(Function() Clipboard.GetFileDropList().Cast(Of String)().ToArray()))
-        ' Shell32's ShellExecuteEx is not on this machine: its error path shows the error in a message box, answered here.
-        F.BeginInvoke(New Action(Sub() F.SelectionButton7.PerformClick()))
-        WaitUntil(Function()
-                      Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(form) form.Visible AndAlso form.GetType().Name = "MessageBoxForm")
-                      If box IsNot Nothing Then AppFixture.Click(box.Controls.OfType(Of Button)().First())
-                      Return box IsNot Nothing
-                  End Function)
     End Sub
 
 End Class

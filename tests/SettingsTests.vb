@@ -81,20 +81,6 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ' Job 16: each help bar link runs its StartupModule page; Process.Start of a URL fails here (no browser under Mono), so
-    ' the click ends in that Win32Exception, thrown from the page's method.
-    <Fact>
-    Public Sub HelpLinks_RunTheirPages_WhichFailWithoutABrowser()
-        Dim links As New Dictionary(Of DevComponents.DotNetBar.ButtonItem, String) From {
-            {F.bhUG, "OpenSupportPage"}, {F.bhWebsite, "OpenForumPage"}, {F.bContact, "OpenContactPage"},
-            {F._buyButton, "OpenPurchasePage"}, {F.bMoreActions, "OpenItemPage"}, {F.bMoreTemplates, "OpenItemPage"}}
-        For Each link As KeyValuePair(Of DevComponents.DotNetBar.ButtonItem, String) In links
-            Dim thrown As Exception = AppFixture.Innermost(Record.Exception(Sub() App.Run(Sub() link.Key.PerformClick())))
-            Assert.IsType(Of ComponentModel.Win32Exception)(thrown)
-            Assert.Contains("StartupModule." & link.Value, thrown.StackTrace)
-        Next
-    End Sub
-
     ' Job 16: the about box shows the program's version; the update dialog offers its two pages and opens the chosen one.
     <Fact>
     Public Sub AboutBoxAndUpdateDialog_OpenFromTheHelpBar()

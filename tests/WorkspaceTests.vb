@@ -15,8 +15,10 @@ Public Class WorkspaceTests
         Assert.NotNull(ӟ.AppState.DefaultEncoder)
         Assert.Contains(ӟ.AppState.ActionTypes.Values, Function(type) type Is GetType(Actions.Layers.Layer))
         Dim galleryNames As List(Of String) = App.Run(Function() App.Form.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(item) item.Text).ToList())
-        Assert.True(galleryNames.Count >= 2)
-        Assert.True(App.Run(Function() App.Form.EleventhComboBox.Items.Count) > 1)
+        ' The built-in actions and the one the test assembly (beside App.exe, so loaded as a plug-in) holds.
+        Assert.Equal({"Layer", "Resize", "Widen"}, galleryNames)
+        ' The list's first entry, then the built-in codec's six encoders (all images, BMP, PNG, GIF, JPEG, TIFF).
+        Assert.Equal(7, App.Run(Function() App.Form.EleventhComboBox.Items.Count))
         Assert.True(App.NoticeAnswered)
         Assert.False(App.Run(Function() Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().Any(Function(notice) notice.Visible)))
         Assert.Contains(App.TipAtStart, App.FirstTabTips)

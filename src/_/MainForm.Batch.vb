@@ -64,7 +64,7 @@ Partial Public Class MainForm
         Dim index As Integer = Threading.Interlocked.Increment(nextIndex)
         Do While index < totalFiles AndAlso Not isStopping
             If Not ProcessBatchFile(index, AppState._ೈ(GetItemIndex(index))) AndAlso Not AppState.ShowFileNames Then ToggleThreadAffinity()
-            UpdateProgress()
+            Invoke(New MethodInvoker(Sub() If Not isStopping Then UpdateProgress()))
             index = Threading.Interlocked.Increment(nextIndex)
         Loop
         If Threading.Interlocked.Decrement(activeThreads) = 0 AndAlso Not isStopping Then Invoke(New MethodInvoker(AddressOf ReportFinished))

@@ -85,7 +85,7 @@ Partial Public Class MainForm
     End Sub
 
     ' Closing stops the scan and the processing threads and keeps the settings.
-    Private Sub OnFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub OnWindowClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         If FileScanner.IsBusy Then FileScanner.CancelAsync()
         If workerThreads IsNot Nothing Then
             For Each worker As Threading.Thread In workerThreads

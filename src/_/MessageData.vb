@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 
 Namespace ӟ
 
-    ' The lParam block AppState.SendMessage passes to a window and reads back; no caller sends one yet.
+    ' The lParam block that AppState.SendMessage passes to a window and reads back.
     <StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)>
     Public Class MessageData
     End Class

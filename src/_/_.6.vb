@@ -192,12 +192,6 @@ Partial Public Class MainForm
         Result.Label = AppState.NamesById(i)
         Result.Rank = index
 
-        System.Threading.Thread.BeginThreadAffinity()
-
-        SyncLock sortKeys : sortKeys.Add(Result) : End SyncLock
-
-        System.Threading.Thread.EndThreadAffinity()
-
         UpdateProgress()
 
         Try
@@ -272,6 +266,7 @@ Partial Public Class MainForm
 
             System.Threading.Thread.BeginThreadAffinity()
             System.Threading.Interlocked.Increment(savedCount)
+            SyncLock sortKeys : sortKeys.Add(Result) : End SyncLock
             System.Threading.Thread.EndThreadAffinity()
 
         End If
