@@ -19,7 +19,7 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Sub [Select]()
+        Private Sub [Select]()
             Dim ribbon As RibbonControl = TryCast(HostControl?.Parent, RibbonControl)
             If ribbon IsNot Nothing Then ribbon.SelectedRibbonTabItem = Me
         End Sub
