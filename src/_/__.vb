@@ -89,6 +89,7 @@ Partial Public Class MainForm
         Dim itemGroup As Integer = -1
         Dim itemCount As Integer = -1
         Dim batchCount As Integer = 0
+        Me.fileListView.BeginUpdate()
         Me.fileListView.Groups.Clear()
         Me.groupKeys.Clear()
         Dim file As FileInfo
@@ -134,6 +135,7 @@ Partial Public Class MainForm
             End Select
             item.Group = Me.fileListView.Groups(itemGroup)
         Next
+        Me.fileListView.EndUpdate()
         Me.OnFilesLoaded()
         Me.SetBusyState(False)
     End Sub
