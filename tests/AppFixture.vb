@@ -13,6 +13,8 @@ Public Class AppFixture
     Public TipAtStart As String
 
     Public Sub New()
+        ' A native (not .NET) library beside the program, where the start looks for plug-ins; it passes over it.
+        IO.File.Copy("/usr/lib/libMonoPosixHelper.so", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "native.dll"), True)
         Dim ready As New ManualResetEvent(False)
         Dim ui As New Thread(Sub()
                                  Dim notice As New System.Windows.Forms.Timer With {.Interval = 300}

@@ -237,6 +237,10 @@ Public Class FileListTests
         Dim tip As String = Run(Function() CType(FormField("tooltipInfos"), Dictionary(Of String, DevComponents.DotNetBar.SuperTooltipInfo))(a).BodyText)
         If tipsOff Then Run(Sub() F.btnLinkImages.PerformClick())
         Assert.Contains("Directory: " & Folder, tip)
+        ' A thumbnail padded to a square is filled with the colour it is given.
+        Using padded As Image = ImageHelpers.PadImage(New Bitmap(40, 20), 30, 30, Color.Red)
+            Assert.Equal(Color.Red.ToArgb(), CType(padded, Bitmap).GetPixel(15, 1).ToArgb())
+        End Using
     End Sub
 
     <Fact>
@@ -294,6 +298,7 @@ Public Class FileListTests
                        Run(command)
                        Return Selected()
                    End Function
+        Assert.Equal({0}, find(Sub() F.btnFindNext.PerformClick()))
         Assert.Equal({1}, find(Sub() F.btnFindNext.PerformClick()))
         Assert.Equal({0}, find(Sub() F.btnFilter.PerformClick()))
         Assert.Equal({1}, find(Sub() RaiseOn(F.txtSearch.TextBox, "OnKeyDown", New KeyEventArgs(Keys.Enter))))

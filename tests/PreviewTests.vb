@@ -76,7 +76,7 @@ Public Class PreviewTests
         Public Event OptionsChanged() Implements Actions.IAction.OptionsChanged
         Public ReadOnly Property Name As String = "Widen" Implements Actions.IAction.Name
         Public ReadOnly Property Description As String = "" Implements Actions.IAction.Description
-        Public ReadOnly Property Category As String = "Test" Implements Actions.IAction.Category
+        Public Overridable ReadOnly Property Category As String = "Test" Implements Actions.IAction.Category
         Public ReadOnly Property DisplayIcon As Image Implements Actions.IAction.DisplayIcon
         Public ReadOnly Property HasOptions As Boolean Implements Actions.IAction.HasOptions
         Public Property Options As Object Implements Actions.IAction.Options
@@ -90,6 +90,12 @@ Public Class PreviewTests
         Public Sub Change()
             RaiseEvent OptionsChanged()
         End Sub
+    End Class
+
+    ' An action of the same name in another category.
+    Private Class OtherWidenAction
+        Inherits WidenAction
+        Public Overrides ReadOnly Property Category As String = "Other"
     End Class
 
     <Fact>
@@ -233,6 +239,34 @@ Public Class PreviewTests
         Finally
             Reset()
         End Try
+    End Sub
+
+    ' A transition ends with the effect it started with, drawing the image from the corners in; disposed while it runs, it stops.
+    <Fact>
+    Public Sub Transition_KeepsItsEffectToTheEnd_AndStopsWhenDisposed()
+        Dim ends As Integer
+        Dim picture As New Bitmap(40, 30)
+        Using g As Graphics = Graphics.FromImage(picture)
+            g.Clear(Color.SteelBlue)
+        End Using
+        Dim window As ӟ.PreviewForm = Nothing, transition As ӟ.ImageTransitionControl = Nothing
+        App.Run(Sub()
+                    window = New ӟ.PreviewForm()
+                    transition = New ӟ.ImageTransitionControl(picture, window, "", 5)
+                    AddHandler transition.Completed, Sub() ends += 1
+                    transition.Start(ӟ.ImageTransitionControl.TipoEfecto.Circulo_Cerrar)
+                    transition.Start(ӟ.ImageTransitionControl.TipoEfecto.Zoom_Centro)
+                    Assert.Equal(ӟ.ImageTransitionControl.TipoEfecto.Circulo_Cerrar, transition.Effect)
+                End Sub)
+        App.WaitFor(Function() ends = 1)
+        Assert.Equal(Color.SteelBlue.ToArgb(), App.Run(Function() CType(window.Canvas, Bitmap).GetPixel(0, 0).ToArgb()))
+        App.Run(Sub()
+                    transition.Start()
+                    transition.Dispose()
+                End Sub)
+        Threading.Thread.Sleep(600)
+        Assert.Equal(1, App.Run(Function() ends))
+        App.Run(Sub() window.Dispose())
     End Sub
 
     ' Needs two files; each image comes in by a transition that completes; keys step, change the speed and close.

@@ -98,6 +98,14 @@ Public Class SettingsTests
         Assert.Equal(2, items)
         Assert.IsType(Of ComponentModel.Win32Exception)(thrown)
         Assert.Contains("StartupModule.OpenDownloadPage", thrown.StackTrace)
+        ' With no items (the setter takes Nothing) the dialog still shows and closes.
+        App.Run(Sub()
+                    Using dialog As New UI.UpdateDialog()
+                        dialog.Items = Nothing
+                        dialog.Show()
+                        dialog.Close()
+                    End Using
+                End Sub)
     End Sub
 
     ' Job 17: an unhandled error goes to ErrorReporter.SendErrorReport, which posts its report to the report server that the
@@ -117,10 +125,10 @@ Public Class SettingsTests
             Dim handler As MethodInfo = GetType(My.MyApplication).GetMethod("ReportUnhandledError", BindingFlags.NonPublic Or BindingFlags.Instance)
             handler.Invoke(My.MyProject.Application, {Nothing, New ApplicationServices.UnhandledExceptionEventArgs(True, unhandled)})
             Dim report As String = Assert.Single(listener.Reports)
-            Assert.Contains("Location: " & unhandled.TargetSite.Name & "Event: " & unhandled.Source & "Message: " & unhandled.StackTrace, report)
-            Assert.Matches("CID: [0-9A-F]{20}OS_Full: ", report)
+            Assert.Contains("Location: " & unhandled.TargetSite.Name & vbCrLf & "Event: " & unhandled.Source & vbCrLf & "Message: " & unhandled.StackTrace & vbCrLf, report)
+            Assert.Matches("CID: [0-9A-F]{20}\r\nOS_Full: ", report)
             Dim info As New Devices.ComputerInfo
-            Assert.Contains("OS_Full: " & info.OSFullName & "OS_Ver: " & info.OSVersion & "Physical_Mem: ", report)
+            Assert.Contains("OS_Full: " & info.OSFullName & vbCrLf & "OS_Ver: " & info.OSVersion & vbCrLf & "Physical_Mem: ", report)
         Finally
             listener.Stop()
         End Try

@@ -15,8 +15,9 @@ Public Class WorkspaceTests
         Assert.NotNull(ӟ.AppState.DefaultEncoder)
         Assert.Contains(ӟ.AppState.ActionTypes.Values, Function(type) type Is GetType(Actions.Layers.Layer))
         Dim galleryNames As List(Of String) = App.Run(Function() App.Form.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(item) item.Text).ToList())
-        ' The built-in actions and the one the test assembly (beside App.exe, so loaded as a plug-in) holds.
-        Assert.Equal({"Layer", "Resize", "Widen"}, galleryNames)
+        ' The built-in actions and the two of one name in two categories that the test assembly (beside App.exe, so loaded as a
+        ' plug-in) holds, in the order of their categories.
+        Assert.Equal({"Layer", "Widen", "Resize", "Widen"}, galleryNames)
         ' The list's first entry, then the built-in codec's six encoders (all images, BMP, PNG, GIF, JPEG, TIFF).
         Assert.Equal(7, App.Run(Function() App.Form.EleventhComboBox.Items.Count))
         Assert.True(App.NoticeAnswered)

@@ -162,6 +162,8 @@ Namespace Controls
                     Else
                         If Value = LinkState.On Then
                             NativeMethods.SendMessage(Me.Handle, 5644UI, 0, 1)
+                        Else
+                            NativeMethods.SendMessage(Me.Handle, 5644UI, 0, 0)
                         End If
                     End If
                     _CommandLinkButtonType = Value
@@ -197,13 +199,15 @@ Namespace Controls
                             Me.titleLabel.ForeColor = _CommandLinkForeColorMouseOver
                             Me.subtitleLabel.ForeColor = _CommandLinkForeColorMouseOver
                             If Me.State = LinkState.Off Then
+                                Me.iconBox.Image.Dispose()
                                 Me.iconBox.Image = New Bitmap(Me.GetType, "LinkStyle-topline.png")
                             End If
                         Else
                             Me.titleLabel.ForeColor = _CommandLinkForeColor
                             Me.subtitleLabel.ForeColor = _CommandLinkForeColor
                             If Me.State = LinkState.Off Then
-                                Me.iconBox.Image = New Bitmap(Me.GetType, "LinkStyle-topline.png")
+                                Me.iconBox.Image.Dispose()
+                                Me.iconBox.Image = New Bitmap(Me.GetType, "LinkStyle.png")
                             End If
                         End If
                         Me.Invalidate()
@@ -274,7 +278,9 @@ Namespace Controls
                     e.Graphics.FillRectangle(fillBrush, Me.ClientRectangle)
                     fillBrush.Dispose()
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), Me.ClientRectangle)
+                    Using backBrush As New SolidBrush(Me.BackColor)
+                        e.Graphics.FillRectangle(backBrush, Me.ClientRectangle)
+                    End Using
                 End If
 
                 'Draw the Lines

@@ -66,7 +66,7 @@ Module StartupModule
     End Sub
 
     Friend Sub OpenSupportPage()
-        Process.Start("http://www.batchimageprocessor.com/help/main.html" & GetBaseUrl())
+        Process.Start("http://www.batchimageprocessor.com/help/main.html" & "?rlang=" & GetBaseUrl())
     End Sub
 
     Friend Function GetBaseUrl() As String
@@ -78,7 +78,7 @@ Module StartupModule
     End Sub
 
     Friend Sub OpenStartupFolder()
-        Process.Start("splash.exe " & Application.StartupPath & "\Update.exe")
+        Process.Start("splash.exe", Application.StartupPath & "\Update.exe")
     End Sub
 
     Friend Sub ShowStatusMessage(ByVal message As String)
@@ -90,7 +90,7 @@ Module StartupModule
     End Sub
 
     Friend Sub OpenItemPage(ByVal i As Integer)
-        Process.Start("http://www.batchimageprocessor.com/tasks/click.html?c=" & i & "&rlang=")
+        Process.Start("http://www.batchimageprocessor.com/tasks/click.html?c=" & i & "&rlang=" & GetBaseUrl())
     End Sub
 
     Friend Sub OpenDownloadPage()

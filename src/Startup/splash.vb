@@ -8,7 +8,7 @@ Public Class Splash
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 
-        led.Text = "version "
+        led.Text = "version " & My.Application.Info.Version.Major
 
     End Sub
 

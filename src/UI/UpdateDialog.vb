@@ -10,6 +10,7 @@ Public Class UpdateDialog
     ' Methods
     Public Sub New()
         InitializeComponent()
+        AddHandler ButtonPanel.Paint, AddressOf ButtonPanel_Paint
         _items = New List(Of Controls.CommandLinkButton)()
         Me._selectedItem = Nothing
 
@@ -54,13 +55,12 @@ Public Class UpdateDialog
         End Get
 
         Set(ByVal value As List(Of Controls.CommandLinkButton))
-            While (Me._items.Count > 0)
-                RemoveHandler Me._items(0).CustomClick, AddressOf Item_CustomClick
-                Me.Controls.Remove(Me._items(0))
-                Me._items.RemoveAt(0)
-            End While
+            For Each usc As Controls.CommandLinkButton In Me._items
+                RemoveHandler usc.CustomClick, AddressOf Item_CustomClick
+                Me.Controls.Remove(usc)
+            Next
 
-            Me._items = value
+            Me._items = If(value, New List(Of Controls.CommandLinkButton)())
             If (Me._items Is Nothing = False) Then
                 If (Me._items.Count > 0) Then
                     Dim location As Point = New Point(16, 100)

@@ -112,7 +112,7 @@ Namespace ӟ
         End Sub
 
         Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
-            DoClose()
+            Me.Hide()
         End Sub
 
         Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click

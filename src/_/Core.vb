@@ -289,6 +289,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RevertToSnapshot(ByVal index As Integer)
+        Dim livePreview As Boolean = AppState.PreviewSettings.LivePreview
         AppState.PreviewSettings.LivePreview = False
         isLoading = True
         editIndex = -1
@@ -307,7 +308,7 @@ Partial Public Class MainForm
         ShowOptionsPage(irFilter.OptionsPage, irFilter.Name)
 
         RefreshPreview(False)
-        AppState.PreviewSettings.LivePreview = True
+        AppState.PreviewSettings.LivePreview = livePreview
     End Sub
 
     Private Sub CreateSnapshot()

@@ -65,34 +65,34 @@ Namespace ӟ
             errorNumber = 0
 
             'Main Error Info
-            report = report & Helpers.StringLookup.UnpackString("", 2082867387) & CStr(errorNumber)
-            report = report & Helpers.StringLookup.UnpackString("", 464946227) & CStr(version.Major)
-            report = report & Helpers.StringLookup.UnpackString("", 2008144490) & CStr(version.Minor)
+            report = report & Helpers.StringLookup.UnpackString("", 2082867387) & CStr(errorNumber) & vbCrLf
+            report = report & Helpers.StringLookup.UnpackString("", 464946227) & CStr(version.Major) & vbCrLf
+            report = report & Helpers.StringLookup.UnpackString("", 2008144490) & CStr(version.Minor) & vbCrLf
             report = report & "AppRelease: " & "SELVEMEXApplication_" & version.Build
-            report = report & "_revision" & version.Revision
-            report = report & Helpers.StringLookup.UnpackString("", 1791277217) & ex.GetType().ToString
-            report = report & Helpers.StringLookup.UnpackString("", 49592577) & ex.Message
+            report = report & "_revision" & version.Revision & vbCrLf
+            report = report & Helpers.StringLookup.UnpackString("", 1791277217) & ex.GetType().ToString & vbCrLf
+            report = report & Helpers.StringLookup.UnpackString("", 49592577) & ex.Message & vbCrLf
 
             'Error Info
-            report = report & "Location: " & ex.TargetSite.Name
-            report = report & "Event: " & ex.Source
-            report = report & "Message: " & ex.StackTrace
+            report = report & "Location: " & ex.TargetSite?.Name & vbCrLf
+            report = report & "Event: " & ex.Source & vbCrLf
+            report = report & "Message: " & ex.StackTrace & vbCrLf
             If Not innerEx Is Nothing Then
-                report = report & "ExEventType: " & innerEx.GetType().ToString
-                report = report & "ExMessage: " & innerEx.Message
-                report = report & "ExLocation: " & innerEx.TargetSite.Name
-                report = report & "ExEvent: " & innerEx.Source
-                report = report & "ExMessage: " & innerEx.StackTrace
+                report = report & "ExEventType: " & innerEx.GetType().ToString & vbCrLf
+                report = report & "ExMessage: " & innerEx.Message & vbCrLf
+                report = report & "ExLocation: " & innerEx.TargetSite?.Name & vbCrLf
+                report = report & "ExEvent: " & innerEx.Source & vbCrLf
+                report = report & "ExMessage: " & innerEx.StackTrace & vbCrLf
             End If
 
             'User Info
-            report = report & "CID: " & GetComputerId()
+            report = report & "CID: " & GetComputerId() & vbCrLf
 
             'Environ Info
-            report = report & "OS_Full: " & My.Computer.Info.OSFullName
-            report = report & "OS_Ver: " & My.Computer.Info.OSVersion
-            report = report & "Physical_Mem: " & CStr(System.Convert.ToInt64(System.Convert.ToDecimal(My.Computer.Info.AvailablePhysicalMemory)))
-            report = report & "CLR_Version: " & Environment.Version.ToString
+            report = report & "OS_Full: " & My.Computer.Info.OSFullName & vbCrLf
+            report = report & "OS_Ver: " & My.Computer.Info.OSVersion & vbCrLf
+            report = report & "Physical_Mem: " & CStr(System.Convert.ToInt64(System.Convert.ToDecimal(My.Computer.Info.AvailablePhysicalMemory))) & vbCrLf
+            report = report & "CLR_Version: " & Environment.Version.ToString & vbCrLf
 
             req = CType(System.Net.WebRequest.Create(My.Settings.ErrorReportUrl), HttpWebRequest)
 

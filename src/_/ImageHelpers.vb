@@ -79,6 +79,7 @@ AddBorders:
         tmpFinal.DrawImage(tmpSalida, CInt((intAncho - tmpSalida.Width) / 2), CInt((intAlto - tmpSalida.Height) / 2), tmpSalida.Width, tmpSalida.Height)
         tmpFinal.Flush()
         tmpFinal.Dispose()
+        tmpSalida.Dispose()
         Return tmpAuxImage
     End Function
 
@@ -106,6 +107,8 @@ AddBorders:
         tmpFinal.Clear(Drawing.Color.White)
         tmpFinal.DrawImage(tmpSalida, CInt((intAncho - tmpSalida.Width) / 2), CInt((intAlto - tmpSalida.Height) / 2), tmpSalida.Width, tmpSalida.Height)
         tmpFinal.Flush()
+        tmpFinal.Dispose()
+        tmpSalida.Dispose()
         Return tmpAuxImage
     End Function
 
@@ -176,6 +179,7 @@ AddBorders:
 
         bmpFinal = New Bitmap(intAncho, intAlto, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim grfhImg As Graphics = Graphics.FromImage(bmpFinal)
+        grfhImg.Clear(colFondo)
         Dim intPaste As Integer = intAlto
         Dim intPaste2 As Integer = intAncho
 
@@ -192,6 +196,7 @@ AddBorders:
 
         grfhImg.DrawImage(ampFoto, intLeft, intTop, intPaste2, intPaste)
         grfhImg.DrawRectangle(_TransPen, 0, 0, bmpFinal.Width - 1, bmpFinal.Height - 1)
+        grfhImg.Dispose()
 
         Return bmpFinal
     End Function

@@ -115,7 +115,7 @@ Implements IDisposable
 
         If boolObjetoDisposed = False Then
 
-            efeCurrent = EfectoNuevo
+            Effect = EfectoNuevo
 
             Comenzar()
 
@@ -212,6 +212,7 @@ Implements IDisposable
 
         Dim bmt As New Bitmap(imgOriginal)
         brushOriginal = New TextureBrush(bmt)
+        bmt.Dispose()
 
     End Sub
 
@@ -413,6 +414,9 @@ Implements IDisposable
             If intContador > 0 Then
                 graphCanvas.FillRegion(brushOriginal, regionAnillo)
             End If
+            regionAnillo.Dispose()
+            pathActual.Dispose()
+            pathAnterior.Dispose()
 
             controlCurrent.Refresh()
 
@@ -1012,6 +1016,7 @@ Implements IDisposable
                 imgOriginal = value
                 dblAnchoImagen = imgOriginal.Width
                 dblAltoImagen = imgOriginal.Height
+                If Not (imgCanvas Is Nothing) Then imgCanvas.Dispose()
                 imgCanvas = New Bitmap(CInt(dblAnchoImagen), CInt(dblAltoImagen), Imaging.PixelFormat.Format32bppArgb)
             Catch ex As Exception When value Is Nothing
                 Throw New NullReferenceException(Helpers.StringLookup.UnpackString("", 744379807))
@@ -1030,6 +1035,13 @@ Implements IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
 
         If boolObjetoDisposed = False Then
+
+            tmrEfecto.Dispose()
+
+            If boolEfectoActivo = True Then
+                graphCanvas.Dispose()
+                If Not (brushOriginal Is Nothing) Then brushOriginal.Dispose()
+            End If
 
             If Not (imgOriginal Is Nothing) Then
                 imgOriginal.Dispose()

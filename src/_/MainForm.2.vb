@@ -368,6 +368,7 @@ Namespace ӟ
 					End If
 					currentline = sr.ReadLine
 					loadedstring = Split(currentline, X("FB6F1F15"))
+					If loadedstring.Length < 2 Then Continue Do
 					imagePath = loadedstring(0)
 					imageName = loadedstring(1)
 					If IO.File.Exists(imagePath) Then

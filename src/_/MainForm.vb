@@ -19,7 +19,12 @@ Namespace ӟ
 
                     If DLLFile.Contains(Helpers.StringLookup.UnpackString("", 633217758)) Then Continue For
 
-                    Dim DecoderAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(DLLFile)
+                    Dim DecoderAssembly As System.Reflection.Assembly
+                    Try
+                        DecoderAssembly = System.Reflection.Assembly.LoadFrom(DLLFile)
+                    Catch ex As BadImageFormatException
+                        Continue For
+                    End Try
 
                     For Each DecoderType As Type In DecoderAssembly.GetTypes
 
@@ -37,7 +42,7 @@ Namespace ӟ
                                     msgStr = Helpers.StringLookup.UnpackString("", 468801376) & ex.InnerException.Message
                                 End If
 
-                                MessageBox.Show(Helpers.StringLookup.UnpackString("", 1823302354) & DecoderType.Name & Helpers.StringLookup.UnpackString("", 1625868830) & DecoderType.Assembly.Location & Helpers.StringLookup.UnpackString("", 1072101332) & CType(DecoderType.Assembly.GetCustomAttributes(GetType(System.Reflection.AssemblyCompanyAttribute), False)(0), System.Reflection.AssemblyCompanyAttribute).Company & Helpers.StringLookup.UnpackString("", 1485096786) & ex.Message & msgStr, Helpers.StringLookup.UnpackString("", 810033565), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                                MessageBox.Show(Helpers.StringLookup.UnpackString("", 1823302354) & DecoderType.Name & Helpers.StringLookup.UnpackString("", 1625868830) & DecoderType.Assembly.Location & Helpers.StringLookup.UnpackString("", 1072101332) & CType(DecoderType.Assembly.GetCustomAttributes(GetType(System.Reflection.AssemblyCompanyAttribute), False).FirstOrDefault(), System.Reflection.AssemblyCompanyAttribute)?.Company & Helpers.StringLookup.UnpackString("", 1485096786) & ex.Message & msgStr, Helpers.StringLookup.UnpackString("", 810033565), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             End Try
 
                             If Not error_ Then
@@ -78,7 +83,12 @@ Namespace ӟ
 
                 If ScriptFile.Contains(Helpers.StringLookup.UnpackString("", 1362034505)) Then Continue For
 
-                Dim execIa As Reflection.Assembly = Reflection.Assembly.LoadFrom(ScriptFile)
+                Dim execIa As Reflection.Assembly
+                Try
+                    execIa = Reflection.Assembly.LoadFrom(ScriptFile)
+                Catch ex As BadImageFormatException
+                    Continue For
+                End Try
 
                 For Each execIatype As Type In execIa.GetTypes
 
@@ -99,7 +109,7 @@ Namespace ӟ
                             msgStr = Helpers.StringLookup.UnpackString("", 77510655) & ex.InnerException.Message
                         End If
 
-                        MessageBox.Show("can't load '" & execIatype.Name & "'" & vbCrLf & "from '" & execIatype.Assembly.Location & "'" & vbCrLf & "by '" & CType(execIatype.Assembly.GetCustomAttributes(GetType(System.Reflection.AssemblyCompanyAttribute), False)(0), System.Reflection.AssemblyCompanyAttribute).Company & "'." & vbCrLf & ex.Message & msgStr, "Error during action load", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        MessageBox.Show("can't load '" & execIatype.Name & "'" & vbCrLf & "from '" & execIatype.Assembly.Location & "'" & vbCrLf & "by '" & CType(execIatype.Assembly.GetCustomAttributes(GetType(System.Reflection.AssemblyCompanyAttribute), False).FirstOrDefault(), System.Reflection.AssemblyCompanyAttribute)?.Company & "'." & vbCrLf & ex.Message & msgStr, "Error during action load", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End Try
 
                     If error_ Then Continue For
@@ -121,7 +131,7 @@ Namespace ӟ
 
                     If Not ActionList.ContainsKey(IAction_Name) Then
                         ActionList.Add(IAction_Name, entry)
-                        NameCount.Add(IAction_Name, 1)
+                        If Not NameCount.ContainsKey(IAction_Name) Then NameCount.Add(IAction_Name, 1)
                     Else
                         ActionList.Add(IAction_Name & CStr(NameCount(IAction_Name) + 1), entry)
                         NameCount(IAction_Name) += 1
@@ -154,7 +164,7 @@ Namespace ӟ
                     End If
 
                     'create new galleryitem onder categorie
-                    Dim Gallery_Item As New ButtonItem("Action" & CStr(FilterCount), "")
+                    Dim Gallery_Item As New ButtonItem("Action" & CStr(IAction_.Value.Id), "")
                     With Gallery_Item
                         .Style = eDotNetBarStyle.Office2007
                         .Image = _IAction.DisplayIcon

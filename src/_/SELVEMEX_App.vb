@@ -178,6 +178,7 @@ Partial Public Class MainForm
         If thumbnailCache.ContainsKey(StepIndex) = False Then
             thumbnailCache.Add(StepIndex, CType(ByrefTarget.Clone, Image))
         Else
+            thumbnailCache(StepIndex).Dispose()
             thumbnailCache(StepIndex) = CType(ByrefTarget.Clone, Image)
         End If
         StatusProgressBar.Value = CInt(((100 * (StepIndex + 1)) / StepCount))
@@ -331,6 +332,7 @@ Partial Public Class MainForm
             Dim SaveBitmap As Bitmap = CType(LeftImageView.Image.Clone, Bitmap)
             CodecHelper.NormalizeImage(SaveBitmap)
             TargetEncoder.Encoder.Encode(TargetFile, CodecHelper.CreateEncoderOptions(TargetEncoder.Encoder, SaveBitmap))
+            SaveBitmap.Dispose()
         End If
     End Sub
     ''' <summary>

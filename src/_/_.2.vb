@@ -47,7 +47,9 @@ Partial Public Class MainForm
                 e.Graphics.DrawLine(MouseUpPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
                 e.Graphics.DrawLine(MouseUpPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
-                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(246, 251, 253), Color.FromArgb(213, 239, 252), Drawing2D.LinearGradientMode.Vertical), r)
+                Using gradient As New Drawing2D.LinearGradientBrush(r, Color.FromArgb(246, 251, 253), Color.FromArgb(213, 239, 252), Drawing2D.LinearGradientMode.Vertical)
+                    e.Graphics.FillRectangle(gradient, r)
+                End Using
             End If
             If (e.State And ListViewItemStates.Hot) <> 0 And Not e.Item.Selected Then
                 e.Graphics.DrawLine(MouseOverPen, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
@@ -55,7 +57,9 @@ Partial Public Class MainForm
                 e.Graphics.DrawLine(MouseOverPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
                 e.Graphics.DrawLine(MouseOverPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
-                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(245, 250, 253), Color.FromArgb(232, 245, 253), Drawing2D.LinearGradientMode.Vertical), r)
+                Using gradient As New Drawing2D.LinearGradientBrush(r, Color.FromArgb(245, 250, 253), Color.FromArgb(232, 245, 253), Drawing2D.LinearGradientMode.Vertical)
+                    e.Graphics.FillRectangle(gradient, r)
+                End Using
             End If
             If (e.State And ListViewItemStates.Hot) <> 0 And e.Item.Selected Then
                 e.Graphics.DrawLine(MouseDownPen, e.Bounds.X + 3, e.Bounds.Y, e.Bounds.Right - 3, e.Bounds.Y) 'Oberer Rahmen
@@ -63,7 +67,9 @@ Partial Public Class MainForm
                 e.Graphics.DrawLine(MouseDownPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
                 e.Graphics.DrawLine(MouseDownPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
-                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(242, 249, 253), Color.FromArgb(197, 232, 250), Drawing2D.LinearGradientMode.Vertical), r)
+                Using gradient As New Drawing2D.LinearGradientBrush(r, Color.FromArgb(242, 249, 253), Color.FromArgb(197, 232, 250), Drawing2D.LinearGradientMode.Vertical)
+                    e.Graphics.FillRectangle(gradient, r)
+                End Using
             End If
         Else
             If e.Item.Selected Then
@@ -72,7 +78,9 @@ Partial Public Class MainForm
                 e.Graphics.DrawLine(StandardPen, e.Bounds.X + 3, e.Bounds.Bottom - 4, e.Bounds.Right - 3, e.Bounds.Bottom - 4) 'Unterer Rahmen
                 e.Graphics.DrawLine(StandardPen, e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.X + 1, e.Bounds.Bottom - 6) 'Linker Strich
                 Dim r As New RectangleF(e.Bounds.X + 2, e.Bounds.Y + 1, e.Bounds.Width - 3, e.Bounds.Height - 5)
-                e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(r, Color.FromArgb(248, 248, 248), Color.FromArgb(229, 229, 229), Drawing2D.LinearGradientMode.Vertical), r)
+                Using gradient As New Drawing2D.LinearGradientBrush(r, Color.FromArgb(248, 248, 248), Color.FromArgb(229, 229, 229), Drawing2D.LinearGradientMode.Vertical)
+                    e.Graphics.FillRectangle(gradient, r)
+                End Using
             End If
         End If
 
@@ -110,13 +118,13 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub RefreshCommandStates(ByVal sender As Object) Handles txtSearch.InputTextChanged
-        progressTotal = 0
+        progressTotal = -1
         btnFindNext.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "")
         btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
     End Sub
 
     Private Sub OnSearchTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
-        progressTotal = 0
+        progressTotal = -1
         btnFindNext.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "")
         btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
     End Sub
@@ -290,7 +298,7 @@ Partial Public Class MainForm
         fileListView.View = View.Tile
         If fileListView.Items.Count > 0 Then
             fileListView.EnsureVisible(index)
-            visibleIndex = fileListView.GetItemAt(10, 30).Index
+            visibleIndex = If(fileListView.GetItemAt(10, 30)?.Index, index)
             target = index + (index - visibleIndex)
             If target > fileListView.Items.Count - 1 Then
                 newTop = fileListView.Items.Count - 1

@@ -86,6 +86,9 @@ Namespace ӟ
 
         Private Sub ShowOptionsPage(ByVal page As UserControl, ByVal title As String)
             SidePanel.SuspendLayout()
+            For Each lbl As Label In ContentPanel.Controls.OfType(Of Label)().ToList()
+                lbl.Dispose()
+            Next
             ContentPanel.Controls.Clear()
             If title = "" Then
                 SidePanel.TitleText = String.Intern(StringLookup.UnpackString("", 1071002996))
@@ -194,7 +197,7 @@ Namespace ӟ
 
         Private Sub ShowRowContextMenu(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles ItemsDataGrid.CellMouseDown
             If e.RowIndex > -1 AndAlso e.Button = MouseButtons.Right Then
-                ItemsDataGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Selected = True
+                ItemsDataGrid.Rows(e.RowIndex).Cells(Math.Max(e.ColumnIndex, 0)).Selected = True
                 actionIndex = e.RowIndex
                 ToolsButton.Popup(ItemsDataGrid.PointToScreen(e.Location))
             End If

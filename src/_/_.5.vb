@@ -93,7 +93,7 @@ Partial Public Class MainForm
             retryCount = retryCount - 1
         End If
 
-        If retryCount < 0 Then retryCount = 0
+        If retryCount < 0 Then retryCount = fileListView.Items.Count - 1
 
     End Sub
 
@@ -284,10 +284,13 @@ Partial Public Class MainForm
             Select Case fileListView.SelectedItems.Count
                 Case 0
                     InfoPanel.TitleText = String.Intern(StringLookup.UnpackString("", 661747933))
+                    If ImageBox.Image IsNot Nothing Then ImageBox.Image.Dispose()
                     ImageBox.Image = Nothing
                 Case 1
                     Dim fileInfo As FileInfo = AppState.Files(CInt(fileListView.SelectedItems(0).Tag))
                     InfoPanel.TitleText = fileInfo.Name
+                    If ImageBox.Image IsNot Nothing Then ImageBox.Image.Dispose()
+                    ImageBox.Image = Nothing
                     ImageBox.Image = CodecRegistry.GetDecoder(fileInfo.Extension).Decoder.Decode(fileInfo.FullName)
 
             End Select

@@ -254,11 +254,15 @@ Partial Public Class MainForm
         Try
 
             Saved = Encoder.Encoder.Encode(SaveFilename, CodecHelper.CreateEncoderOptions(Encoder.Encoder, workImage))
-            Saved = Encoder2.Encoder.Encode(SaveFilename2, CodecHelper.CreateEncoderOptions(Encoder2.Encoder, newimage))
+            Saved = Encoder2.Encoder.Encode(SaveFilename2, CodecHelper.CreateEncoderOptions(Encoder2.Encoder, newimage)) And Saved
 
         Catch
 
             GoTo OutputFileError
+
+        Finally
+
+            newimage.Dispose()
 
         End Try
 
@@ -273,8 +277,10 @@ Partial Public Class MainForm
 
     OutputFileError:
 
+        If BitmapOriginal IsNot Nothing Then BitmapOriginal.Dispose()
         BitmapOriginal = Nothing
 
+        If workImage IsNot Nothing Then workImage.Dispose()
         workImage = Nothing
 
         GoTo Inc1

@@ -257,6 +257,7 @@ Partial Public Class MainForm
                     thumbnail = ImageHelpers.PadImage(decodedImage, 180, 180, Color.Transparent)
                 Catch ex As Exception
                 End Try
+                If thumbnail IsNot decodedImage Then decodedImage.Dispose()
             Else
                 thumbnail = Me.defaultImage
             End If
@@ -376,7 +377,7 @@ Partial Public Class MainForm
             End If
         Next
         If Not match Is Nothing Then
-            Me.fileListView.Items(Me.progressTotal).Selected = False
+            If Me.progressTotal > -1 Then Me.fileListView.Items(Me.progressTotal).Selected = False
             Me.progressTotal = match.Index
             match.Selected = True
             Me.fileListView.EnsureVisible(Me.progressTotal)
