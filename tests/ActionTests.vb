@@ -2,7 +2,7 @@
 <Collection("app")>
 Public Class ActionTests
 
-    Private ReadOnly App As AppFixture, F As ӟ.MainForm
+    Private ReadOnly App As AppFixture, F As MideBex.MainForm
     Private Shared ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
     Private Shared ReadOnly ResizeType As Type = GetType(Actions.ResizeAction), LayerType As Type = GetType(Actions.Layers.Layer)
 
@@ -12,7 +12,7 @@ Public Class ActionTests
     End Sub
 
     Private Function FormField(Of T)(ByVal name As String) As T
-        Return CType(GetType(ӟ.MainForm).GetField(name, Flags).GetValue(F), T)
+        Return CType(GetType(MideBex.MainForm).GetField(name, Flags).GetValue(F), T)
     End Function
 
     Private Function Sequence() As List(Of Actions.ActionSequenceItem)
@@ -25,7 +25,7 @@ Public Class ActionTests
 
     ' Clicks the action's item in the gallery.
     Private Function Add(ByVal type As Type) As Actions.IAction
-        F.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().First(Function(item) ӟ.AppState.ActionTypes(CInt(item.Tag)) Is type).PerformClick()
+        F.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().First(Function(item) MideBex.AppState.ActionTypes(CInt(item.Tag)) Is type).PerformClick()
         Return Sequence().Last().Action
     End Function
 
@@ -75,8 +75,8 @@ Public Class ActionTests
     <Fact>
     Public Sub Gallery_AddsActionToSequenceAndLivePreview_TickTakesItOut()
         OnForm(Sub()
-            Dim live As Boolean = F.LivePreviewButton.Checked, runUnused As Boolean = ӟ.AppState.ConfirmDelete
-            ӟ.AppState.ConfirmDelete = False
+            Dim live As Boolean = F.LivePreviewButton.Checked, runUnused As Boolean = MideBex.AppState.ConfirmDelete
+            MideBex.AppState.ConfirmDelete = False
             F.DefaultImageButton.PerformClick()
             If Not live Then F.LivePreviewButton.PerformClick()
             F.ApplyAllButton.PerformClick()
@@ -95,7 +95,7 @@ Public Class ActionTests
             Finally
                 F.ApplyCurrentButton.PerformClick()
                 If Not live Then F.LivePreviewButton.PerformClick()
-                ӟ.AppState.ConfirmDelete = runUnused
+                MideBex.AppState.ConfirmDelete = runUnused
             End Try
         End Sub)
     End Sub
@@ -198,7 +198,7 @@ Public Class ActionTests
     ' Save asks a name (none saves nothing), writes the .act file with its preview and adds its gallery item.
     <Fact>
     Public Sub SaveSequence_AsksNameWritesFileAndGalleryItem()
-        Dim saved As Dictionary(Of Integer, ӟ.SavedSequence) = App.Run(Function() FormField(Of Dictionary(Of Integer, ӟ.SavedSequence))("pageSettings"))
+        Dim saved As Dictionary(Of Integer, MideBex.SavedSequence) = App.Run(Function() FormField(Of Dictionary(Of Integer, MideBex.SavedSequence))("pageSettings"))
         Dim before As Integer = saved.Count
         App.Run(Sub()
             Add(ResizeType)
@@ -209,7 +209,7 @@ Public Class ActionTests
         ClickAndAnswer(Sub() F.SaveSequenceButton.PerformClick(), "OK", "Act test")
         OnForm(Sub()
             Dim key As Integer = saved.Keys.Max()
-            Dim written As New ӟ.SavedSequence(saved(key).FilePath)
+            Dim written As New MideBex.SavedSequence(saved(key).FilePath)
             Try
                 Assert.Equal({"Act test", "True", "True"}, {written.Title, written.ActionNames.Contains("Resize").ToString(), written.ActionNames.Contains("Layer").ToString()})
                 Assert.True(File.Exists(written.ImagePath) AndAlso written.Thumbnail IsNot Nothing)
@@ -234,7 +234,7 @@ Public Class ActionTests
             Dim data As New MemoryStream
             Dim serializer As New Xml.Serialization.XmlSerializer(GetType(List(Of Actions.SerializableActionSequenceItem)), Helpers.StringLookup.UnpackString("", 2059519991))
             serializer.Serialize(data, App.CallForm("ToSerializableItems", Sequence()))
-            Dim file As New ӟ.SavedSequence("Kept", "Tests", Helpers.CodecHelper.EncodeImage(New Bitmap(20, 10))) With {.SequenceData = data.ToArray()}
+            Dim file As New MideBex.SavedSequence("Kept", "Tests", Helpers.CodecHelper.EncodeImage(New Bitmap(20, 10))) With {.SequenceData = data.ToArray()}
             file.SaveToFile(Path.Combine(folder, "kept.act"))
             App.CallForm("RegisterSequenceFile", file.FilePath)
             Dim key As Integer = CInt(F._gpFltGallery.SubItems.OfType(Of DevComponents.DotNetBar.ButtonItem)().Last().Tag)
@@ -262,20 +262,20 @@ Public Class ActionTests
         Dim source As New Bitmap(40, 30)
         Graphics.FromImage(source).Clear(Color.FromArgb(200, 40, 40))
         For Each name As String In {"png", "bmp", "jpg", "gif", "tif"}
-            Dim encoder As Formats.EncoderInfo = ӟ.CodecRegistry.GetEncoder(name)
+            Dim encoder As Formats.EncoderInfo = MideBex.CodecRegistry.GetEncoder(name)
             Dim filePath As String = Path.Combine(folder, "test" & encoder.DefaultExtension)
             Assert.Equal("." & name, encoder.DefaultExtension)
             Assert.True(encoder.Encoder.Encode(filePath, Helpers.CodecHelper.CreateEncoderOptions(encoder.Encoder, source)))
-            Dim decoded As Bitmap = CType(ӟ.CodecRegistry.GetDecoder(Path.GetExtension(filePath)).Decoder.Decode(filePath), Bitmap)
+            Dim decoded As Bitmap = CType(MideBex.CodecRegistry.GetDecoder(Path.GetExtension(filePath)).Decoder.Decode(filePath), Bitmap)
             Assert.Equal(source.Size, decoded.Size)
             Assert.InRange(decoded.GetPixel(20, 15).R - decoded.GetPixel(20, 15).G, 120, 200)
         Next
-        Assert.Same(ӟ.AppState.DefaultEncoder, ӟ.CodecRegistry.GetEncoder("xyz"))
-        ӟ.CodecRegistry.GetEncoder(Nothing).Encoder.Encode(Path.Combine(folder, "default.bmp"), source)
+        Assert.Same(MideBex.AppState.DefaultEncoder, MideBex.CodecRegistry.GetEncoder("xyz"))
+        MideBex.CodecRegistry.GetEncoder(Nothing).Encoder.Encode(Path.Combine(folder, "default.bmp"), source)
         Assert.Equal("BM", Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(folder, "default.bmp")), 0, 2))
-        Assert.Same(ӟ.AppState.ImageDecoderSystemDefault, ӟ.CodecRegistry.GetDecoder("xyz"))
+        Assert.Same(MideBex.AppState.ImageDecoderSystemDefault, MideBex.CodecRegistry.GetDecoder("xyz"))
         File.WriteAllText(Path.Combine(folder, "not.png"), "not an image")
-        Assert.Null(ӟ.CodecRegistry.GetDecoder(".png").Decoder.Decode(Path.Combine(folder, "not.png")))
+        Assert.Null(MideBex.CodecRegistry.GetDecoder(".png").Decoder.Decode(Path.Combine(folder, "not.png")))
         Directory.Delete(folder, True)
     End Sub
 

@@ -6,7 +6,7 @@ Imports System.Threading
 Public Class AppFixture
     Implements IDisposable
 
-    Public Form As ӟ.MainForm
+    Public Form As MideBex.MainForm
     Public NoticeAnswered As Boolean
     ' The first ribbon tab's tips and the tip on the tips bar when the main window showed.
     Public FirstTabTips() As String
@@ -35,7 +35,7 @@ Public Class AppFixture
     End Sub
 
     Private Sub PassNotice(ByVal sender As Object, ByVal e As EventArgs)
-        For Each notice As ӟ.EvaluationExpiredForm In Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().ToList()
+        For Each notice As MideBex.EvaluationExpiredForm In Application.OpenForms.OfType(Of MideBex.EvaluationExpiredForm)().ToList()
             If notice.Visible AndAlso notice.OkLink.Enabled Then
                 Click(notice.OkLink)
                 NoticeAnswered = True
@@ -50,7 +50,7 @@ Public Class AppFixture
 
     ' Calls one of the window's own methods (most are Private), as its buttons and events do.
     Public Function CallForm(ByVal name As String, ParamArray args() As Object) As Object
-        Return GetType(ӟ.MainForm).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly).Invoke(Form, args)
+        Return GetType(MideBex.MainForm).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly).Invoke(Form, args)
     End Function
 
     ' Waits, a minute at most, until done holds on the window's thread.

@@ -15,11 +15,11 @@ Public Class BatchTests
         Me.App = app
         Directory.CreateDirectory(Path.Combine(Dir, "out"))
         ContinueOnError = app.Run(Function() app.Form.btnContinueWithErrors.Checked)
-        ThreadMode = ӟ.AppState.ViewMode
+        ThreadMode = MideBex.AppState.ViewMode
     End Sub
 
     Private Function FormField(ByVal name As String) As FieldInfo
-        Return GetType(ӟ.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return GetType(MideBex.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 
     Private Function MakeImage(ByVal name As String, ByVal width As Integer, ByVal height As Integer, ByVal format As ImageFormat) As String
@@ -177,11 +177,11 @@ Public Class BatchTests
         Dim folder As String = Path.Combine(Dir, "out") & Path.DirectorySeparatorChar
         Try
             App.Run(Sub()
-                        FormField("currentSettings").SetValue(App.Form, New ӟ.AppState.ViewSettings With {.Title = "", .ExportFolder = folder, .moi_cot_bang_bao_nhieu_dong = 2, .moi_trang_bang_bao_nhieu_cot = 2})
-                        Dim keys As List(Of ӟ.AppState.SortKey) = CType(FormField("sortKeys").GetValue(App.Form), List(Of ӟ.AppState.SortKey))
+                        FormField("currentSettings").SetValue(App.Form, New MideBex.AppState.ViewSettings With {.Title = "", .ExportFolder = folder, .moi_cot_bang_bao_nhieu_dong = 2, .moi_trang_bang_bao_nhieu_cot = 2})
+                        Dim keys As List(Of MideBex.AppState.SortKey) = CType(FormField("sortKeys").GetValue(App.Form), List(Of MideBex.AppState.SortKey))
                         keys.Clear()
                         For rank As Integer = 1 To 4
-                            keys.Add(New ӟ.AppState.SortKey With {.PrimaryKey = "p" & rank, .SecondaryKey = "s" & rank, .TertiaryKey = "t" & rank, .Label = "", .Rank = rank})
+                            keys.Add(New MideBex.AppState.SortKey With {.PrimaryKey = "p" & rank, .SecondaryKey = "s" & rank, .TertiaryKey = "t" & rank, .Label = "", .Rank = rank})
                         Next
                         App.CallForm("WriteExportFiles")
                         keys.Clear()

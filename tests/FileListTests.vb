@@ -1,5 +1,5 @@
 Imports System.Reflection
-Imports ӟ
+Imports MideBex
 Imports Search = MideBex.FileOptions
 
 ' Jobs 2 to 6: the file list. Files join it as the open dialog's OK adds them: RegisterFile each, then AddFilesToList.

@@ -13,14 +13,14 @@ Public Class PreviewTests
         Directory.CreateDirectory(Dir)
     End Sub
 
-    Private ReadOnly Property Form As ӟ.MainForm
+    Private ReadOnly Property Form As MideBex.MainForm
         Get
             Return App.Form
         End Get
     End Property
 
     Private Function FormField(ByVal name As String) As FieldInfo
-        Return GetType(ӟ.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return GetType(MideBex.MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 
     ' One colour, another at the top-left pixel (which the copy makes transparent).
@@ -45,7 +45,7 @@ Public Class PreviewTests
     End Sub
 
     Private Function ItemOf(ByVal name As String) As ListViewItem
-        Return Form.fileListView.Items.Cast(Of ListViewItem)().First(Function(item) ӟ.AppState.Files(CInt(item.Tag)).Name = name)
+        Return Form.fileListView.Items.Cast(Of ListViewItem)().First(Function(item) MideBex.AppState.Files(CInt(item.Tag)).Name = name)
     End Function
 
     Private Function Shown(ByVal view As GUIControls.ImageView.ImageView) As Size
@@ -57,7 +57,7 @@ Public Class PreviewTests
         App.Run(Sub()
             App.CallForm("ClearActions")
             App.CallForm("ClearAll")
-            ӟ.AppState.PreviewSettings.ApplyForAll = False
+            MideBex.AppState.PreviewSettings.ApplyForAll = False
             If Form.LivePreviewButton.Checked Then Form.LivePreviewButton.PerformClick()
             If Form.SyncViewButton.Checked Then Form.SyncViewButton.PerformClick()
             Form.SingleViewButton.PerformClick()
@@ -126,7 +126,7 @@ Public Class PreviewTests
                 Assert.True(Clipboard.ContainsImage())
                 Form.DefaultImageButton.PerformClick()
             End Sub)
-            Dim defaultImage As Image = CType(GetType(ӟ.MainForm).Assembly.GetType("My.Resources.Resources").GetProperty("defaultimage", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Image)
+            Dim defaultImage As Image = CType(GetType(MideBex.MainForm).Assembly.GetType("My.Resources.Resources").GetProperty("defaultimage", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Image)
             Assert.Equal(defaultImage.Size, Shown(Form.LeftImageView))
             App.Run(Sub() Form.previewImageRandomButton.PerformClick())
             Assert.Contains(Shown(Form.LeftImageView), {New Size(40, 30), New Size(30, 50), New Size(20, 20)})
@@ -249,14 +249,14 @@ Public Class PreviewTests
         Using g As Graphics = Graphics.FromImage(picture)
             g.Clear(Color.SteelBlue)
         End Using
-        Dim window As ӟ.PreviewForm = Nothing, transition As ӟ.ImageTransitionControl = Nothing
+        Dim window As MideBex.PreviewForm = Nothing, transition As MideBex.ImageTransitionControl = Nothing
         App.Run(Sub()
-                    window = New ӟ.PreviewForm()
-                    transition = New ӟ.ImageTransitionControl(picture, window, "", 5)
+                    window = New MideBex.PreviewForm()
+                    transition = New MideBex.ImageTransitionControl(picture, window, "", 5)
                     AddHandler transition.Completed, Sub() ends += 1
-                    transition.Start(ӟ.ImageTransitionControl.TipoEfecto.Circulo_Cerrar)
-                    transition.Start(ӟ.ImageTransitionControl.TipoEfecto.Zoom_Centro)
-                    Assert.Equal(ӟ.ImageTransitionControl.TipoEfecto.Circulo_Cerrar, transition.Effect)
+                    transition.Start(MideBex.ImageTransitionControl.TipoEfecto.Circulo_Cerrar)
+                    transition.Start(MideBex.ImageTransitionControl.TipoEfecto.Zoom_Centro)
+                    Assert.Equal(MideBex.ImageTransitionControl.TipoEfecto.Circulo_Cerrar, transition.Effect)
                 End Sub)
         App.WaitFor(Function() ends = 1)
         Assert.Equal(Color.SteelBlue.ToArgb(), App.Run(Function() CType(window.Canvas, Bitmap).GetPixel(0, 0).ToArgb()))
@@ -274,9 +274,9 @@ Public Class PreviewTests
     Public Sub Slideshow_ShowsEachImageWithATransition_StepsAndChangesSpeed()
         Dim a As String = MakeImage("a.png", 40, 30), b As String = MakeImage("b.jpg", 30, 50)
         Dim shows As New List(Of String), canvas As New List(Of Size)
-        Dim window As ӟ.PreviewForm = Nothing
+        Dim window As MideBex.PreviewForm = Nothing
         Dim timer As Timer = CType(FormField("refreshTimer").GetValue(Form), Timer)
-        Dim press As Action(Of Keys) = Sub(key) GetType(ӟ.PreviewForm).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, {New KeyEventArgs(key)})
+        Dim press As Action(Of Keys) = Sub(key) GetType(MideBex.PreviewForm).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, {New KeyEventArgs(key)})
         Dim completed As EventHandler = Sub(sender, e)
             shows.Add(window.Text)
             canvas.Add(window.Canvas.Size)
@@ -285,11 +285,11 @@ Public Class PreviewTests
             App.Run(Sub()
                 ListFiles(a)
                 Form.miSlideshow.PerformClick()
-                Assert.False(timer.Enabled OrElse Application.OpenForms.OfType(Of ӟ.PreviewForm)().Any(Function(f) f.Visible))
+                Assert.False(timer.Enabled OrElse Application.OpenForms.OfType(Of MideBex.PreviewForm)().Any(Function(f) f.Visible))
                 ListFiles(a, b)
                 Form.miSlideshow.PerformClick()
-                window = CType(FormField("progressInfo").GetValue(Form), ӟ.PreviewForm)
-                AddHandler CType(FormField("processor").GetValue(Form), ӟ.ImageTransitionControl).Completed, completed
+                window = CType(FormField("progressInfo").GetValue(Form), MideBex.PreviewForm)
+                AddHandler CType(FormField("processor").GetValue(Form), MideBex.ImageTransitionControl).Completed, completed
                 For i As Integer = 1 To 60
                     press(Keys.Down)
                 Next

@@ -10,7 +10,7 @@ Public Class SettingsTests
         Me.App = app
     End Sub
 
-    Private ReadOnly Property F As ӟ.MainForm
+    Private ReadOnly Property F As MideBex.MainForm
         Get
             Return App.Form
         End Get
@@ -30,13 +30,13 @@ Public Class SettingsTests
         Dim toggled() As Object = {Not CBool(before(0)), Not CBool(before(1)), Not CBool(before(2)), Color.Tomato}
         Try
             My.Settings.Reload()
-            ӟ.AppState.ShowFileNames = CBool(before(0))
-            ӟ.AppState.ConfirmDelete = CBool(before(1))
-            ӟ.AppState.ShowThumbnails = CBool(before(2))
+            MideBex.AppState.ShowFileNames = CBool(before(0))
+            MideBex.AppState.ConfirmDelete = CBool(before(1))
+            MideBex.AppState.ShowThumbnails = CBool(before(2))
             F.btnToggleBackgroundColor.SelectedColor = Color.Empty
             App.Run(Sub() App.CallForm("LoadSettingsToMenu"))
             Assert.Equal(toggled, New Object() {My.Settings.ProcContinueOnError, My.Settings.ProcNotInUseActions, My.Settings.UIImageTips, My.Settings.BGColor})
-            Assert.Equal(toggled, New Object() {ӟ.AppState.ShowFileNames, ӟ.AppState.ConfirmDelete, ӟ.AppState.ShowThumbnails, ӟ.AppState.BackgroundColor})
+            Assert.Equal(toggled, New Object() {MideBex.AppState.ShowFileNames, MideBex.AppState.ConfirmDelete, MideBex.AppState.ShowThumbnails, MideBex.AppState.BackgroundColor})
             Assert.Equal(toggled, App.Run(Function() New Object() {F.btnContinueWithErrors.Checked, F.ButtonItem7.Checked, F.btnLinkImages.Checked, F.btnToggleBackgroundColor.SelectedColor}))
         Finally
             App.Run(Sub()
@@ -89,7 +89,7 @@ Public Class SettingsTests
                                                                                             version = box.VersionLabel.Text
                                                                                             AppFixture.Click(box.OkButton)
                                                                                         End Sub))
-        Assert.Contains(GetType(ӟ.MainForm).Assembly.GetName().Version.ToString(), version)
+        Assert.Contains(GetType(MideBex.MainForm).Assembly.GetName().Version.ToString(), version)
         Dim items As Integer
         Dim thrown As Exception = App.ClickAndAnswer(Of UI.UpdateDialog)(Sub() F.bRequest.PerformClick(), Sub(dialog)
                                                                                                         items = dialog.Items.Count

@@ -11,9 +11,9 @@ Public Class WorkspaceTests
 
     <Fact>
     Public Sub Start_LoadsPluginsActionsAndFormats()
-        Assert.Contains(ӟ.AppState.Encoders.Values, Function(encoder) encoder.Name.Contains("JPEG") OrElse encoder.DefaultExtension = ".jpg")
-        Assert.NotNull(ӟ.AppState.DefaultEncoder)
-        Assert.Contains(ӟ.AppState.ActionTypes.Values, Function(type) type Is GetType(Actions.Layers.Layer))
+        Assert.Contains(MideBex.AppState.Encoders.Values, Function(encoder) encoder.Name.Contains("JPEG") OrElse encoder.DefaultExtension = ".jpg")
+        Assert.NotNull(MideBex.AppState.DefaultEncoder)
+        Assert.Contains(MideBex.AppState.ActionTypes.Values, Function(type) type Is GetType(Actions.Layers.Layer))
         Dim galleryNames As List(Of String) = App.Run(Function() App.Form.slct.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Select(Function(item) item.Text).ToList())
         ' The built-in actions and the two of one name in two categories that the test assembly (beside App.exe, so loaded as a
         ' plug-in) holds, in the order of their categories.
@@ -21,7 +21,7 @@ Public Class WorkspaceTests
         ' The list's first entry, then the built-in codec's six encoders (all images, BMP, PNG, GIF, JPEG, TIFF).
         Assert.Equal(7, App.Run(Function() App.Form.EleventhComboBox.Items.Count))
         Assert.True(App.NoticeAnswered)
-        Assert.False(App.Run(Function() Application.OpenForms.OfType(Of ӟ.EvaluationExpiredForm)().Any(Function(notice) notice.Visible)))
+        Assert.False(App.Run(Function() Application.OpenForms.OfType(Of MideBex.EvaluationExpiredForm)().Any(Function(notice) notice.Visible)))
         Assert.Contains(App.TipAtStart, App.FirstTabTips)
     End Sub
 

@@ -2,9 +2,9 @@ Namespace MideBex
 
     ' How the file list is shown: view, grouping and sort key and order.
     Public Class FileListOptions
-        Public Property View As ӟ.ViewMode
-        Public Property GroupBy As ӟ.FileGroupMode
-        Public Property SortBy As ӟ.FileSortField
+        Public Property View As MideBex.ViewMode
+        Public Property GroupBy As MideBex.FileGroupMode
+        Public Property SortBy As MideBex.FileSortField
         Public Property SortOrder As SortOrder = System.Windows.Forms.SortOrder.Ascending
     End Class
 

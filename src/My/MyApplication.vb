@@ -19,7 +19,7 @@ Namespace My
 
         ' An unhandled error is reported to the report server that My.Settings.ErrorReportUrl names.
         Private Sub ReportUnhandledError(ByVal sender As Object, ByVal e As ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
-            ӟ.ErrorReporter.SendErrorReport(e.Exception)
+            MideBex.ErrorReporter.SendErrorReport(e.Exception)
         End Sub
 
     End Class

@@ -1,0 +1,89 @@
+Namespace MideBex
+
+    'Sort by file name.
+    Class FileNameComparer : Implements IComparer
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+
+            'Cast as listviewitem.
+            Dim LI As ListViewItem = CType(x, ListViewItem)
+            Dim LIO As ListViewItem = CType(y, ListViewItem)
+
+            If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
+                Return String.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).Name, AppState.Files.Item(CType(LIO.Tag, Integer)).Name)
+            Else
+                Return -String.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).Name, AppState.Files.Item(CType(LIO.Tag, Integer)).Name)
+            End If
+
+        End Function
+
+    End Class
+
+    'Sort by the creation time.
+    Class CreationTimeComparer : Implements IComparer
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+
+            Dim LI As ListViewItem = CType(x, ListViewItem)
+            Dim LIO As ListViewItem = CType(y, ListViewItem)
+
+            If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
+
+                Return DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).CreationTime, AppState.Files.Item(CType(LIO.Tag, Integer)).CreationTime)
+
+            Else
+
+                Return -DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).CreationTime, AppState.Files.Item(CType(LIO.Tag, Integer)).CreationTime)
+
+            End If
+
+        End Function
+
+    End Class
+
+    'Sort by the modified date.
+    Class LastWriteTimeComparer : Implements IComparer
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+
+            Dim LI As ListViewItem = CType(x, ListViewItem)
+            Dim LIO As ListViewItem = CType(y, ListViewItem)
+
+            If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
+
+                Return DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).LastWriteTime, AppState.Files.Item(CType(LIO.Tag, Integer)).LastWriteTime)
+
+            Else
+
+                Return -DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).LastWriteTime, AppState.Files.Item(CType(LIO.Tag, Integer)).LastWriteTime)
+
+            End If
+
+        End Function
+
+    End Class
+
+    'Sort by file size.
+    Class FileSizeComparer : Implements IComparer
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+
+            Dim LI As ListViewItem = CType(x, ListViewItem)
+            Dim LIO As ListViewItem = CType(y, ListViewItem)
+
+            If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
+
+                Return Decimal.Compare(CDec(AppState.Files.Item(CType(LI.Tag, Integer)).Length), CDec(AppState.Files.Item(CType(LIO.Tag, Integer)).Length))
+
+            Else
+
+                Return -Decimal.Compare(CDec(AppState.Files.Item(CType(LI.Tag, Integer)).Length), CDec(AppState.Files.Item(CType(LIO.Tag, Integer)).Length))
+
+            End If
+
+
+        End Function
+
+    End Class
+
+End Namespace
