@@ -273,7 +273,7 @@ Public Class ActionTests
         Assert.Same(MideBex.AppState.DefaultEncoder, MideBex.CodecRegistry.GetEncoder("xyz"))
         MideBex.CodecRegistry.GetEncoder(Nothing).Encoder.Encode(Path.Combine(folder, "default.bmp"), source)
         Assert.Equal("BM", Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(folder, "default.bmp")), 0, 2))
-        Assert.Same(MideBex.AppState.ImageDecoderSystemDefault, MideBex.CodecRegistry.GetDecoder("xyz"))
+        Assert.Same(MideBex.AppState.DefaultDecoder, MideBex.CodecRegistry.GetDecoder("xyz"))
         File.WriteAllText(Path.Combine(folder, "not.png"), "not an image")
         Assert.Null(MideBex.CodecRegistry.GetDecoder(".png").Decoder.Decode(Path.Combine(folder, "not.png")))
         Directory.Delete(folder, True)

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 
 Namespace MideBex
 Friend Module AppState
-    Friend _EncoderInfo As Formats.EncoderInfo
+    Friend DefaultEncoder As Formats.EncoderInfo
 
     Public Const ThumbnailMargin As Integer = 12
     Public Const IconSize As Integer = 64
@@ -27,60 +27,25 @@ Friend Module AppState
     Friend LoadedAssemblies As New System.Collections.Generic.List(Of System.Reflection.Assembly)
     Friend AssembliesLoaded As Boolean = False
 
-    Friend _DicEncoders As New Dictionary(Of Integer, Type)
-    Friend _DicEncNuevo As New Dictionary(Of Integer, Formats.EncoderInfo)
-    Friend _DicDecodificadores As New Dictionary(Of Integer, Formats.DecoderInfo)
+    Friend ActionTypes As New Dictionary(Of Integer, Type)
+    Friend Encoders As New Dictionary(Of Integer, Formats.EncoderInfo)
+    Friend Decoders As New Dictionary(Of Integer, Formats.DecoderInfo)
     Friend IdByName As New Dictionary(Of String, Integer)
-    Friend _DefaultDecoder As New Formats.DecoderInfo("", "", "", "", New Formats.DefaultDecoder)
+    Friend DefaultDecoder As New Formats.DecoderInfo("", "", "", "", New Formats.DefaultDecoder)
 
     'Modulo Containers
-    Friend _DicMovIndex As New Dictionary(Of Integer, System.IO.FileInfo)
+    Friend Files As New Dictionary(Of Integer, System.IO.FileInfo)
     Friend NamesById As New Dictionary(Of Integer, String)
     Friend _DictHistorial As New Dictionary(Of Integer, PreviewInfo)
     Friend _ListHistorial As New List(Of Integer)
     Friend _SugerenciasTitle As New List(Of String)
-    Friend _fileption As New MideBex.FileOptions
+    Friend SearchOptions As New MideBex.FileOptions
     Friend PreviewSettings As New MideBex.PreviewOptions
     Friend FileListSettings As New MideBex.FileListOptions
 
-    ' The same registries and lists under the other names the code reads them by.
-    Friend Encoders As Dictionary(Of Integer, Formats.EncoderInfo) = _DicEncNuevo
-    Friend ImageEncoders As Dictionary(Of Integer, Formats.EncoderInfo) = _DicEncNuevo
-    Friend _ೃ As Dictionary(Of Integer, Formats.EncoderInfo) = _DicEncNuevo
-    Friend Decoders As Dictionary(Of Integer, Formats.DecoderInfo) = _DicDecodificadores
-    Friend ImageDecoders As Dictionary(Of Integer, Formats.DecoderInfo) = _DicDecodificadores
-    Friend ImageDecoderSystemDefault As Formats.DecoderInfo = _DefaultDecoder
-    Friend ActionTypes As Dictionary(Of Integer, Type) = _DicEncoders
-    Friend Files As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
-    Friend FilesById As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
-    Friend FileInfos As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
-    Friend LoadedFiles As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
-    Friend FoundFiles As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
-    Friend _ೈ As Dictionary(Of Integer, System.IO.FileInfo) = _DicMovIndex
     Friend FileIds As New List(Of Integer)
-    Friend FoundFileKeys As List(Of Integer) = FileIds
-    Friend _ೋ As List(Of Integer) = FileIds
     Friend KnownPaths As New List(Of String)
-    Friend FilePaths As List(Of String) = KnownPaths
     Friend Thumbnails As New Dictionary(Of Integer, Image)
-    Friend Settings As MideBex.FileOptions = _fileption
-    Friend SearchOptions As MideBex.FileOptions = _fileption
-
-    ' The encoder that LoadCodecs finds as the default, under its two names.
-    Friend Property DefaultEncoder As Formats.EncoderInfo
-        Get
-            Return _EncoderInfo
-        End Get
-        Set(ByVal value As Formats.EncoderInfo)
-            _EncoderInfo = value
-        End Set
-    End Property
-
-    Friend ReadOnly Property ImageEncoderSystemDefault As Formats.EncoderInfo
-        Get
-            Return _EncoderInfo
-        End Get
-    End Property
 
 #End Region
 

@@ -23,17 +23,17 @@ Namespace MideBex
             encs2 = Mid(encs2, 2, encs2.Length - 1)
             If AppState.IdByName.ContainsKey(encs2) Then
               ' Every id stored in IdByName must be a valid index into ImageEncoders.
-              Return AppState.ImageEncoders(AppState.IdByName(encs2))
+              Return AppState.Encoders(AppState.IdByName(encs2))
             End If
           Else
             If AppState.IdByName.ContainsKey(encs2) Then
-              Return AppState.ImageEncoders(AppState.IdByName(encs2))
+              Return AppState.Encoders(AppState.IdByName(encs2))
             End If
           End If
 
         End If
 
-        Return AppState.ImageEncoderSystemDefault
+        Return AppState.DefaultEncoder
 
       End Function
 
@@ -50,11 +50,11 @@ Namespace MideBex
             decs2 = Mid(decs2, 2, decs2.Length - 1)
           End If
           If AppState.IdByName.ContainsKey(decs2) Then
-            Return AppState.ImageDecoders(AppState.IdByName(decs2))
+            Return AppState.Decoders(AppState.IdByName(decs2))
           End If
         End If
 
-        Return AppState.ImageDecoderSystemDefault
+        Return AppState.DefaultDecoder
 
       End Function
 

@@ -153,10 +153,10 @@ Partial Public Class MainForm
         fileListView.Items.AddRange(items)
         StatusProgressBar.Value = 0
 
-        Call UpdateFileCount(AppState.FilesById.Count)
+        Call UpdateFileCount(AppState.Files.Count)
         Call ShowStatus(Helpers.StringLookup.UnpackString("", 492447813))
 
-        TwelfthButton.Enabled = AppState.FilesById.Count > 0
+        TwelfthButton.Enabled = AppState.Files.Count > 0
         btnExport.Enabled = TwelfthButton.Enabled
         ClearListButton.Enabled = TwelfthButton.Enabled
 
@@ -215,14 +215,14 @@ Partial Public Class MainForm
 
         Dim _id As Int32
 
-        If Not AppState.FilePaths.Contains(_f.FullName) Then
+        If Not AppState.KnownPaths.Contains(_f.FullName) Then
             _lastFileId += 1
 
-            AppState.FilesById.Add(_lastFileId, _f)
+            AppState.Files.Add(_lastFileId, _f)
             AppState.NamesById.Add(_lastFileId, colN)
 
             AppState.FileIds.Add(_lastFileId)
-            AppState.FilePaths.Add(_f.FullName)
+            AppState.KnownPaths.Add(_f.FullName)
 
             _id = _lastFileId
         Else

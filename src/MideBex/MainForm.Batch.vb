@@ -63,7 +63,7 @@ Partial Public Class MainForm
     Private Sub ProcessBatch()
         Dim index As Integer = Threading.Interlocked.Increment(nextIndex)
         Do While index < totalFiles AndAlso Not isStopping
-            If Not ProcessBatchFile(index, AppState._ೈ(GetItemIndex(index))) AndAlso Not AppState.ShowFileNames Then ToggleThreadAffinity()
+            If Not ProcessBatchFile(index, AppState.Files(GetItemIndex(index))) AndAlso Not AppState.ShowFileNames Then ToggleThreadAffinity()
             Invoke(New MethodInvoker(Sub() If Not isStopping Then UpdateProgress()))
             index = Threading.Interlocked.Increment(nextIndex)
         Loop

@@ -11,7 +11,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnHeightComparerChanged(sender As Object, e As EventArgs)
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.HeightComparer = CType(FourthComboBox.SelectedIndex, ImageKind)
+			AppState.SearchOptions.HeightComparer = CType(FourthComboBox.SelectedIndex, ImageKind)
 		End Sub
 
 		''' <summary>
@@ -19,7 +19,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnWidthComparerChanged(sender As Object, e As EventArgs)
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.WidthComparer = CType(ThirdComboBox.SelectedIndex, ImageKind)
+			AppState.SearchOptions.WidthComparer = CType(ThirdComboBox.SelectedIndex, ImageKind)
 		End Sub
 
 		''' <summary>
@@ -27,7 +27,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnResolutionComparerChanged(sender As Object, e As EventArgs)
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.ResolutionComparer = CType(SecondComboBox.SelectedIndex, ImageKind)
+			AppState.SearchOptions.ResolutionComparer = CType(SecondComboBox.SelectedIndex, ImageKind)
 		End Sub
 
 		''' <summary>
@@ -35,7 +35,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnHeightValueChanged(sender As Object, e As EventArgs) Handles HeightInput.ValueChanged
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.HeightValue = HeightInput.Value
+			AppState.SearchOptions.HeightValue = HeightInput.Value
 		End Sub
 
 		''' <summary>
@@ -43,7 +43,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnWidthValueChanged(sender As Object, e As EventArgs) Handles WidthInput.ValueChanged
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.WidthValue = WidthInput.Value
+			AppState.SearchOptions.WidthValue = WidthInput.Value
 		End Sub
 
 		''' <summary>
@@ -51,7 +51,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnResolutionValueChanged(sender As Object, e As EventArgs) Handles ResolutionInput.ValueChanged
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.ResolutionValue = ResolutionInput.Value
+			AppState.SearchOptions.ResolutionValue = ResolutionInput.Value
 		End Sub
 
 		''' <summary>
@@ -62,7 +62,7 @@ Namespace MideBex
 			ThirdDateInput.Enabled = SixthCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.CreatedDate = SixthCheckBox.Checked
+			AppState.SearchOptions.CreatedDate = SixthCheckBox.Checked
 		End Sub
 
 		''' <summary>
@@ -73,7 +73,7 @@ Namespace MideBex
 			EndDateInput.Enabled = ModifiedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.ModifiedDate = ModifiedDateCheckBox.Checked
+			AppState.SearchOptions.ModifiedDate = ModifiedDateCheckBox.Checked
 		End Sub
 
 		''' <summary>
@@ -84,7 +84,7 @@ Namespace MideBex
 			StartDateInput.Enabled = AccessedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.AccessedDate = AccessedDateCheckBox.Checked
+			AppState.SearchOptions.AccessedDate = AccessedDateCheckBox.Checked
 		End Sub
 
 		''' <summary>
@@ -96,7 +96,7 @@ Namespace MideBex
 			FirstComboBox.Enabled = SizeCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.Size = SizeCheckBox.Checked
+			AppState.SearchOptions.Size = SizeCheckBox.Checked
 		End Sub
 
 		''' <summary>
@@ -107,7 +107,7 @@ Namespace MideBex
 			HeightInput.Enabled = HeightCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.Height = HeightCheckBox.Checked
+			AppState.SearchOptions.Height = HeightCheckBox.Checked
 		End Sub
 
 		''' <summary>
@@ -118,7 +118,7 @@ Namespace MideBex
 			WidthInput.Enabled = WidthCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.Width = WidthCheckBox.Checked
+			AppState.SearchOptions.Width = WidthCheckBox.Checked
 		End Sub
 
 		''' <summary>
@@ -129,7 +129,7 @@ Namespace MideBex
 			ResolutionInput.Enabled = ResolutionCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.Settings.Resolution = ResolutionCheckBox.Checked
+			AppState.SearchOptions.Resolution = ResolutionCheckBox.Checked
 		End Sub
 
 		''' <summary>

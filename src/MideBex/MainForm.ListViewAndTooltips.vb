@@ -97,7 +97,7 @@ Partial Public Class MainForm
         Dim fileGroup As ListViewGroup
         Dim item As ListViewItem
         For Each item In Me.fileListView.Items
-            file = AppState.FileInfos(CInt(item.Tag))
+            file = AppState.Files(CInt(item.Tag))
             itemCount += 1
             batchCount += 1
             If batchCount = 300 Then
@@ -229,7 +229,7 @@ Partial Public Class MainForm
 
         Dim item As ListViewItem = Me.fileListView.Items(Me.dragIndex)
         Dim fileIndex As Integer = CInt(item.Tag)
-        Dim file As FileInfo = AppState.FileInfos(fileIndex)
+        Dim file As FileInfo = AppState.Files(fileIndex)
         Dim displayName As String = AppState.NamesById(fileIndex)
         Dim headerSuffix As String = ""
         If displayName <> "" Then

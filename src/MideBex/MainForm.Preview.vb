@@ -357,9 +357,9 @@ Partial Public Class MainForm
     ''' <remarks></remarks>
     ''' <param name="loadRandom">If True and the search found files, a random file from the search results will be loaded. Otherwise the app's Default Image will be loaded.</param>
     Private Sub LoadImage(Optional ByVal loadRandom As Boolean = True)
-        If AppState.FoundFiles.Count <> 0 AndAlso loadRandom Then
+        If AppState.Files.Count <> 0 AndAlso loadRandom Then
             Dim ldi As Random = New Random()
-            Dim fi As FileInfo = AppState.FoundFiles.Item(AppState.FoundFileKeys.Item(ldi.[Next](1, AppState.FoundFileKeys.Count + 1) - 1))
+            Dim fi As FileInfo = AppState.Files.Item(AppState.FileIds.Item(ldi.[Next](1, AppState.FileIds.Count + 1) - 1))
             currentImage = CodecRegistry.GetDecoder(fi.Extension).Decoder.Decode(fi.FullName)
         Else
             currentImage = CType(My.Resources.defaultimage.Clone, Image)
@@ -459,7 +459,7 @@ Partial Public Class MainForm
 
     Private Sub PreviousImageItem(sender As Object, e As EventArgs) Handles PreviousButton.Click
         If pageNumber > 0 Then pageNumber -= 1 Else pageNumber = fileListView.Items.Count - 1
-        LoadImageFile(AppState.FoundFiles.Item(CInt(fileListView.Items.Item(pageNumber).Tag)).FullName)
+        LoadImageFile(AppState.Files.Item(CInt(fileListView.Items.Item(pageNumber).Tag)).FullName)
 
         Dim sr As List(Of Integer) = New List(Of Integer)
         Dim lvItem As System.Windows.Forms.ListViewItem
@@ -476,7 +476,7 @@ Partial Public Class MainForm
 
     Private Sub NextImageItem(sender As Object, e As EventArgs) Handles NextButton.Click
         If pageNumber < fileListView.Items.Count - 1 Then pageNumber += 1 Else pageNumber = 0
-        LoadImageFile(AppState.FoundFiles.Item(CInt(fileListView.Items.Item(pageNumber).Tag)).FullName)
+        LoadImageFile(AppState.Files.Item(CInt(fileListView.Items.Item(pageNumber).Tag)).FullName)
 
         Dim sr As List(Of Integer) = New List(Of Integer)
         Dim lvItem As System.Windows.Forms.ListViewItem

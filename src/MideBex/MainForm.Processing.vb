@@ -82,7 +82,7 @@ Partial Public Class MainForm
             Me.Invoke(New MethodInvoker(AddressOf UpdateProgress))
         Else
 
-            Dim p As Integer = CInt((nextIndex / AppState._ೋ.Count) * 100)
+            Dim p As Integer = CInt((nextIndex / AppState.FileIds.Count) * 100)
 
             If p < 0 Then
                 p = 0
@@ -118,7 +118,7 @@ Partial Public Class MainForm
 
     Inc1:
 
-        If nextIndex > AppState._ೋ.Count - 1 Then GoTo Done
+        If nextIndex > AppState.FileIds.Count - 1 Then GoTo Done
 
         System.Threading.Thread.BeginThreadAffinity()
         Dim index As Integer = System.Threading.Interlocked.Increment(nextIndex)
@@ -127,11 +127,11 @@ Partial Public Class MainForm
 
         threadIndices(CInt(System.Threading.Thread.CurrentThread.Name)) = index
 
-        If index > AppState._ೋ.Count - 1 Then GoTo Done
+        If index > AppState.FileIds.Count - 1 Then GoTo Done
 
         Dim i As Integer = GetItemIndex(index)
 
-        Dim iFileInfo As FileInfo = AppState._ೈ(i)
+        Dim iFileInfo As FileInfo = AppState.Files(i)
 
         Dim NameBase As String = Helpers.StringLookup.UnpackString("", 1635879693) & CStr(index)
         Dim NameBase2 As String = Helpers.StringLookup.UnpackString("", 1834555716) & CStr(index)
@@ -139,7 +139,7 @@ Partial Public Class MainForm
         If currentSettings.ShowStatusBar Then
             Encoder = CodecRegistry.GetEncoder(iFileInfo.Extension)
         Else
-            Encoder = AppState._ೃ(currentSettings.Columns)
+            Encoder = AppState.Encoders(currentSettings.Columns)
         End If
 
         Select Case currentSettings.Layout

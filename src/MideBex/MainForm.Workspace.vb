@@ -106,7 +106,7 @@ Partial Public Class MainForm
         InitializeActionControls()
         StartupModule.ShowStatusMessage(StringLookup.UnpackString("", 1977464570))
         LoadFileList()
-        UpdateFileCount(AppState.LoadedFiles.Count)
+        UpdateFileCount(AppState.Files.Count)
         StartupModule.ShowMessage(StringLookup.UnpackString("", 1752726243) + Application.ProductName + StringLookup.UnpackString("", 753788451), StringLookup.UnpackString("", 750139152), StringLookup.UnpackString("", 1518676586))
     End Sub
 
@@ -154,7 +154,7 @@ Partial Public Class MainForm
                         RegisterFile(New IO.FileInfo(listOfFile(i)), "")
                     End If
                 Next
-                AddFilesToList(AppState.LoadedFiles)
+                AddFilesToList(AppState.Files)
                 SetBusyState(False)
                 UpdateMenuStates()
             End If
