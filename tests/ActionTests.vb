@@ -1,4 +1,4 @@
-' Jobs 7 and 8 (action sequence, saved sequences) and the plug-in library: its codecs and Resize action (its sequence XML: SavedSequenceItem_...).
+' The action sequence, saved sequences and the plug-in library: its codecs and Resize action (its sequence XML: SavedSequenceItem_...).
 <Collection("app")>
 Public Class ActionTests
 

@@ -1,7 +1,7 @@
 Imports System.Drawing.Imaging
 Imports System.Reflection
 
-' Jobs 12 and 13: the batch run into the output folder and the HTML gallery export, on image files the tests make.
+' The batch run into the output folder and the HTML gallery export, on image files the tests make.
 <Collection("app")>
 Public Class BatchTests
 

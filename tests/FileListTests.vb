@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports MideBex
 Imports Search = MideBex.FileOptions
 
-' Jobs 2 to 6: the file list. Files join it as the open dialog's OK adds them: RegisterFile each, then AddFilesToList.
+' The file list. Files join it as the open dialog's OK adds them: RegisterFile each, then AddFilesToList.
 <Collection("app")>
 Public Class FileListTests
     Implements IDisposable

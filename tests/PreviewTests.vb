@@ -1,7 +1,7 @@
 Imports System.Drawing.Imaging
 Imports System.Reflection
 
-' Jobs 9 to 11: the preview, its snapshots and the slideshow, on images the tests make.
+' The preview, its snapshots and the slideshow, on images the tests make.
 <Collection("app")>
 Public Class PreviewTests
 

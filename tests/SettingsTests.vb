@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Jobs 14 to 17: settings kept in My.Settings, the tips bar, help links, about box and update dialog, the error report.
+' Settings kept in My.Settings, the tips bar, help links, about box and update dialog, the error report.
 <Collection("app")>
 Public Class SettingsTests
 
@@ -16,7 +16,7 @@ Public Class SettingsTests
         End Get
     End Property
 
-    ' Job 14: the settings buttons write AppState and My.Settings to disk; the next start (LoadSettingsToMenu) reads them back.
+    ' The settings buttons write AppState and My.Settings to disk; the next start (LoadSettingsToMenu) reads them back.
     <Fact>
     Public Sub SettingsButtons_AreSavedAndComeBackAtTheNextStart()
         Dim before() As Object = {My.Settings.ProcContinueOnError, My.Settings.ProcNotInUseActions, My.Settings.UIImageTips, My.Settings.BGColor}
@@ -49,7 +49,7 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ' Job 15: the ribbon tab hands its section's tips to the bar; next and previous go round past both ends; close hides the
+    ' The ribbon tab hands its section's tips to the bar; next and previous go round past both ends; close hides the
     ' bar, which stays hidden (My.Settings.ShowTips) until the "Show tips bar" box brings it back.
     <Fact>
     Public Sub TipsBar_CyclesPastBothEnds_CloseHidesItAndIsKept()
@@ -81,7 +81,7 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ' Job 16: the about box shows the program's version; the update dialog offers its two pages and opens the chosen one.
+    ' The about box shows the program's version; the update dialog offers its two pages and opens the chosen one.
     <Fact>
     Public Sub AboutBoxAndUpdateDialog_OpenFromTheHelpBar()
         Dim version As String = ""
@@ -108,7 +108,7 @@ Public Class SettingsTests
                 End Sub)
     End Sub
 
-    ' Job 17: an unhandled error goes to ErrorReporter.SendErrorReport, which posts its report to the report server that the
+    ' An unhandled error goes to ErrorReporter.SendErrorReport, which posts its report to the report server that the
     ' ErrorReportUrl setting names (the listener on this machine); the computer id comes from the WMI stand-in.
     <Fact>
     Public Sub UnhandledError_IsPostedToTheReportServer()

@@ -1,4 +1,4 @@
-' Job 1 (start): the tips sections that the start reads from alphabet.lst beside the exe.
+' The tips sections that the start reads from alphabet.lst beside the exe.
 <Collection("app")>
 Public Class StartupTests
 

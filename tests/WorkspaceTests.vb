@@ -1,4 +1,4 @@
-' Job 1 (start): the main window as the start makes it, with its workspace loaded behind the evaluation notice and the
+' The main window as the start makes it, with its workspace loaded behind the evaluation notice and the
 ' first tab's tips on the tips bar.
 <Collection("app")>
 Public Class WorkspaceTests
