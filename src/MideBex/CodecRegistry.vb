@@ -10,24 +10,22 @@ Namespace MideBex
       ''' </summary>
       Friend Function GetEncoder(ByVal formatName As String) As EncoderInfo
 
-        Dim encs As String = formatName
-
         ' In VB, Nothing compares equal to "", so a null name also falls back to the default.
-        If encs <> "" Then
+        If formatName <> "" Then
 
-          Dim encs2 As String = encs.ToLower
+          Dim key As String = formatName.ToLower
 
-          If encs2.StartsWith(String.Intern(StringLookup.UnpackString("ndfg", 1888904463))) Then
+          If key.StartsWith(String.Intern(StringLookup.UnpackString("ndfg", 1888904463))) Then
             ' Mid is 1-based, so this drops only the first character: a 4-character name keeps its
             ' last 3.
-            encs2 = Mid(encs2, 2, encs2.Length - 1)
-            If AppState.IdByName.ContainsKey(encs2) Then
-              ' Every id stored in IdByName must be a valid index into ImageEncoders.
-              Return AppState.Encoders(AppState.IdByName(encs2))
+            key = Mid(key, 2, key.Length - 1)
+            If AppState.IdByName.ContainsKey(key) Then
+              ' Every id stored in IdByName must be a valid index into Encoders.
+              Return AppState.Encoders(AppState.IdByName(key))
             End If
           Else
-            If AppState.IdByName.ContainsKey(encs2) Then
-              Return AppState.Encoders(AppState.IdByName(encs2))
+            If AppState.IdByName.ContainsKey(key) Then
+              Return AppState.Encoders(AppState.IdByName(key))
             End If
           End If
 
@@ -42,15 +40,13 @@ Namespace MideBex
       ''' </summary>
       Friend Function GetDecoder(ByVal formatName As String) As DecoderInfo
 
-        Dim decs As String = formatName
-
-        If decs <> "" Then
-          Dim decs2 As String = decs.ToLower
-          If decs2.StartsWith(String.Intern(StringLookup.UnpackString("afmb", 691215394))) Then
-            decs2 = Mid(decs2, 2, decs2.Length - 1)
+        If formatName <> "" Then
+          Dim key As String = formatName.ToLower
+          If key.StartsWith(String.Intern(StringLookup.UnpackString("afmb", 691215394))) Then
+            key = Mid(key, 2, key.Length - 1)
           End If
-          If AppState.IdByName.ContainsKey(decs2) Then
-            Return AppState.Decoders(AppState.IdByName(decs2))
+          If AppState.IdByName.ContainsKey(key) Then
+            Return AppState.Decoders(AppState.IdByName(key))
           End If
         End If
 
@@ -63,19 +59,17 @@ Namespace MideBex
       ''' </summary>
       Friend Sub RegisterAliases(ByVal masks As String, ByVal formatId As Integer)
 
-        Dim csup As String = masks
-
-        Dim arr() As String = Split(csup, String.Intern(StringLookup.UnpackString("kimb", 1984502863)))
+        Dim arr() As String = Split(masks, String.Intern(StringLookup.UnpackString("kimb", 1984502863)))
         Dim i As Integer = 0
         Do While i < arr.Length
-          Dim maski As String = arr(i)
+          Dim mask As String = arr(i)
           ' Keys are stored in lowercase to match the lowercased lookups.
-          Dim maskw As String = Replace(maski, String.Intern(StringLookup.UnpackString("bgnacgeb", 89263415)), "").ToLower
+          Dim key As String = Replace(mask, String.Intern(StringLookup.UnpackString("bgnacgeb", 89263415)), "").ToLower
 
           ' If a mask is already registered, the first id is kept and Add is never called with a
           ' duplicate key.
-          If Not AppState.IdByName.ContainsKey(maskw) Then
-            AppState.IdByName.Add(maskw, formatId)
+          If Not AppState.IdByName.ContainsKey(key) Then
+            AppState.IdByName.Add(key, formatId)
           End If
 
           i += 1
