@@ -69,8 +69,8 @@ Friend Module AppState
 #Region "INTERFACE IComparable"
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
             If TypeOf obj Is SortKey Then
-                Dim Iparado As SortKey = CType(obj, SortKey)
-                Return Rank.CompareTo(Iparado.Rank)
+                Dim other As SortKey = CType(obj, SortKey)
+                Return Rank.CompareTo(other.Rank)
             End If
             Return 0
         End Function

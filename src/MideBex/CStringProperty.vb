@@ -39,24 +39,24 @@ Namespace MideBex
                 myRegex = "(?<!<chars>)$"
             End If
 
-            Dim myCType As String = ""
+            Dim charClass As String = ""
             If LettersCheck.Checked Then
-                myCType = "[a-z]"
+                charClass = "[a-z]"
             End If
             If NumbersCheck.Checked Then
-                myCType = "[0-9]"
+                charClass = "[0-9]"
             End If
             If AlphaNumericCheck.Checked Then
-                myCType = "[a-z0-9]"
+                charClass = "[a-z0-9]"
             End If
             If SpecialCheck.Checked Then
-                myCType = "[^a-z0-9]"
+                charClass = "[^a-z0-9]"
             End If
             If AllValidCheck.Checked Then
-                myCType = "."
+                charClass = "."
             End If
             If CustomCharsCheck.Checked Then
-                myCType = ImageHelpers.NormalizeText(CustomCharsBox.Text)
+                charClass = ImageHelpers.NormalizeText(CustomCharsBox.Text)
             End If
 
             Dim sMax As String = ""
@@ -73,7 +73,7 @@ Namespace MideBex
                 sMax = "{" & MinInput.Value & "," & MaxInput.Value & "}"
             End If
 
-            _myregex = Replace(myRegex, "<chars>", myCType & sMax)
+            _myregex = Replace(myRegex, "<chars>", charClass & sMax)
             RegExTextBox.Text = _myregex
         End Sub
 

@@ -178,8 +178,8 @@ AddBorders:
         If ampFoto.Height <= intAlto Then intAlto = ampFoto.Height
 
         bmpFinal = New Bitmap(intAncho, intAlto, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
-        Dim grfhImg As Graphics = Graphics.FromImage(bmpFinal)
-        grfhImg.Clear(colFondo)
+        Dim grafico As Graphics = Graphics.FromImage(bmpFinal)
+        grafico.Clear(colFondo)
         Dim intPaste As Integer = intAlto
         Dim intPaste2 As Integer = intAncho
 
@@ -191,12 +191,12 @@ AddBorders:
 
         Dim intLeft As Integer = CInt(intAncho / 2 - intPaste2 / 2)
         Dim intTop As Integer = CInt(intAlto / 2 - intPaste / 2)
-        grfhImg.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
-        grfhImg.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
+        grafico.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
+        grafico.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
 
-        grfhImg.DrawImage(ampFoto, intLeft, intTop, intPaste2, intPaste)
-        grfhImg.DrawRectangle(_TransPen, 0, 0, bmpFinal.Width - 1, bmpFinal.Height - 1)
-        grfhImg.Dispose()
+        grafico.DrawImage(ampFoto, intLeft, intTop, intPaste2, intPaste)
+        grafico.DrawRectangle(_TransPen, 0, 0, bmpFinal.Width - 1, bmpFinal.Height - 1)
+        grafico.Dispose()
 
         Return bmpFinal
     End Function
@@ -205,13 +205,13 @@ AddBorders:
 #Region "Modulo Texto"
 
     Friend Function ComputeFileHash(ByVal ampArchi As System.IO.FileInfo) As String
-        Dim strarrbIn As Byte()
-        Dim osIn As New System.IO.FileStream(ampArchi.FullName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim SMA As New System.Security.Cryptography.SHA256Managed
+        Dim hash As Byte()
+        Dim stream As New System.IO.FileStream(ampArchi.FullName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+        Dim sha256 As New System.Security.Cryptography.SHA256Managed
 
-        strarrbIn = SMA.ComputeHash(osIn)
-        osIn.Close()
-        Return Replace(BitConverter.ToString(strarrbIn), Helpers.StringLookup.UnpackString("", 1054100076), "")
+        hash = sha256.ComputeHash(stream)
+        stream.Close()
+        Return Replace(BitConverter.ToString(hash), Helpers.StringLookup.UnpackString("", 1054100076), "")
     End Function
 
     Friend Function NormalizeText(ByVal ampStringLocal As String) As String

@@ -184,7 +184,7 @@ Implements IDisposable
                     CreateCanvasESE()
             End Select
 
-            DirectCast(CObj(controlCurrent), PreviewForm).Canvas = imgCanvas
+            DirectCast(controlCurrent, PreviewForm).Canvas = imgCanvas
             graphCanvas.Clear(colorDeFondo)
 
             intContador = 0
@@ -210,9 +210,9 @@ Implements IDisposable
 
     Private Sub CreateCanvasESE()
 
-        Dim bmt As New Bitmap(imgOriginal)
-        brushOriginal = New TextureBrush(bmt)
-        bmt.Dispose()
+        Dim copia As New Bitmap(imgOriginal)
+        brushOriginal = New TextureBrush(copia)
+        copia.Dispose()
 
     End Sub
 
