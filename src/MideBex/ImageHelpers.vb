@@ -180,21 +180,21 @@ AddBorders:
         bmpFinal = New Bitmap(intAncho, intAlto, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim grafico As Graphics = Graphics.FromImage(bmpFinal)
         grafico.Clear(colFondo)
-        Dim intPaste As Integer = intAlto
-        Dim intPaste2 As Integer = intAncho
+        Dim intAltoPegado As Integer = intAlto
+        Dim intAnchoPegado As Integer = intAncho
 
         If ampFoto.Width > ampFoto.Height Then
-            intPaste = CInt(CSng(ampFoto.Height) / CSng(ampFoto.Width) * intPaste2)
+            intAltoPegado = CInt(CSng(ampFoto.Height) / CSng(ampFoto.Width) * intAnchoPegado)
         ElseIf ampFoto.Width < ampFoto.Height Then
-            intPaste2 = CInt(CSng(ampFoto.Width) / CSng(ampFoto.Height) * intPaste)
+            intAnchoPegado = CInt(CSng(ampFoto.Width) / CSng(ampFoto.Height) * intAltoPegado)
         End If
 
-        Dim intLeft As Integer = CInt(intAncho / 2 - intPaste2 / 2)
-        Dim intTop As Integer = CInt(intAlto / 2 - intPaste / 2)
+        Dim intLeft As Integer = CInt(intAncho / 2 - intAnchoPegado / 2)
+        Dim intTop As Integer = CInt(intAlto / 2 - intAltoPegado / 2)
         grafico.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
         grafico.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
 
-        grafico.DrawImage(ampFoto, intLeft, intTop, intPaste2, intPaste)
+        grafico.DrawImage(ampFoto, intLeft, intTop, intAnchoPegado, intAltoPegado)
         grafico.DrawRectangle(_TransPen, 0, 0, bmpFinal.Width - 1, bmpFinal.Height - 1)
         grafico.Dispose()
 
