@@ -6,13 +6,13 @@ Namespace MideBex
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
 
             'Cast as listviewitem.
-            Dim LI As ListViewItem = CType(x, ListViewItem)
-            Dim LIO As ListViewItem = CType(y, ListViewItem)
+            Dim itemX As ListViewItem = CType(x, ListViewItem)
+            Dim itemY As ListViewItem = CType(y, ListViewItem)
 
             If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
-                Return String.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).Name, AppState.Files.Item(CType(LIO.Tag, Integer)).Name)
+                Return String.Compare(AppState.Files.Item(CType(itemX.Tag, Integer)).Name, AppState.Files.Item(CType(itemY.Tag, Integer)).Name)
             Else
-                Return -String.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).Name, AppState.Files.Item(CType(LIO.Tag, Integer)).Name)
+                Return -String.Compare(AppState.Files.Item(CType(itemX.Tag, Integer)).Name, AppState.Files.Item(CType(itemY.Tag, Integer)).Name)
             End If
 
         End Function
@@ -24,16 +24,16 @@ Namespace MideBex
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
 
-            Dim LI As ListViewItem = CType(x, ListViewItem)
-            Dim LIO As ListViewItem = CType(y, ListViewItem)
+            Dim itemX As ListViewItem = CType(x, ListViewItem)
+            Dim itemY As ListViewItem = CType(y, ListViewItem)
 
             If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
 
-                Return DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).CreationTime, AppState.Files.Item(CType(LIO.Tag, Integer)).CreationTime)
+                Return DateTime.Compare(AppState.Files.Item(CType(itemX.Tag, Integer)).CreationTime, AppState.Files.Item(CType(itemY.Tag, Integer)).CreationTime)
 
             Else
 
-                Return -DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).CreationTime, AppState.Files.Item(CType(LIO.Tag, Integer)).CreationTime)
+                Return -DateTime.Compare(AppState.Files.Item(CType(itemX.Tag, Integer)).CreationTime, AppState.Files.Item(CType(itemY.Tag, Integer)).CreationTime)
 
             End If
 
@@ -46,16 +46,16 @@ Namespace MideBex
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
 
-            Dim LI As ListViewItem = CType(x, ListViewItem)
-            Dim LIO As ListViewItem = CType(y, ListViewItem)
+            Dim itemX As ListViewItem = CType(x, ListViewItem)
+            Dim itemY As ListViewItem = CType(y, ListViewItem)
 
             If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
 
-                Return DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).LastWriteTime, AppState.Files.Item(CType(LIO.Tag, Integer)).LastWriteTime)
+                Return DateTime.Compare(AppState.Files.Item(CType(itemX.Tag, Integer)).LastWriteTime, AppState.Files.Item(CType(itemY.Tag, Integer)).LastWriteTime)
 
             Else
 
-                Return -DateTime.Compare(AppState.Files.Item(CType(LI.Tag, Integer)).LastWriteTime, AppState.Files.Item(CType(LIO.Tag, Integer)).LastWriteTime)
+                Return -DateTime.Compare(AppState.Files.Item(CType(itemX.Tag, Integer)).LastWriteTime, AppState.Files.Item(CType(itemY.Tag, Integer)).LastWriteTime)
 
             End If
 
@@ -68,16 +68,16 @@ Namespace MideBex
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
 
-            Dim LI As ListViewItem = CType(x, ListViewItem)
-            Dim LIO As ListViewItem = CType(y, ListViewItem)
+            Dim itemX As ListViewItem = CType(x, ListViewItem)
+            Dim itemY As ListViewItem = CType(y, ListViewItem)
 
             If AppState.FileListSettings.SortOrder = SortOrder.Ascending Then
 
-                Return Decimal.Compare(CDec(AppState.Files.Item(CType(LI.Tag, Integer)).Length), CDec(AppState.Files.Item(CType(LIO.Tag, Integer)).Length))
+                Return Decimal.Compare(CDec(AppState.Files.Item(CType(itemX.Tag, Integer)).Length), CDec(AppState.Files.Item(CType(itemY.Tag, Integer)).Length))
 
             Else
 
-                Return -Decimal.Compare(CDec(AppState.Files.Item(CType(LI.Tag, Integer)).Length), CDec(AppState.Files.Item(CType(LIO.Tag, Integer)).Length))
+                Return -Decimal.Compare(CDec(AppState.Files.Item(CType(itemX.Tag, Integer)).Length), CDec(AppState.Files.Item(CType(itemY.Tag, Integer)).Length))
 
             End If
 
