@@ -7,7 +7,7 @@ Partial Public Class MainForm
 #Region "File"
 
     Private Sub AddFiles()
-        Dim _c_l As Generic.Dictionary(Of Int32, IO.FileInfo), _id As Int32
+        Dim newFiles As Generic.Dictionary(Of Int32, IO.FileInfo), _id As Int32
         Dim dlgResult As Windows.Forms.DialogResult
 
         With _fileSorter
@@ -23,7 +23,7 @@ Partial Public Class MainForm
             Dim progressCount As Int32 = 0
             Dim total As Int32 = UBound(_fileSorter.Files) + 1
             _id = 0
-            _c_l = New Generic.Dictionary(Of Integer, IO.FileInfo)()
+            newFiles = New Generic.Dictionary(Of Integer, IO.FileInfo)()
 
             For Each fileName As String In _fileSorter.Files
                 processed += 1
@@ -41,16 +41,16 @@ Partial Public Class MainForm
                     StatusProgressBar.Value = CInt((processed * 50) / total)
                 End If
 
-                Dim _nF As New IO.FileInfo(fileName)
+                Dim file As New IO.FileInfo(fileName)
 
-                _id = RegisterFile(_nF, "")
+                _id = RegisterFile(file, "")
                 If _id > -1 Then
-                    _c_l.Add(_id, _nF)
+                    newFiles.Add(_id, file)
                 End If
 
             Next
 
-            Call AddFilesToList(_c_l)
+            Call AddFilesToList(newFiles)
 
             StatusProgressBar.Value = 0
             Call ShowStatus(Helpers.StringLookup.UnpackString("", 1608678793))
@@ -59,14 +59,14 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub AddFilesToList(ByVal newFiles As Generic.Dictionary(Of Int32, IO.FileInfo))
-        Dim _iL As Int32, total As Int32
+        Dim itemIndex As Int32, total As Int32
         isFileListDirty = True
 
         Dim groupCount As Int32 = groupKeys.Count - 1
         Dim foundIndex As Int32 = -1
         Dim groupIndex As Int32 = -1
-        _iL = -1
-        Dim _iS As Int32 = 0
+        itemIndex = -1
+        Dim doEventsCount As Int32 = 0
         Dim items(newFiles.Count - 1) As ListViewItem
         Dim progressSpan As Int32 = StatusProgressBar.Value
 
@@ -75,21 +75,21 @@ Partial Public Class MainForm
         End If
 
         Dim progressBase As Int32 = 100 - progressSpan
-        Dim _iLv As Int32 = 0
+        Dim processed As Int32 = 0
         total = newFiles.Count
-        Dim _gP As Int32 = 0
+        Dim progressCount As Int32 = 0
 
         Call ShowStatus("Ordering Files...")
 
         For Each pair As Generic.KeyValuePair(Of Int32, IO.FileInfo) In newFiles
-            _iLv += 1
-            _iL += 1
+            processed += 1
+            itemIndex += 1
 
             Dim file As IO.FileInfo = pair.Value
 
-            _iS += 1
-            If _iS = 150 Then
-                _iS = 0
+            doEventsCount += 1
+            If doEventsCount = 150 Then
+                doEventsCount = 0
                 Application.DoEvents()
             End If
 
@@ -140,12 +140,12 @@ Partial Public Class MainForm
                 End If
             End With
 
-            items(_iL) = item
+            items(itemIndex) = item
 
-            _gP += 1
-            If _gP = 80 Then
-                _gP = 0
-                StatusProgressBar.Value = CInt(progressBase + (_iLv * progressSpan) / total)
+            progressCount += 1
+            If progressCount = 80 Then
+                progressCount = 0
+                StatusProgressBar.Value = CInt(progressBase + (processed * progressSpan) / total)
             End If
 
         Next
@@ -172,57 +172,57 @@ Partial Public Class MainForm
 
         ApplyButton.Enabled = False
 
-        Dim _ic_o As New Generic.Dictionary(Of Int32, IO.FileInfo)
+        Dim newFiles As New Generic.Dictionary(Of Int32, IO.FileInfo)
 
-        Dim _iS As Int32 = 0
-        Dim _gP As Int32 = 0, _nF As Int32 = 0
+        Dim doEventsCount As Int32 = 0
+        Dim progressCount As Int32 = 0, processed As Int32 = 0
         Dim total As Int32 = addedFiles.Count
 
         Call ShowStatus(Helpers.StringLookup.UnpackString("", 1108457823))
 
         For Each file As IO.FileInfo In addedFiles
-            _nF += 1
+            processed += 1
 
             Dim _id As Int32 = RegisterFile(file, "")
 
             If _id > -1 Then
-                _ic_o.Add(_id, file)
+                newFiles.Add(_id, file)
             End If
 
-            _iS += 1
-            If _iS = 250 Then
-                _iS = 0
+            doEventsCount += 1
+            If doEventsCount = 250 Then
+                doEventsCount = 0
 
                 Application.DoEvents()
             End If
 
-            _gP += 1
-            If _gP = 100 Then
-                _gP = 0
-                StatusProgressBar.Value = CInt((_nF * 50) / total)
+            progressCount += 1
+            If progressCount = 100 Then
+                progressCount = 0
+                StatusProgressBar.Value = CInt((processed * 50) / total)
             End If
 
         Next
 
-        Call AddFilesToList(_ic_o)
+        Call AddFilesToList(newFiles)
 
         ApplyButton.Enabled = True
 
     End Sub
 
-    Private Function RegisterFile(ByVal _f As IO.FileInfo, _
-                        Optional colN$ = "") As Int32
+    Private Function RegisterFile(ByVal file As IO.FileInfo, _
+                        Optional displayName As String = "") As Int32
 
         Dim _id As Int32
 
-        If Not AppState.KnownPaths.Contains(_f.FullName) Then
+        If Not AppState.KnownPaths.Contains(file.FullName) Then
             _lastFileId += 1
 
-            AppState.Files.Add(_lastFileId, _f)
-            AppState.NamesById.Add(_lastFileId, colN)
+            AppState.Files.Add(_lastFileId, file)
+            AppState.NamesById.Add(_lastFileId, displayName)
 
             AppState.FileIds.Add(_lastFileId)
-            AppState.KnownPaths.Add(_f.FullName)
+            AppState.KnownPaths.Add(file.FullName)
 
             _id = _lastFileId
         Else
@@ -272,7 +272,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub AddActionRow(ByVal action As Actions.IAction, _
-                   Optional ByVal _o% = -1, _
+                   Optional ByVal position As Integer = -1, _
                    Optional ByVal add2Queue As Boolean = True)
 
         Dim rowIndex As Int32
@@ -287,7 +287,7 @@ Partial Public Class MainForm
 
         rowIndex = 0
 
-        If _o = -1 Then
+        If position = -1 Then
             If Not action.HasOptions Then
                 ItemsDataGrid.Rows.Add(add2Queue, icon, action.Name)
             Else
@@ -297,12 +297,12 @@ Partial Public Class MainForm
             rowIndex = ItemsDataGrid.Rows.Count - 1
         Else
             If Not action.HasOptions Then
-                ItemsDataGrid.Rows.Insert(_o, add2Queue, icon, action.Name)
+                ItemsDataGrid.Rows.Insert(position, add2Queue, icon, action.Name)
             Else
-                ItemsDataGrid.Rows.Insert(_o, add2Queue, icon, action.Options.OptionsSummary)
+                ItemsDataGrid.Rows.Insert(position, add2Queue, icon, action.Options.OptionsSummary)
             End If
 
-            rowIndex = _o
+            rowIndex = position
         End If
 
         ItemsDataGrid.Rows(rowIndex).Selected = True
