@@ -18,21 +18,21 @@ Partial Public Class MainForm
         Dim s1 As Size
         Dim newJob As FileEntry
         Dim id As Integer = CInt(e.Item.Tag)
-        Dim item2draw As FileInfo = AppState.Files(id)
-        If fileCache.ContainsKey(item2draw.FullName) Then
-            img = fileCache(item2draw.FullName).Thumbnail
-            s1 = fileCache(item2draw.FullName).ImageSize
+        Dim file As FileInfo = AppState.Files(id)
+        If fileCache.ContainsKey(file.FullName) Then
+            img = fileCache(file.FullName).Thumbnail
+            s1 = fileCache(file.FullName).ImageSize
             If (img.Width < selectedIndex AndAlso s1.Width >= selectedIndex) OrElse (img.Height < selectedIndex AndAlso s1.Height >= selectedIndex) Then
                 img = waitingForm
-                If Not fileCache(item2draw.FullName).Thumbnail Is defaultImage Then fileCache(item2draw.FullName).Thumbnail.Dispose()
-                fileCache(item2draw.FullName) = Nothing
-                fileCache.Remove(item2draw.FullName)
-                newJob.Path = item2draw.FullName
+                If Not fileCache(file.FullName).Thumbnail Is defaultImage Then fileCache(file.FullName).Thumbnail.Dispose()
+                fileCache(file.FullName) = Nothing
+                fileCache.Remove(file.FullName)
+                newJob.Path = file.FullName
                 newJob.ItemIndex = e.ItemIndex
                 If Not pendingJobs.Contains(newJob) Then pendingJobs.Enqueue(newJob)
             End If
         Else
-            job.Path = item2draw.FullName
+            job.Path = file.FullName
             job.ItemIndex = e.ItemIndex
             If Not pendingJobs.Contains(job) Then pendingJobs.Enqueue(job)
             img = waitingForm
@@ -91,7 +91,7 @@ Partial Public Class MainForm
 
         text2draw = ""
         If AppState.NamesById(id) = "" Then
-            text2draw = item2draw.Name
+            text2draw = file.Name
         Else
             text2draw = AppState.NamesById(id)
         End If

@@ -21,7 +21,6 @@ Partial Public Class MainForm
         Me.btnFindNext.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = ""
         Me.btnFilter.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = "" And Me.progressTotal > 0
         Me.txtSearch.Enabled = Me.ItemsButton.Enabled
-        Me.txtSearch.Enabled = Me.ItemsButton.Enabled
     End Sub
 
 #Region "Private Methods"
