@@ -198,8 +198,8 @@ Partial Public Class MainForm
 
 #Region "User Key"
     Private Sub OnListMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim i As ListViewItem = fileListView.GetItemAt(e.X, e.Y)
-        If Not i Is Nothing Then progressTotal = i.Index : btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+        Dim item As ListViewItem = fileListView.GetItemAt(e.X, e.Y)
+        If Not item Is Nothing Then progressTotal = item.Index : btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
     End Sub
 
     Private Sub OnListDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
