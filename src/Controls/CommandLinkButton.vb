@@ -26,7 +26,7 @@ Namespace Controls
             Get
                 Dim cParams As CreateParams = MyBase.CreateParams
                 'BS_COMMANDLINK
-                If NativeMethods.ReadRegistry = True Then
+                If NativeMethods.SystemDrawsCommandLinks = True Then
                     cParams.Style = cParams.Style Or 14
                 End If
                 Return cParams
@@ -38,7 +38,7 @@ Namespace Controls
         Public Sub New()
             InitializeComponent()
 
-            If Not NativeMethods.ReadRegistry = True Then 'running under XP
+            If Not NativeMethods.SystemDrawsCommandLinks = True Then 'running under XP
 
                 'Set the Button's Style
                 Me.FlatStyle = Windows.Forms.FlatStyle.Standard
@@ -105,7 +105,7 @@ Namespace Controls
                 Return _Text
             End Get
             Set(ByVal Value As String)
-                If Not NativeMethods.ReadRegistry = True Then
+                If Not NativeMethods.SystemDrawsCommandLinks = True Then
                     Me.titleLabel.Text = Value
                 Else
                     MyBase.Text = Value
@@ -124,7 +124,7 @@ Namespace Controls
                 Return _CommandLinkNote
             End Get
             Set(ByVal Value As String)
-                If Not NativeMethods.ReadRegistry = True Then
+                If Not NativeMethods.SystemDrawsCommandLinks = True Then
                     Me.subtitleLabel.Text = Value
                 Else
                     NativeMethods.SendMessage(Me.Handle, 5641UI, IntPtr.Zero, Value)
@@ -144,7 +144,7 @@ Namespace Controls
             End Get
             Set(ByVal Value As LinkState)
                 If _CommandLinkButtonType <> Value Then
-                    If Not NativeMethods.ReadRegistry = True Then
+                    If Not NativeMethods.SystemDrawsCommandLinks = True Then
                         Me.FlatStyle = Windows.Forms.FlatStyle.Standard
                         Select Case Value
                             Case LinkState.Off
@@ -193,7 +193,7 @@ Namespace Controls
                 Dim changed As Boolean = False
                 If _CommandLinkMouseOver <> Value Then changed = True
                 _CommandLinkMouseOver = Value
-                If Not NativeMethods.ReadRegistry = True Then
+                If Not NativeMethods.SystemDrawsCommandLinks = True Then
                     If changed Then
                         If Value = True Then
                             Me.titleLabel.ForeColor = _CommandLinkForeColorMouseOver
@@ -229,7 +229,7 @@ Namespace Controls
         End Property
 
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-            If NativeMethods.ReadRegistry = True Then
+            If NativeMethods.SystemDrawsCommandLinks = True Then
 
                 MyBase.OnPaint(e)
 

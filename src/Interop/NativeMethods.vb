@@ -24,7 +24,7 @@ Namespace Interop
         End Property
 
         ' True where the system draws command link buttons itself (Vista on); elsewhere the button draws its own.
-        Friend Shared ReadOnly Property ReadRegistry As Boolean
+        Friend Shared ReadOnly Property SystemDrawsCommandLinks As Boolean
             Get
                 Return IsVistaOrLater
             End Get
