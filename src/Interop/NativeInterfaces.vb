@@ -1,8 +1,8 @@
 Imports System.Runtime.InteropServices
 Namespace Interop
-#Region "PropertyStore Related"
+#Region "Shell Interfaces"
 <ComImportAttribute(), InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIUnknown), GuidAttribute("b4db1657-70d7-485e-8e3e-6fcb5a5c1802")> _
-Friend Interface IDisplayable
+Friend Interface IModalWindow
 
 	''' <summary>
 	''' Shows the specified parent.
@@ -14,7 +14,7 @@ Friend Interface IDisplayable
 End Interface
 
 <ComImportAttribute(), InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIUnknown), GuidAttribute("36116642-D713-4b97-9B83-7484A9D00433")> _
-Friend Interface IControlEventSink
+Friend Interface IFileDialogControlEvents
 
 	''' <summary>
 	''' Called when [item selected].
@@ -22,30 +22,30 @@ Friend Interface IControlEventSink
 	''' <param name="pvc">The pvc.</param>
 	''' <param name="hostId">The host id.</param>
 	''' <param name="commandId">The command id.</param>
-	Sub OnItemSelected(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IControlHost, <InAttribute()> ByVal hostId As Integer, <InAttribute()> ByVal commandId As Integer)
+	Sub OnItemSelected(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IFileDialogCustomize, <InAttribute()> ByVal hostId As Integer, <InAttribute()> ByVal commandId As Integer)
 	''' <summary>
 	''' Called when [button clicked].
 	''' </summary>
 	''' <param name="pvc">The pvc.</param>
 	''' <param name="commandId">The command id.</param>
-	Sub OnButtonClicked(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IControlHost, <InAttribute()> ByVal commandId As Integer)
+	Sub OnButtonClicked(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IFileDialogCustomize, <InAttribute()> ByVal commandId As Integer)
 	''' <summary>
 	''' Called when [check button toggled].
 	''' </summary>
 	''' <param name="pvc">The pvc.</param>
 	''' <param name="commandId">The command id.</param>
 	''' <param name="state">if set to <c>true</c> [state].</param>
-	Sub OnCheckButtonToggled(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IControlHost, <InAttribute()> ByVal commandId As Integer, <InAttribute()> ByVal state As Boolean)
+	Sub OnCheckButtonToggled(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IFileDialogCustomize, <InAttribute()> ByVal commandId As Integer, <InAttribute()> ByVal state As Boolean)
 	''' <summary>
 	''' Called when [control activating].
 	''' </summary>
 	''' <param name="pvc">The pvc.</param>
 	''' <param name="controlId">The control id.</param>
-	Sub OnControlActivating(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IControlHost, <InAttribute()> ByVal controlId As Integer)
+	Sub OnControlActivating(<InAttribute(), MarshalAs(UnmanagedType.Interface)> ByVal pvc As IFileDialogCustomize, <InAttribute()> ByVal controlId As Integer)
 End Interface
 
 <ComImportAttribute(), InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIUnknown), GuidAttribute("B63EA76D-1F85-456F-A19C-48159EFA858B")> _
-Friend Interface IItemArray
+Friend Interface IShellItemArray
 
 	''' <summary>
 	''' Binds to a handler.
@@ -86,7 +86,7 @@ Friend Interface IItemArray
 	''' </summary>
 	''' <param name="dwIndex">Index of the DW.</param>
 	''' <param name="ppsi">The ppsi.</param>
-	Sub GetItemAt(<InAttribute()> ByVal dwIndex As UInteger, <Out(), MarshalAs(UnmanagedType.Interface)> ByRef ppsi As IArrayItem)
+	Sub GetItemAt(<InAttribute()> ByVal dwIndex As UInteger, <Out(), MarshalAs(UnmanagedType.Interface)> ByRef ppsi As IShellItem)
 	''' <summary>
 	''' Enums the items.
 	''' </summary>

@@ -10,7 +10,7 @@ Namespace Interop
             Friend PropertyId As Integer
         End Structure
 
-        ' How IItemArray.GetAttributes combines the attributes of its items.
+        ' How IShellItemArray.GetAttributes combines the attributes of its items.
         Friend Enum PropertyAttribute
             [And] = 1
             [Or] = 2
