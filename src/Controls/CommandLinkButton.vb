@@ -8,7 +8,7 @@ Namespace Controls
 
         Private _CommandLinkButtonType As LinkState
         Private _CommandLinkMouseOver As Boolean
-        Private _CommandLinkDefault As Boolean
+        Private _CommandLinkShowBorder As Boolean
         Private _CommandLinkForeColor As Color
         Private _CommandLinkForeColorMouseOver As Color
         Private _Text As String
@@ -218,11 +218,11 @@ Namespace Controls
 
         Private Property ShowBorder() As Boolean
             Get
-                Return _CommandLinkDefault
+                Return _CommandLinkShowBorder
             End Get
             Set(ByVal Value As Boolean)
-                If _CommandLinkDefault <> Value Then
-                    _CommandLinkDefault = Value
+                If _CommandLinkShowBorder <> Value Then
+                    _CommandLinkShowBorder = Value
                     Me.Invalidate()
                 End If
             End Set
