@@ -36,16 +36,14 @@ Public Class Tips
             Return
         End If
 
-        Dim imp As Integer = Math.Max(Math.Min(i, _tips.Length - 1), 0)
-
-        currentTip = imp
+        currentTip = Math.Max(Math.Min(i, _tips.Length - 1), 0)
         DisplayTipText(_tips(currentTip))
         refreshTitle()
     End Sub
 
-    Private Sub DisplayTipText(ByVal tt As String)
+    Private Sub DisplayTipText(ByVal tipText As String)
         Dim gr As Drawing.Graphics = Drawing.Graphics.FromHwnd(IntPtr.Zero)
-        Dim s As Drawing.SizeF = gr.MeasureString(tt, TipLabel.Font)
+        Dim s As Drawing.SizeF = gr.MeasureString(tipText, TipLabel.Font)
         gr.Dispose()
         If s.Width <= TipLabel.Width - 15 Then
             If MoreLabel.Visible Then
@@ -57,15 +55,15 @@ Public Class Tips
 
 
         Else
-            Tooltip.SetSuperTooltip(TipLabel, New DevComponents.DotNetBar.SuperTooltipInfo("", "", tt, Nothing, Nothing, CType(16, DevComponents.DotNetBar.eTooltipColor)))
-            Tooltip.SetSuperTooltip(MoreLabel, New DevComponents.DotNetBar.SuperTooltipInfo("", "", tt, Nothing, Nothing, CType(16, DevComponents.DotNetBar.eTooltipColor)))
+            Tooltip.SetSuperTooltip(TipLabel, New DevComponents.DotNetBar.SuperTooltipInfo("", "", tipText, Nothing, Nothing, CType(16, DevComponents.DotNetBar.eTooltipColor)))
+            Tooltip.SetSuperTooltip(MoreLabel, New DevComponents.DotNetBar.SuperTooltipInfo("", "", tipText, Nothing, Nothing, CType(16, DevComponents.DotNetBar.eTooltipColor)))
             If Not MoreLabel.Visible Then
                 TipLabel.Width -= 13
                 MoreLabel.Visible = True
             End If
 
         End If
-        TipLabel.Text = tt
+        TipLabel.Text = tipText
     End Sub
 
     Private Sub refreshTitle()

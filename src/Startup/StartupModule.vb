@@ -17,7 +17,7 @@ Module StartupModule
             Exit Sub
         End If
 
-        Dim reader As New IO.StreamReader(CType(stream, IO.Stream))
+        Dim reader As New IO.StreamReader(stream)
 
         Dim n As String
         Dim cur As Integer
