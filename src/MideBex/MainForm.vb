@@ -8,7 +8,7 @@ Namespace MideBex
 
         Private Sub LoadCodecs()
             Dim error_ As Boolean
-            Dim IDecode As Object = Nothing
+            Dim codec As Object = Nothing
 
             Dim DecoderTypeKey As Integer = -1
 
@@ -33,7 +33,7 @@ Namespace MideBex
 
                             error_ = False
                             Try
-                                IDecode = DecoderType.InvokeMember(Helpers.StringLookup.UnpackString("", 1198613594), Reflection.BindingFlags.CreateInstance, Nothing, IDecode, Nothing)
+                                codec = DecoderType.InvokeMember(Helpers.StringLookup.UnpackString("", 1198613594), Reflection.BindingFlags.CreateInstance, Nothing, codec, Nothing)
 
                             Catch ex As Exception
                                 error_ = True
@@ -48,14 +48,14 @@ Namespace MideBex
                             If Not error_ Then
 
                                 If DecoderType.GetInterface("Formats.IEncoder", True) Is GetType(Formats.IEncoder) Then
-                                    AppState.Encoders.Add(DecoderTypeKey, New Formats.EncoderInfo(CStr(IDecode.Name), CStr(IDecode.EXT), CStr(IDecode.Description), CStr(IDecode.ToString), CType(IDecode, Formats.IEncoder)))
+                                    AppState.Encoders.Add(DecoderTypeKey, New Formats.EncoderInfo(CStr(codec.Name), CStr(codec.EXT), CStr(codec.Description), CStr(codec.ToString), CType(codec, Formats.IEncoder)))
                                 End If
 
                                 If DecoderType.GetInterface(Helpers.StringLookup.UnpackString("", 1755869531), True) Is GetType(Formats.IDecoder) Then
-                                    AppState.Decoders.Add(DecoderTypeKey, New Formats.DecoderInfo(CStr(IDecode.Name), CStr(IDecode.EXT), CStr(IDecode.Description), CStr(IDecode.ToString), CType(IDecode, Formats.IDecoder)))
+                                    AppState.Decoders.Add(DecoderTypeKey, New Formats.DecoderInfo(CStr(codec.Name), CStr(codec.EXT), CStr(codec.Description), CStr(codec.ToString), CType(codec, Formats.IDecoder)))
                                 End If
 
-                                CodecRegistry.RegisterAliases(CStr(IDecode.FormatName), DecoderTypeKey)
+                                CodecRegistry.RegisterAliases(CStr(codec.FormatName), DecoderTypeKey)
                             End If
                         End If
 
@@ -83,24 +83,24 @@ Namespace MideBex
 
                 If ScriptFile.Contains(Helpers.StringLookup.UnpackString("", 1362034505)) Then Continue For
 
-                Dim execIa As Reflection.Assembly
+                Dim pluginAssembly As Reflection.Assembly
                 Try
-                    execIa = Reflection.Assembly.LoadFrom(ScriptFile)
+                    pluginAssembly = Reflection.Assembly.LoadFrom(ScriptFile)
                 Catch ex As BadImageFormatException
                     Continue For
                 End Try
 
-                For Each execIatype As Type In execIa.GetTypes
+                For Each actionType As Type In pluginAssembly.GetTypes
 
-                    If Not execIatype.GetInterface("Actions.IAction", True) Is GetType(Actions.IAction) Then
+                    If Not actionType.GetInterface("Actions.IAction", True) Is GetType(Actions.IAction) Then
                         Continue For
                     End If
 
-                    StartupModule.ShowStatusMessage("Loading actions from " & execIatype.Name)
+                    StartupModule.ShowStatusMessage("Loading actions from " & actionType.Name)
 
                     error_ = False
                     Try
-                        id = CType(execIatype.InvokeMember("", Reflection.BindingFlags.CreateInstance, Nothing, id, Nothing), Actions.IAction)
+                        id = CType(actionType.InvokeMember("", Reflection.BindingFlags.CreateInstance, Nothing, id, Nothing), Actions.IAction)
 
                     Catch ex As Exception
                         error_ = True
@@ -109,14 +109,14 @@ Namespace MideBex
                             msgStr = Helpers.StringLookup.UnpackString("", 77510655) & ex.InnerException.Message
                         End If
 
-                        MessageBox.Show("can't load '" & execIatype.Name & "'" & vbCrLf & "from '" & execIatype.Assembly.Location & "'" & vbCrLf & "by '" & CType(execIatype.Assembly.GetCustomAttributes(GetType(System.Reflection.AssemblyCompanyAttribute), False).FirstOrDefault(), System.Reflection.AssemblyCompanyAttribute)?.Company & "'." & vbCrLf & ex.Message & msgStr, "Error during action load", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        MessageBox.Show("can't load '" & actionType.Name & "'" & vbCrLf & "from '" & actionType.Assembly.Location & "'" & vbCrLf & "by '" & CType(actionType.Assembly.GetCustomAttributes(GetType(System.Reflection.AssemblyCompanyAttribute), False).FirstOrDefault(), System.Reflection.AssemblyCompanyAttribute)?.Company & "'." & vbCrLf & ex.Message & msgStr, "Error during action load", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End Try
 
                     If error_ Then Continue For
 
                     FilterCount += 1
 
-                    AppState.ActionTypes.Add(FilterCount, execIatype)
+                    AppState.ActionTypes.Add(FilterCount, actionType)
                     Dim IAction_Name As String = id.Name
 
                     'add a new category in case it is not
