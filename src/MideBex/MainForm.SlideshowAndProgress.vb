@@ -31,35 +31,35 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnThumbnailLoaded(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        isRetrying = True
+        isSlideReady = True
         progressInfo.ShowImage()
     End Sub
 
     Private Function ShowImageAt(ByVal index As Integer) As Boolean
 
-        Dim i As Integer
-        Dim r As Random
-        Dim imageFormat As Integer
+        Dim effect As Integer
+        Dim randomizer As Random
+        Dim fileId As Integer
         Dim fileInfo As FileInfo
 
-        If Not isRetrying Then Return False
+        If Not isSlideReady Then Return False
 
-        isRetrying = False
+        isSlideReady = False
 
-        imageFormat = CInt(fileListView.Items(index).Tag)
-        fileInfo = AppState.Files(imageFormat)
+        fileId = CInt(fileListView.Items(index).Tag)
+        fileInfo = AppState.Files(fileId)
         Dim bmp As Image = CodecRegistry.GetDecoder(fileInfo.Extension).Decoder.Decode(fileInfo.FullName)
 
         If bmp Is Nothing Then
             processor.Image = My.Resources.noimage
-            progressInfo.UpdateImage((index + 1), fileListView.Items.Count, fileInfo, AppState.NamesById(imageFormat), PixelFormat.Undefined, True)
+            progressInfo.UpdateImage((index + 1), fileListView.Items.Count, fileInfo, AppState.NamesById(fileId), PixelFormat.Undefined, True)
         Else
             processor.Image = bmp
-            progressInfo.UpdateImage((index + 1), fileListView.Items.Count, fileInfo, AppState.NamesById(imageFormat), bmp.PixelFormat, False)
+            progressInfo.UpdateImage((index + 1), fileListView.Items.Count, fileInfo, AppState.NamesById(fileId), bmp.PixelFormat, False)
         End If
 
-        r = New Random
-        i = r.Next(1, 56) - 1
+        randomizer = New Random
+        effect = randomizer.Next(1, 56) - 1
 
         Dim selected As New List(Of Integer)
 
@@ -74,7 +74,7 @@ Partial Public Class MainForm
         fileListView.Items(index).Selected = True
         fileListView.EnsureVisible(index)
 
-        processor.Start(CType(i, ImageTransitionControl.TipoEfecto))
+        processor.Start(CType(effect, ImageTransitionControl.TipoEfecto))
 
         Return True
 
@@ -83,22 +83,22 @@ Partial Public Class MainForm
     Private Sub OnSlideTick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         refreshInterval = refreshInterval + 1
 
-        If retryCount >= (fileListView.Items.Count - 1) Then
-            retryCount = 0
+        If slideIndex >= (fileListView.Items.Count - 1) Then
+            slideIndex = 0
         Else
-            retryCount = retryCount + 1
+            slideIndex = slideIndex + 1
         End If
 
-        If Not ShowImageAt(retryCount) Then
-            retryCount = retryCount - 1
+        If Not ShowImageAt(slideIndex) Then
+            slideIndex = slideIndex - 1
         End If
 
-        If retryCount < 0 Then retryCount = fileListView.Items.Count - 1
+        If slideIndex < 0 Then slideIndex = fileListView.Items.Count - 1
 
     End Sub
 
     Friend Sub StepSelection(ByVal Forward As Boolean, ByVal ItemCount As Integer, ByVal loopItems As Boolean)
-        Dim i As Integer = retryCount
+        Dim i As Integer = slideIndex
 
         If Forward Then
             i = i + ItemCount
@@ -109,7 +109,7 @@ Partial Public Class MainForm
         End If
 
         If Not loopItems Then
-            retryCount = i
+            slideIndex = i
             Exit Sub
         End If
 
@@ -118,7 +118,7 @@ Partial Public Class MainForm
         progressInfo.SlideshowActive = False
 
         If ShowImageAt(i) Then
-            retryCount = i
+            slideIndex = i
         End If
 
     End Sub
@@ -164,7 +164,7 @@ Partial Public Class MainForm
             If Current > (fileListView.Items.Count - 1) Then Current = 0
         End If
 
-        retryCount = Current
+        slideIndex = Current
         ShowImageAt(Current)
         refreshTimer.Enabled = True
     End Sub
@@ -305,14 +305,14 @@ Partial Public Class MainForm
         If _loadingSettings Then Exit Sub
 
         If EleventhComboBox.SelectedIndex > 0 Then
-            Dim einf As EncoderInfo = AppState.Encoders(selectedIndexes(EleventhComboBox.SelectedIndex))
-            Dim enc As IEncoder = einf.Encoder
+            Dim selectedEncoder As EncoderInfo = AppState.Encoders(selectedIndexes(EleventhComboBox.SelectedIndex))
+            Dim encoder As IEncoder = selectedEncoder.Encoder
 
             PanelEx3.Controls.Clear()
 
-            If enc.HasOptions Then
+            If encoder.HasOptions Then
                 With PanelEx3
-                    Dim c As Control = enc.EncoderOptionsPage
+                    Dim c As Control = encoder.EncoderOptionsPage
 
                     .Controls.Add(c)
                 End With

@@ -65,8 +65,8 @@ Partial Public Class MainForm
     Private isSingleView As Boolean = False
     Private refreshTimer As New System.Windows.Forms.Timer()
     Private refreshInterval As Integer = 0
-    Private retryCount As Integer = 0
-    Private isRetrying As Boolean = True
+    Private slideIndex As Integer = 0
+    Private isSlideReady As Boolean = True
     Private isBackground As Boolean = False
     Private threadCount As Integer = -1
     Private hasChanges As Boolean = False
