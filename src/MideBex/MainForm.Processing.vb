@@ -60,10 +60,10 @@ Partial Public Class MainForm
 
 #Region "Handlers"
 
-    Private Sub AppendLog2(ByVal sXMLQuery As String)
+    Private Sub AppendLog2(ByVal line As String)
 
         If TitleTextBox.Text.Length > 30000 Then TitleTextBox.Text = ""
-        TitleTextBox.Text = Now & " Line added: " & sXMLQuery & vbCrLf & TitleTextBox.Text
+        TitleTextBox.Text = Now & " Line added: " & line & vbCrLf & TitleTextBox.Text
 
     End Sub
 
@@ -82,15 +82,15 @@ Partial Public Class MainForm
             Me.Invoke(New MethodInvoker(AddressOf UpdateProgress))
         Else
 
-            Dim p As Integer = CInt((nextIndex / AppState.FileIds.Count) * 100)
+            Dim percent As Integer = CInt((nextIndex / AppState.FileIds.Count) * 100)
 
-            If p < 0 Then
-                p = 0
-            ElseIf p > 100 Then
-                p = 100
+            If percent < 0 Then
+                percent = 0
+            ElseIf percent > 100 Then
+                percent = 100
             End If
 
-            StatusProgressBar.Value = p
+            StatusProgressBar.Value = percent
 
         End If
     End Sub
@@ -116,7 +116,7 @@ Partial Public Class MainForm
         Dim workImage As System.Drawing.Image = Nothing
         Dim Result As AppState.SortKey
 
-    Inc1:
+    NextFile:
 
         If nextIndex > AppState.FileIds.Count - 1 Then GoTo Done
 
@@ -129,9 +129,9 @@ Partial Public Class MainForm
 
         If index > AppState.FileIds.Count - 1 Then GoTo Done
 
-        Dim i As Integer = GetItemIndex(index)
+        Dim fileId As Integer = GetItemIndex(index)
 
-        Dim iFileInfo As FileInfo = AppState.Files(i)
+        Dim iFileInfo As FileInfo = AppState.Files(fileId)
 
         Dim NameBase As String = Helpers.StringLookup.UnpackString("", 1635879693) & CStr(index)
         Dim NameBase2 As String = Helpers.StringLookup.UnpackString("", 1834555716) & CStr(index)
@@ -189,7 +189,7 @@ Partial Public Class MainForm
         Result.PrimaryKey = iFileInfo.FullName
         Result.SecondaryKey = SaveFilename
         Result.TertiaryKey = SaveFilename2
-        Result.Label = AppState.NamesById(i)
+        Result.Label = AppState.NamesById(fileId)
         Result.Rank = index
 
         UpdateProgress()
@@ -249,7 +249,7 @@ Partial Public Class MainForm
 
         Saved = False
 
-        Dim newimage As System.Drawing.Image = CType(CodecHelper.CreateThumbnail(workImage, currentSettings.Quality, currentSettings.Opacity), System.Drawing.Image)
+        Dim newimage As System.Drawing.Image = CodecHelper.CreateThumbnail(workImage, currentSettings.Quality, currentSettings.Opacity)
 
         Try
 
@@ -283,7 +283,7 @@ Partial Public Class MainForm
         If workImage IsNot Nothing Then workImage.Dispose()
         workImage = Nothing
 
-        GoTo Inc1
+        GoTo NextFile
 
     Done:
 
@@ -309,7 +309,7 @@ Partial Public Class MainForm
 
             PreviewBrowser.Navigate(Helpers.StringLookup.UnpackString("", 1138727823) + currentSettings.ExportFolder + Helpers.StringLookup.UnpackString("", 1280301761))
 
-            AppendLog2("Files  Complete: " + savedCount.ToString + " With taking, " + CType(Now - lastScan, TimeSpan).ToString)
+            AppendLog2("Files  Complete: " + savedCount.ToString + " With taking, " + (Now - lastScan).ToString)
 
             StatusLabel.Text = "Procesing Complete."
 
