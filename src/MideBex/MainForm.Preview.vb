@@ -338,14 +338,14 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Loads the specific file and sets ImageSource to it.
     ''' </summary>
-    ''' <param name="FS">File Path</param>
+    ''' <param name="filePath">File Path</param>
     ''' <remarks></remarks>
-    Private Sub LoadImageFile(ByVal FS As String)
-        Dim fi As New FileInfo(FS)
+    Private Sub LoadImageFile(ByVal filePath As String)
+        Dim fi As New FileInfo(filePath)
         Try
-            Dim defaultimage As Image = CodecRegistry.GetDecoder(fi.Extension).Decoder.Decode(fi.FullName)
-            If defaultimage Is Nothing Then Exit Sub
-            currentImage = defaultimage
+            Dim picture As Image = CodecRegistry.GetDecoder(fi.Extension).Decoder.Decode(fi.FullName)
+            If picture Is Nothing Then Exit Sub
+            currentImage = picture
             ResetAndRefreshImages()
         Catch
         End Try
@@ -358,8 +358,8 @@ Partial Public Class MainForm
     ''' <param name="loadRandom">If True and the search found files, a random file from the search results will be loaded. Otherwise the app's Default Image will be loaded.</param>
     Private Sub LoadImage(Optional ByVal loadRandom As Boolean = True)
         If AppState.Files.Count <> 0 AndAlso loadRandom Then
-            Dim ldi As Random = New Random()
-            Dim fi As FileInfo = AppState.Files.Item(AppState.FileIds.Item(ldi.[Next](1, AppState.FileIds.Count + 1) - 1))
+            Dim randomizer As Random = New Random()
+            Dim fi As FileInfo = AppState.Files.Item(AppState.FileIds.Item(randomizer.[Next](1, AppState.FileIds.Count + 1) - 1))
             currentImage = CodecRegistry.GetDecoder(fi.Extension).Decoder.Decode(fi.FullName)
         Else
             currentImage = CType(My.Resources.defaultimage.Clone, Image)
