@@ -89,9 +89,7 @@ Partial Public Class MainForm
     Private Function BuildActionNames(ByVal items As List(Of SerializableActionSequenceItem)) As String
         Dim irResult As String = ""
         For Each iAction As SerializableActionSequenceItem In items
-            Dim irName As String = ""
-            irName = iAction.ActionName
-            irResult &= irName + String.Intern(Helpers.StringLookup.UnpackString("", 585175378))
+            irResult &= iAction.ActionName + String.Intern(Helpers.StringLookup.UnpackString("", 585175378))
         Next
         Return Strings.Left(irResult, irResult.Length - 4)
     End Function
@@ -130,7 +128,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub LoadSavedSequence(ByVal index As Integer, Optional ByVal clearFirst As Boolean = True)
-        Dim liBF As Boolean = AppState.PreviewSettings.LivePreview
+        Dim livePreview As Boolean = AppState.PreviewSettings.LivePreview
         Dim irMemStream As MemoryStream
         Try
             AppState.PreviewSettings.LivePreview = False
@@ -161,17 +159,17 @@ Partial Public Class MainForm
             ShowOptionsPage(irFilter.OptionsPage, irFilter.Name)
 
             RefreshPreview(False)
-            AppState.PreviewSettings.LivePreview = liBF
+            AppState.PreviewSettings.LivePreview = livePreview
 
         Catch irEx As Exception
             Dim sMessage As String = irEx.Message
-            Dim sCaption As String = ""
+            Dim innerMessage As String = ""
             If irEx.InnerException IsNot Nothing Then
-                sCaption = String.Intern(Helpers.StringLookup.UnpackString("", 2111727378)) + irEx.InnerException.Message
+                innerMessage = String.Intern(Helpers.StringLookup.UnpackString("", 2111727378)) + irEx.InnerException.Message
             End If
             If irMemStream IsNot Nothing Then irMemStream.Close()
             isLoading = False
-            AppState.PreviewSettings.LivePreview = liBF
+            AppState.PreviewSettings.LivePreview = livePreview
 
             Dim irItem As SavedSequence = pageSettings(index)
             Dim irMsgArray(7) As String
@@ -179,7 +177,7 @@ Partial Public Class MainForm
             irMsgArray(1) = irItem.Title
             irMsgArray(2) = String.Intern(Helpers.StringLookup.UnpackString("", 1156563704))
             irMsgArray(3) = sMessage
-            irMsgArray(4) = sCaption
+            irMsgArray(4) = innerMessage
             irMsgArray(5) = String.Intern(Helpers.StringLookup.UnpackString("", 836534625))
             irMsgArray(6) = irItem.Title
             irMsgArray(7) = String.Intern(Helpers.StringLookup.UnpackString("", 1055576722))
