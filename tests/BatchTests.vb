@@ -52,7 +52,7 @@ Public Class BatchTests
                     App.CallForm("ClearAll")
                     App.CallForm("ClearActions")
                     App.Form.keepNameCheck.Checked = True
-                    App.Form.EleventhComboBox.SelectedIndex = 0
+                    App.Form.OutputEncoderComboBox.SelectedIndex = 0
                     If App.Form.btnContinueWithErrors.Checked <> ContinueOnError Then App.Form.btnContinueWithErrors.PerformClick()
                     Dim threadButtons() As DevComponents.DotNetBar.ButtonItem = {App.Form.btnProcessThreadsNList, App.Form.btnProcessThreads2, App.Form.btnProcessThreads4, App.Form.btnProcessThreadsNMax}
                     threadButtons(Math.Min(Math.Max(ThreadMode, 1), 4) - 1).PerformClick()
@@ -70,7 +70,7 @@ Public Class BatchTests
         Dim out As String = Path.Combine(Dir, "out")
         Try
             Dim optionsPage As Control = App.Run(Function()
-                                                     App.Form.EleventhComboBox.SelectedIndex = App.Form.EleventhComboBox.Items.Cast(Of Object)().ToList().FindIndex(Function(item) CStr(item).StartsWith("JPEG"))
+                                                     App.Form.OutputEncoderComboBox.SelectedIndex = App.Form.OutputEncoderComboBox.Items.Cast(Of Object)().ToList().FindIndex(Function(item) CStr(item).StartsWith("JPEG"))
                                                      App.Form.PreviewView.FolderPath = out
                                                      App.Form.nameNewCheck.Checked = True
                                                      App.Form.uteNameNew.Text = "pic_##"

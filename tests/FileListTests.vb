@@ -133,14 +133,14 @@ Public Class FileListTests
                                                                                                                               AppFixture.Click(If(ok, builder.OkButton, builder.CancelButton))
                                                                                                                           End Sub))
                     End Sub
-        Run(Sub() F.NinthComboBox.Text = "b")
+        Run(Sub() F.FileNameComboBox.Text = "b")
         build(False)
-        Assert.Equal({"b", "b"}, {opened, Run(Function() F.NinthComboBox.Text)})
+        Assert.Equal({"b", "b"}, {opened, Run(Function() F.FileNameComboBox.Text)})
         build(True)
-        Assert.Equal("^[0-9]", Run(Function() F.NinthComboBox.Text))
-        Scan(New Search With {.Folder = Folder, .FileName = Run(Function() F.NinthComboBox.Text)}, False)
+        Assert.Equal("^[0-9]", Run(Function() F.FileNameComboBox.Text))
+        Scan(New Search With {.Folder = Folder, .FileName = Run(Function() F.FileNameComboBox.Text)}, False)
         Assert.Equal({a}, Listed())
-        Run(Sub() F.NinthComboBox.Text = "")
+        Run(Sub() F.FileNameComboBox.Text = "")
     End Sub
 
     Private Function M(file As String, options As Search) As Boolean
@@ -198,12 +198,12 @@ Public Class FileListTests
         AddToList(a, b)
         Run(Sub()
                 App.CallForm("BeginLabelEdit", F.fileListView, New LabelEditEventArgs(1))
-                Dim editor As TextBox = F.ThirdExpandablePanel.Controls.OfType(Of TextBox)().Single()
+                Dim editor As TextBox = F.FilesExpandablePanel.Controls.OfType(Of TextBox)().Single()
                 editor.Text = "Beach"
                 RaiseOn(editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                 App.CallForm("SaveListToFile", listFile)
             End Sub)
-        Assert.Empty(Run(Function() F.ThirdExpandablePanel.Controls.OfType(Of TextBox)()))
+        Assert.Empty(Run(Function() F.FilesExpandablePanel.Controls.OfType(Of TextBox)()))
         Dim saved As String() = File.ReadAllLines(listFile, Text.Encoding.UTF32)
         Assert.True(saved.Length = 2 AndAlso saved(0).StartsWith(a) AndAlso saved(1).StartsWith(b) AndAlso saved(1).EndsWith("Beach"))
         ' The loader splits on its own hidden separator (not the one the saver writes), so the test writes the list with it.
@@ -218,9 +218,9 @@ Public Class FileListTests
     Public Sub Views_DetailsAndThumbnailsLoadedInBackground_WithTooltip()
         Dim a = MakeImage("a.png", 300, 200)
         AddToList(a, MakeImage("b.png", 40, 30))
-        Run(Sub() F.SecondaryButton.PerformClick())
+        Run(Sub() F.DetailsViewButton.PerformClick())
         Assert.Equal(View.Details, Run(Function() F.fileListView.View))
-        Run(Sub() F.PrimaryButton.PerformClick())
+        Run(Sub() F.ThumbnailsViewButton.PerformClick())
         Assert.True(Run(Function() F.fileListView.View = View.Tile AndAlso F.fileListView.OwnerDraw))
         Dim cache = CType(FormField("fileCache"), Dictionary(Of String, CachedEntry))
         Run(Sub() F.fileListView.Refresh())
@@ -313,7 +313,7 @@ Public Class FileListTests
         AddToList(a, b)
         Run(Sub()
                 F.fileListView.Items(1).Selected = True
-                F.SelectionButton3.PerformClick()
+                F.CopyToClipboardButton.PerformClick()
             End Sub)
         Assert.Equal({b}, Run(Function() Clipboard.GetFileDropList().Cast(Of String)().ToArray()))
     End Sub

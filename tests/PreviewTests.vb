@@ -61,7 +61,7 @@ Public Class PreviewTests
             If Form.LivePreviewButton.Checked Then Form.LivePreviewButton.PerformClick()
             If Form.SyncViewButton.Checked Then Form.SyncViewButton.PerformClick()
             Form.SingleViewButton.PerformClick()
-            Form.MainTabControl.SelectedTab = Form.FirstTab
+            Form.MainTabControl.SelectedTab = Form.FilesTab
             App.CallForm("ClearSnapshots", True)
             FormField("currentImage").SetValue(Form, Nothing)
             Form.LeftImageView.Image = Nothing
@@ -111,8 +111,8 @@ Public Class PreviewTests
                 Assert.False(Clipboard.ContainsImage())
                 ListFiles(files)
                 ItemOf("b.jpg").Selected = True
-                Form.SelectionButton4.PerformClick()
-                Assert.Same(Form.SecondTab, Form.MainTabControl.SelectedTab)
+                Form.PreviewSelectedButton.PerformClick()
+                Assert.Same(Form.PreviewTab, Form.MainTabControl.SelectedTab)
             End Sub)
             Assert.Equal(New Size(30, 50), Shown(Form.LeftImageView))
             Dim after As Integer = (App.Run(Function() ItemOf("b.jpg").Index) + 1) Mod 3
@@ -219,13 +219,13 @@ Public Class PreviewTests
                 Form._btnSaveSnapshot.PerformClick()
                 Assert.Equal(2, Form.SnapshotPanel.Items.Count)
                 Form.SnapshotPanel.Items(1).PerformClick()
-                Assert.True(Form.ThirdButton.Enabled)
+                Assert.True(Form.DeleteSnapshotButton.Enabled)
             End Sub)
             Assert.Equal(New Size(50, 30), Shown(Form.RightImageView))
             App.Run(Sub()
-                Form.ThirdButton.PerformClick()
+                Form.DeleteSnapshotButton.PerformClick()
                 Assert.Equal(1, Form.SnapshotPanel.Items.Count)
-                Assert.False(Form.ThirdButton.Enabled)
+                Assert.False(Form.DeleteSnapshotButton.Enabled)
             End Sub)
             Assert.Equal(New Size(40, 30), Shown(Form.RightImageView))
             ' A new image starts again from its original snapshot alone, with nothing to delete.
@@ -234,7 +234,7 @@ Public Class PreviewTests
                 Form.SnapshotPanel.Items(1).PerformClick()
                 App.CallForm("LoadImageFile", MakeImage("b.png", 20, 20))
                 Assert.Equal(1, Form.SnapshotPanel.Items.Count)
-                Assert.False(Form.ThirdButton.Enabled)
+                Assert.False(Form.DeleteSnapshotButton.Enabled)
             End Sub)
         Finally
             Reset()

@@ -19,7 +19,7 @@ Public Class WorkspaceTests
         ' plug-in) holds, in the order of their categories.
         Assert.Equal({"Layer", "Widen", "Resize", "Widen"}, galleryNames)
         ' The list's first entry, then the built-in codec's six encoders (all images, BMP, PNG, GIF, JPEG, TIFF).
-        Assert.Equal(7, App.Run(Function() App.Form.EleventhComboBox.Items.Count))
+        Assert.Equal(7, App.Run(Function() App.Form.OutputEncoderComboBox.Items.Count))
         Assert.True(App.NoticeAnswered)
         Assert.False(App.Run(Function() Application.OpenForms.OfType(Of MideBex.EvaluationExpiredForm)().Any(Function(notice) notice.Visible)))
         Assert.Contains(App.TipAtStart, App.FirstTabTips)

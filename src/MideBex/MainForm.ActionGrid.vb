@@ -167,13 +167,13 @@ Namespace MideBex
         End Sub
 
         Private Sub UpdateToolbarState()
-            FourteenthButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0 AndAlso ItemsDataGrid.SelectedRows(0).Index > 0
-            InsertButton.Enabled = FourteenthButton.Enabled
-            TenthButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0 AndAlso ItemsDataGrid.SelectedRows(0).Index < ItemsDataGrid.Rows.Count - 1
-            FormatButton.Enabled = TenthButton.Enabled
+            MoveUpButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0 AndAlso ItemsDataGrid.SelectedRows(0).Index > 0
+            InsertButton.Enabled = MoveUpButton.Enabled
+            MoveDownButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0 AndAlso ItemsDataGrid.SelectedRows(0).Index < ItemsDataGrid.Rows.Count - 1
+            FormatButton.Enabled = MoveDownButton.Enabled
             ClearAllButton.Enabled = ItemsDataGrid.Rows.Count > 0
-            ThirteenthButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0
-            TableButton.Enabled = ThirteenthButton.Enabled
+            DeleteActionButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0
+            TableButton.Enabled = DeleteActionButton.Enabled
             SaveSequenceButton.Enabled = ItemsDataGrid.Rows.Count > 0
             ConfigureButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0
             ViewButton.Enabled = ConfigureButton.Enabled
@@ -189,7 +189,7 @@ Namespace MideBex
             End If
         End Sub
 
-        Private Sub OpenSelectedAction(ByVal sender As Object, ByVal e As EventArgs) Handles ThirteenthButton.Click, TableButton.Click
+        Private Sub OpenSelectedAction(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteActionButton.Click, TableButton.Click
             If ItemsDataGrid.SelectedRows.Count > 0 Then
                 RemoveAction(ItemsDataGrid.SelectedRows(0).Index, True)
             End If
@@ -312,7 +312,7 @@ Namespace MideBex
             End If
         End Sub
 
-        Private Sub MoveSelectedDown(ByVal sender As Object, ByVal e As EventArgs) Handles FourteenthButton.Click
+        Private Sub MoveSelectedDown(ByVal sender As Object, ByVal e As EventArgs) Handles MoveUpButton.Click
             If ItemsDataGrid.SelectedRows.Count > 0 Then
                 MoveActionItem(ItemsDataGrid.SelectedRows(0).Index, -1)
             End If

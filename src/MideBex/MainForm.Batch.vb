@@ -42,7 +42,7 @@ Partial Public Class MainForm
             Return
         End If
         batchFolder = PreviewView.FolderPath
-        batchEncoder = If(EleventhComboBox.SelectedIndex > 0, AppState.Encoders(selectedIndexes(EleventhComboBox.SelectedIndex)), Nothing)
+        batchEncoder = If(OutputEncoderComboBox.SelectedIndex > 0, AppState.Encoders(selectedIndexes(OutputEncoderComboBox.SelectedIndex)), Nothing)
         batchMask = If(nameNewCheck.Checked, uteNameNew.Text, Nothing)
         totalFiles = fileListView.Items.Count
         isDirty = True
@@ -53,8 +53,8 @@ Partial Public Class MainForm
         rtiFile.Enabled = False
         rtiHome.Enabled = False
         RibbonTab.Enabled = False
-        SixthRibbonBar.Enabled = False
-        SeventhRibbonBar.Enabled = False
+        GalleryRibbonBar.Enabled = False
+        HelpRibbonBar.Enabled = False
         StartWorkers(AddressOf ProcessBatch)
     End Sub
 

@@ -157,11 +157,11 @@ Partial Public Class MainForm
         OpenSelectedFile()
     End Sub
 
-    Private Sub OnOpenFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton2.Click
+    Private Sub OnOpenFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToFolderButton.Click
         CopySelectedFiles()
     End Sub
 
-    Private Sub OnCopyItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton3.Click
+    Private Sub OnCopyItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToClipboardButton.Click
         CopySelectedFilesToClipboard()
     End Sub
 
@@ -174,7 +174,7 @@ Partial Public Class MainForm
         CancelTooltip()
     End Sub
 
-    Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectionButton4.Click
+    Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewSelectedButton.Click
         If fileListView.SelectedItems.Count > 0 Then
             pageNumber = fileListView.SelectedItems(0).Index
             LoadImageFile(AppState.Files(CInt(fileListView.SelectedItems(0).Tag)).FullName)
@@ -264,7 +264,7 @@ Partial Public Class MainForm
 
     '''''''''''''''''''''''''''''''''''''
     ''Ansicht
-    Private Sub OnDetailsViewClick(ByVal sender As Object, ByVal e As EventArgs) Handles SecondaryButton.Click
+    Private Sub OnDetailsViewClick(ByVal sender As Object, ByVal e As EventArgs) Handles DetailsViewButton.Click
         If AppState.FileListSettings.View = ViewMode.Details Then Exit Sub
         Dim index As Integer
         AppState.FileListSettings.View = ViewMode.Details
@@ -284,7 +284,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Zeige als Thumbnails an
     ''' </summary>
-    Private Sub OnTileViewClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrimaryButton.Click
+    Private Sub OnTileViewClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThumbnailsViewButton.Click
         If AppState.FileListSettings.View = ViewMode.Thumbnails Then Exit Sub
         Dim index As Integer
         Dim visibleIndex As Integer

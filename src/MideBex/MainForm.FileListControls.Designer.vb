@@ -40,12 +40,12 @@ Partial Class MainForm
     Friend WithEvents textColumn4 As XPTable.Models.TextColumn
     Friend WithEvents logTableModel As XPTable.Models.TableModel
     Friend WithEvents textColumn5 As XPTable.Models.TextColumn
-    Friend WithEvents SecondaryPanel As DevComponents.DotNetBar.ExpandablePanel
+    Friend WithEvents SearchPanel As DevComponents.DotNetBar.ExpandablePanel
     Friend WithEvents groupPanel1 As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents groupPanel2 As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents groupPanel4 As DevComponents.DotNetBar.Controls.GroupPanel
-    Friend WithEvents FourthGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
-    Friend WithEvents FifthGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
+    Friend WithEvents AttributesGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
+    Friend WithEvents ScanGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents HeaderPanel As DevComponents.DotNetBar.PanelEx
     Friend WithEvents FirstLabelItem As DevComponents.DotNetBar.LabelItem
     Friend WithEvents SecondLabelItem As DevComponents.DotNetBar.LabelItem

@@ -11,7 +11,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnHeightComparerChanged(sender As Object, e As EventArgs)
 			If _loadingSettings Then Exit Sub
-			AppState.SearchOptions.HeightComparer = CType(FourthComboBox.SelectedIndex, ImageKind)
+			AppState.SearchOptions.HeightComparer = CType(HeightComparerComboBox.SelectedIndex, ImageKind)
 		End Sub
 
 		''' <summary>
@@ -19,7 +19,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnWidthComparerChanged(sender As Object, e As EventArgs)
 			If _loadingSettings Then Exit Sub
-			AppState.SearchOptions.WidthComparer = CType(ThirdComboBox.SelectedIndex, ImageKind)
+			AppState.SearchOptions.WidthComparer = CType(WidthComparerComboBox.SelectedIndex, ImageKind)
 		End Sub
 
 		''' <summary>
@@ -27,7 +27,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnResolutionComparerChanged(sender As Object, e As EventArgs)
 			If _loadingSettings Then Exit Sub
-			AppState.SearchOptions.ResolutionComparer = CType(SecondComboBox.SelectedIndex, ImageKind)
+			AppState.SearchOptions.ResolutionComparer = CType(ResolutionComparerComboBox.SelectedIndex, ImageKind)
 		End Sub
 
 		''' <summary>
@@ -57,19 +57,19 @@ Namespace MideBex
 		''' <summary>
 		''' Handles changing of created date checkbox
 		''' </summary>
-		Private Sub OnCreatedDateCheckChanged(sender As Object, e As EventArgs) Handles SixthCheckBox.CheckedChanged
-			SeventhComboBox.Enabled = SixthCheckBox.Checked
-			ThirdDateInput.Enabled = SixthCheckBox.Checked
+		Private Sub OnCreatedDateCheckChanged(sender As Object, e As EventArgs) Handles CreatedDateCheckBox.CheckedChanged
+			CreatedDateComparerComboBox.Enabled = CreatedDateCheckBox.Checked
+			CreatedDateInput.Enabled = CreatedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
-			AppState.SearchOptions.CreatedDate = SixthCheckBox.Checked
+			AppState.SearchOptions.CreatedDate = CreatedDateCheckBox.Checked
 		End Sub
 
 		''' <summary>
 		''' Handles changing of modified date checkbox
 		''' </summary>
 		Private Sub OnModifiedDateCheckChanged(sender As Object, e As EventArgs) Handles ModifiedDateCheckBox.CheckedChanged
-			SixthComboBox.Enabled = ModifiedDateCheckBox.Checked
+			ModifiedDateComparerComboBox.Enabled = ModifiedDateCheckBox.Checked
 			EndDateInput.Enabled = ModifiedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
@@ -80,7 +80,7 @@ Namespace MideBex
 		''' Handles changing of accessed date checkbox
 		''' </summary>
 		Private Sub OnAccessedDateCheckChanged(sender As Object, e As EventArgs)
-			FifthComboBox.Enabled = AccessedDateCheckBox.Checked
+			AccessedDateComparerComboBox.Enabled = AccessedDateCheckBox.Checked
 			StartDateInput.Enabled = AccessedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
@@ -91,9 +91,9 @@ Namespace MideBex
 		''' Handles changing of size checkbox
 		''' </summary>
 		Private Sub OnSizeCheckChanged(sender As Object, e As EventArgs) Handles SizeCheckBox.CheckedChanged
-			EighthComboBox.Enabled = SizeCheckBox.Checked
+			SizeComparerComboBox.Enabled = SizeCheckBox.Checked
 			QuantityInput.Enabled = SizeCheckBox.Checked
-			FirstComboBox.Enabled = SizeCheckBox.Checked
+			SizeUnitComboBox.Enabled = SizeCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
 			AppState.SearchOptions.Size = SizeCheckBox.Checked
@@ -103,7 +103,7 @@ Namespace MideBex
 		''' Handles changing of height checkbox
 		''' </summary>
 		Private Sub OnHeightCheckChanged(sender As Object, e As EventArgs) Handles HeightCheckBox.CheckedChanged
-			FourthComboBox.Enabled = HeightCheckBox.Checked
+			HeightComparerComboBox.Enabled = HeightCheckBox.Checked
 			HeightInput.Enabled = HeightCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
@@ -114,7 +114,7 @@ Namespace MideBex
 		''' Handles changing of width checkbox
 		''' </summary>
 		Private Sub OnWidthCheckChanged(sender As Object, e As EventArgs) Handles WidthCheckBox.CheckedChanged
-			ThirdComboBox.Enabled = WidthCheckBox.Checked
+			WidthComparerComboBox.Enabled = WidthCheckBox.Checked
 			WidthInput.Enabled = WidthCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
@@ -125,7 +125,7 @@ Namespace MideBex
 		''' Handles changing of resolution checkbox
 		''' </summary>
 		Private Sub OnResolutionCheckChanged(sender As Object, e As EventArgs) Handles ResolutionCheckBox.CheckedChanged
-			SecondComboBox.Enabled = ResolutionCheckBox.Checked
+			ResolutionComparerComboBox.Enabled = ResolutionCheckBox.Checked
 			ResolutionInput.Enabled = ResolutionCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
@@ -136,7 +136,7 @@ Namespace MideBex
 		''' Update ycreated
 		''' </summary>
 		Private Sub SetCreatedDateChecked(ycreated As Boolean)
-			SixthCheckBox.Checked = ycreated
+			CreatedDateCheckBox.Checked = ycreated
 		End Sub
 
 		''' <summary>
@@ -185,15 +185,15 @@ Namespace MideBex
 		''' Update ycreated
 		''' </summary>
 		Private Sub SetCreatedDate(ycreatedIndex As Integer, ycreatedValue As Date)
-			SeventhComboBox.SelectedItem = SeventhComboBox.Items(ycreatedIndex)
-			ThirdDateInput.Value = ycreatedValue
+			CreatedDateComparerComboBox.SelectedItem = CreatedDateComparerComboBox.Items(ycreatedIndex)
+			CreatedDateInput.Value = ycreatedValue
 		End Sub
 
 		''' <summary>
 		''' Update ymodified
 		''' </summary>
 		Private Sub SetModifiedDate(ymodifiedIndex As Integer, ymodifiedValue As Date)
-			SixthComboBox.SelectedItem = SixthComboBox.Items(ymodifiedIndex)
+			ModifiedDateComparerComboBox.SelectedItem = ModifiedDateComparerComboBox.Items(ymodifiedIndex)
 			EndDateInput.Value = ymodifiedValue
 		End Sub
 
@@ -201,7 +201,7 @@ Namespace MideBex
 		''' Update yaccessed
 		''' </summary>
 		Private Sub SetAccessedDate(yaccessedIndex As Integer, yaccessedValue As Date)
-			FifthComboBox.SelectedItem = FifthComboBox.Items(yaccessedIndex)
+			AccessedDateComparerComboBox.SelectedItem = AccessedDateComparerComboBox.Items(yaccessedIndex)
 			StartDateInput.Value = yaccessedValue
 		End Sub
 
@@ -209,16 +209,16 @@ Namespace MideBex
 		''' Update ysize
 		''' </summary>
 		Private Sub SetSize(ysizeIndex As Integer, ysizeValue As Integer, ysizeindex1 As Integer)
-			EighthComboBox.SelectedItem = EighthComboBox.Items(ysizeIndex)
+			SizeComparerComboBox.SelectedItem = SizeComparerComboBox.Items(ysizeIndex)
 			QuantityInput.Value = ysizeValue
-			FirstComboBox.SelectedItem = FirstComboBox.Items(ysizeindex1)
+			SizeUnitComboBox.SelectedItem = SizeUnitComboBox.Items(ysizeindex1)
 		End Sub
 
 		''' <summary>
 		''' Update yheight
 		''' </summary>
 		Private Sub SetHeight(yheightIndex As Integer, yheightValue As Integer)
-			FourthComboBox.SelectedItem = FourthComboBox.Items(yheightIndex)
+			HeightComparerComboBox.SelectedItem = HeightComparerComboBox.Items(yheightIndex)
 			HeightInput.Value = yheightValue
 		End Sub
 
@@ -226,7 +226,7 @@ Namespace MideBex
 		''' Update ywidth
 		''' </summary>
 		Private Sub SetWidth(ywidthIndex As Integer, ywidthValue As Integer)
-			ThirdComboBox.SelectedItem = ThirdComboBox.Items(ywidthIndex)
+			WidthComparerComboBox.SelectedItem = WidthComparerComboBox.Items(ywidthIndex)
 			WidthInput.Value = ywidthValue
 		End Sub
 
@@ -234,7 +234,7 @@ Namespace MideBex
 		''' Update yresolution
 		''' </summary>
 		Private Sub SetResolution(yresolutionIndex As Integer, yresolutionValue As Integer)
-			SecondComboBox.SelectedItem = SecondComboBox.Items(yresolutionIndex)
+			ResolutionComparerComboBox.SelectedItem = ResolutionComparerComboBox.Items(yresolutionIndex)
 			ResolutionInput.Value = yresolutionValue
 		End Sub
 
@@ -484,7 +484,7 @@ Namespace MideBex
 
 			With editbox
 				.Width = FileListView.TileSize.Width - 5
-				thumbnailList_Width = SecondaryPanel.Width
+				thumbnailList_Width = SearchPanel.Width
 				.Location = New Point(subitem.Bounds.Location.X + 1 + thumbnailList_Width, FileListView.Top + subitem.Bounds.Location.Y + FileListView.TileSize.Height - editbox.Height - 5)
 				.Visible = True
 				.Text = AppState.NamesById(CInt(FileListView.Items(processedCount).Tag))
@@ -495,7 +495,7 @@ Namespace MideBex
 			AddHandler editbox.LostFocus, AddressOf OnEditorLostFocus
 
 			FileListView.Dock = DockStyle.Fill
-			ThirdExpandablePanel.Controls.Add(editbox)
+			FilesExpandablePanel.Controls.Add(editbox)
 			With editbox
 				.BringToFront()
 				.Focus()
@@ -538,7 +538,7 @@ Namespace MideBex
 				RemoveHandler .KeyDown, AddressOf OnEditorKeyDown
 				RemoveHandler .LostFocus, AddressOf OnEditorLostFocus
 			End With
-			ThirdExpandablePanel.Controls.Remove(tbox)
+			FilesExpandablePanel.Controls.Remove(tbox)
 			tbox.Dispose()
 			tbox = Nothing
 			FileListView.Focus()

@@ -5,8 +5,8 @@ Partial Public Class MainForm
     Friend WithEvents rtiFile, rtiHome, rtiView As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents ApplyAllButton, ApplyCurrentButton, DefaultImageButton, NextButton, PreviousButton, LivePreviewButton, SingleViewButton, SplitViewButton, SyncViewButton,
         _btnSaveSnapshot, copyImageToolStripMenuItem, SaveSequenceButton, ConfigureButton, ClearAllButton, _btnLoadSequence, _btnPreviewSequence, _btnDeleteSequence,
-        ClearListButton, btnExport, ItemsButton, ItemsButton2, ItemsButton3, ItemsButton4, ItemsButton5, ItemsButton6, SelectionButton, SelectionButton2, SelectionButton3,
-        SelectionButton4, SelectionButton5, SelectionButton6, SelectionButton7, btnGroupNone, btnGroupByDate, btnGroupByType, miSlideshow, btnSort, SortDateButton,
+        ClearListButton, btnExport, ItemsButton, ItemsButton2, ItemsButton3, ItemsButton4, ItemsButton5, ItemsButton6, SelectionButton, CopyToFolderButton, CopyToClipboardButton,
+        PreviewSelectedButton, OpenSelectedButton, OpenFolderButton, PropertiesButton, btnGroupNone, btnGroupByDate, btnGroupByType, miSlideshow, btnSort, SortDateButton,
         SortAscendingButton, btnSortBySize, btnSortBytime, btnFileorderDescending, btnFindNext, btnFilter, SuperTabItem4, btnContinueWithErrors, btnLinkImages,
         btnProcessThreadsNList, btnProcessThreads2, btnProcessThreads4, btnProcessThreadsNMax, sp1, btnAbout, helpPdfToolStripMenuItem, bSelect As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents btnToggleBackgroundColor As DevComponents.DotNetBar.ColorPickerDropDown
@@ -18,8 +18,8 @@ Partial Public Class MainForm
     Friend WithEvents ItemSuperTooltip As DevComponents.DotNetBar.SuperTooltip
     Friend WithEvents HoverTimer As Timer
     Friend WithEvents InfoPanel, ImageExpandablePanel, SplitExpandablePanel As DevComponents.DotNetBar.ExpandablePanel
-    Friend WithEvents SecondExpandableSplitter As DevComponents.DotNetBar.ExpandableSplitter
-    Friend WithEvents FirstGroupPanel, SecondGroupPanel, ThirdGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
+    Friend WithEvents CompareSplitter As DevComponents.DotNetBar.ExpandableSplitter
+    Friend WithEvents FolderGroupPanel, SizeGroupPanel, DatesGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
     Friend WithEvents PanelEx3, PanelEx7 As DevComponents.DotNetBar.PanelEx
     Friend WithEvents LeftViewPanel, SuperTabControlPanel3 As Panel
     Friend WithEvents LeftImageView, RightImageView As GUIControls.ImageView.ImageView
@@ -44,14 +44,14 @@ Partial Public Class MainForm
         Me.ClearListButton = New DevComponents.DotNetBar.ButtonItem("ClearListButton", "Clear")
         Me.ItemsButton = New DevComponents.DotNetBar.ButtonItem("ItemsButton", "Invert selection")
         Me.SelectionButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton", "Remove")
-        Me.SelectionButton2 = New DevComponents.DotNetBar.ButtonItem("SelectionButton2", "Copy to folder")
-        Me.SelectionButton3 = New DevComponents.DotNetBar.ButtonItem("SelectionButton3", "Copy to clipboard")
-        Me.SelectionButton4 = New DevComponents.DotNetBar.ButtonItem("SelectionButton4", "Preview")
-        Me.SelectionButton5 = New DevComponents.DotNetBar.ButtonItem("SelectionButton5", "Open")
-        Me.SelectionButton6 = New DevComponents.DotNetBar.ButtonItem("SelectionButton6", "Open folder")
-        Me.SelectionButton7 = New DevComponents.DotNetBar.ButtonItem("SelectionButton7", "Properties")
-        Me.PrimaryButton = New DevComponents.DotNetBar.ButtonItem("PrimaryButton", "Thumbnails")
-        Me.SecondaryButton = New DevComponents.DotNetBar.ButtonItem("SecondaryButton", "Details")
+        Me.CopyToFolderButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton2", "Copy to folder")
+        Me.CopyToClipboardButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton3", "Copy to clipboard")
+        Me.PreviewSelectedButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton4", "Preview")
+        Me.OpenSelectedButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton5", "Open")
+        Me.OpenFolderButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton6", "Open folder")
+        Me.PropertiesButton = New DevComponents.DotNetBar.ButtonItem("SelectionButton7", "Properties")
+        Me.ThumbnailsViewButton = New DevComponents.DotNetBar.ButtonItem("PrimaryButton", "Thumbnails")
+        Me.DetailsViewButton = New DevComponents.DotNetBar.ButtonItem("SecondaryButton", "Details")
         Me.btnGroupNone = New DevComponents.DotNetBar.ButtonItem("btnGroupNone", "No groups")
         Me.btnGroupByDate = New DevComponents.DotNetBar.ButtonItem("btnGroupByDate", "Group by folder")
         Me.btnGroupByType = New DevComponents.DotNetBar.ButtonItem("btnGroupByType", "Group by format")
@@ -68,9 +68,9 @@ Partial Public Class MainForm
         Me.btnFindNext = New DevComponents.DotNetBar.ButtonItem("btnFindNext", "Find next")
         Me.btnFilter = New DevComponents.DotNetBar.ButtonItem("btnFilter", "Find previous")
         Me.slct = New DevComponents.DotNetBar.GalleryContainer()
-        Me.FourteenthButton = New DevComponents.DotNetBar.ButtonItem("FourteenthButton", "Move up")
-        Me.TenthButton = New DevComponents.DotNetBar.ButtonItem("TenthButton", "Move down")
-        Me.ThirteenthButton = New DevComponents.DotNetBar.ButtonItem("ThirteenthButton", "Delete")
+        Me.MoveUpButton = New DevComponents.DotNetBar.ButtonItem("FourteenthButton", "Move up")
+        Me.MoveDownButton = New DevComponents.DotNetBar.ButtonItem("TenthButton", "Move down")
+        Me.DeleteActionButton = New DevComponents.DotNetBar.ButtonItem("ThirteenthButton", "Delete")
         Me.ConfigureButton = New DevComponents.DotNetBar.ButtonItem("ConfigureButton", "Duplicate")
         Me.ClearAllButton = New DevComponents.DotNetBar.ButtonItem("ClearAllButton", "Clear")
         Me.SaveSequenceButton = New DevComponents.DotNetBar.ButtonItem("SaveSequenceButton", "Save sequence")
@@ -99,7 +99,7 @@ Partial Public Class MainForm
         Me.SplitViewButton = New DevComponents.DotNetBar.ButtonItem("SplitViewButton", "Split view")
         Me.SyncViewButton = New DevComponents.DotNetBar.ButtonItem("SyncViewButton", "Sync views")
         Me._btnSaveSnapshot = New DevComponents.DotNetBar.ButtonItem("_btnSaveSnapshot", "Save snapshot")
-        Me.ThirdButton = New DevComponents.DotNetBar.ButtonItem("ThirdButton", "Delete snapshot")
+        Me.DeleteSnapshotButton = New DevComponents.DotNetBar.ButtonItem("ThirdButton", "Delete snapshot")
         Me.copyImageToolStripMenuItem = New DevComponents.DotNetBar.ButtonItem("copyImageToolStripMenuItem", "Copy image")
         Me.saveImageButton = New DevComponents.DotNetBar.ButtonItem("saveImageButton", "Save image")
         Me.SuperTabItem4 = New DevComponents.DotNetBar.ButtonItem("SuperTabItem4", "Start")
@@ -147,34 +147,34 @@ Partial Public Class MainForm
         Me.RibbonBar7 = New DevComponents.DotNetBar.RibbonBar()
         Me.RibbonBar8 = New DevComponents.DotNetBar.RibbonBar()
         Me.ribbonBar9 = New DevComponents.DotNetBar.RibbonBar()
-        Me.FourthRibbonBar = New DevComponents.DotNetBar.RibbonBar()
-        Me.FifthRibbonBar = New DevComponents.DotNetBar.RibbonBar()
-        Me.SixthRibbonBar2 = New DevComponents.DotNetBar.RibbonBar()
-        Me.SixthRibbonBar = New DevComponents.DotNetBar.RibbonBar()
-        Me.SeventhRibbonBar = New DevComponents.DotNetBar.RibbonBar()
+        Me.StartRibbonBar = New DevComponents.DotNetBar.RibbonBar()
+        Me.OptionsRibbonBar = New DevComponents.DotNetBar.RibbonBar()
+        Me.ThreadsRibbonBar = New DevComponents.DotNetBar.RibbonBar()
+        Me.GalleryRibbonBar = New DevComponents.DotNetBar.RibbonBar()
+        Me.HelpRibbonBar = New DevComponents.DotNetBar.RibbonBar()
         For Each bar As DevComponents.DotNetBar.RibbonBar In New DevComponents.DotNetBar.RibbonBar() {Me.FirstRibbonBar, Me.SecondRibbonBar, Me.ThirdRibbonBar, Me.ribbonBar3, Me.ribbonBar4,
-                Me.ActionsRibbonBar, Me.ribbonBar5, Me._ribApd_Collection, Me.RibbonBar7, Me.RibbonBar8, Me.ribbonBar9, Me.FourthRibbonBar, Me.FifthRibbonBar, Me.SixthRibbonBar2, Me.SixthRibbonBar, Me.SeventhRibbonBar}
+                Me.ActionsRibbonBar, Me.ribbonBar5, Me._ribApd_Collection, Me.RibbonBar7, Me.RibbonBar8, Me.ribbonBar9, Me.StartRibbonBar, Me.OptionsRibbonBar, Me.ThreadsRibbonBar, Me.GalleryRibbonBar, Me.HelpRibbonBar}
             bar.Dock = DockStyle.Left
             bar.AutoSize = True
             bar.FlowDirection = FlowDirection.TopDown
             bar.WrapContents = True
         Next
         Me.FirstRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me._flAddButton, Me.flOpenButton, Me.btnExport, Me.ClearListButton, Me.ItemsButton})
-        Me.SecondRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.SelectionButton5, Me.SelectionButton6, Me.SelectionButton7, Me.SelectionButton4, Me.SelectionButton2, Me.SelectionButton3, Me.SelectionButton})
-        Me.ThirdRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.PrimaryButton, Me.SecondaryButton, Me.miSlideshow, Me.btnGroupNone, Me.btnGroupByDate, Me.btnGroupByType})
+        Me.SecondRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.OpenSelectedButton, Me.OpenFolderButton, Me.PropertiesButton, Me.PreviewSelectedButton, Me.CopyToFolderButton, Me.CopyToClipboardButton, Me.SelectionButton})
+        Me.ThirdRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ThumbnailsViewButton, Me.DetailsViewButton, Me.miSlideshow, Me.btnGroupNone, Me.btnGroupByDate, Me.btnGroupByType})
         Me.ribbonBar3.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.SortNoneButton, Me.SortNameButton, Me.btnSortBySize, Me.btnSortBytime, Me.SortDateButton, Me.SortAscendingButton, Me.btnFileorderDescending, Me.btnSort})
         Me.ribbonBar4.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.txtSearch, Me.btnFindNext, Me.btnFilter})
         Me.ActionsRibbonBar.Items.Add(Me.slct)
-        Me.ribbonBar5.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.FourteenthButton, Me.TenthButton, Me.ThirteenthButton, Me.ConfigureButton, Me.ClearAllButton, Me.SaveSequenceButton})
+        Me.ribbonBar5.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.MoveUpButton, Me.MoveDownButton, Me.DeleteActionButton, Me.ConfigureButton, Me.ClearAllButton, Me.SaveSequenceButton})
         Me._ribApd_Collection.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me._gpFltGallery, Me.RunButton})
         Me.RibbonBar7.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.DefaultImageButton, Me.previewImageRandomButton, Me.PreviousButton, Me.NextButton, Me.ApplyCurrentButton, Me.ApplyAllButton, Me.LivePreviewButton, Me.previewRefreshButton})
         Me.RibbonBar8.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.SingleViewButton, Me.SplitViewButton, Me.SyncViewButton})
-        Me.ribbonBar9.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me._btnSaveSnapshot, Me.ThirdButton, Me.copyImageToolStripMenuItem, Me.saveImageButton})
-        Me.FourthRibbonBar.Items.Add(Me.SuperTabItem4)
-        Me.FifthRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ButtonItem7, Me.btnContinueWithErrors, Me.btnLinkImages, Me.btnToggleBackgroundColor})
-        Me.SixthRibbonBar2.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnProcessThreadsNList, Me.btnProcessThreads2, Me.btnProcessThreads4, Me.btnProcessThreadsNMax})
-        Me.SixthRibbonBar.Items.Add(Me.sp1)
-        Me.SeventhRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnAbout, Me.helpPdfToolStripMenuItem, Me.bhUG, Me.bhWebsite, Me.bhAbout,
+        Me.ribbonBar9.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me._btnSaveSnapshot, Me.DeleteSnapshotButton, Me.copyImageToolStripMenuItem, Me.saveImageButton})
+        Me.StartRibbonBar.Items.Add(Me.SuperTabItem4)
+        Me.OptionsRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ButtonItem7, Me.btnContinueWithErrors, Me.btnLinkImages, Me.btnToggleBackgroundColor})
+        Me.ThreadsRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnProcessThreadsNList, Me.btnProcessThreads2, Me.btnProcessThreads4, Me.btnProcessThreadsNMax})
+        Me.GalleryRibbonBar.Items.Add(Me.sp1)
+        Me.HelpRibbonBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.btnAbout, Me.helpPdfToolStripMenuItem, Me.bhUG, Me.bhWebsite, Me.bhAbout,
             Me.bContact, Me._buyButton, Me.bMoreActions, Me.bMoreTemplates, Me.bRequest, Me.ExitButton})
 
         Me.ribbonPanel1 = New DevComponents.DotNetBar.RibbonPanel With {.Dock = DockStyle.Fill}
@@ -184,7 +184,7 @@ Partial Public Class MainForm
         Me.ribbonPanel1.Controls.AddRange(New Control() {Me.ribbonBar4, Me.ribbonBar3, Me.ThirdRibbonBar, Me.SecondRibbonBar, Me.FirstRibbonBar})
         Me.ribbonPanel2.Controls.AddRange(New Control() {Me._ribApd_Collection, Me.ribbonBar5, Me.ActionsRibbonBar})
         Me.ribbonPanel3.Controls.AddRange(New Control() {Me.ribbonBar9, Me.RibbonBar8, Me.RibbonBar7})
-        Me.RibbonPanel4.Controls.AddRange(New Control() {Me.SeventhRibbonBar, Me.SixthRibbonBar, Me.SixthRibbonBar2, Me.FifthRibbonBar, Me.FourthRibbonBar})
+        Me.RibbonPanel4.Controls.AddRange(New Control() {Me.HelpRibbonBar, Me.GalleryRibbonBar, Me.ThreadsRibbonBar, Me.OptionsRibbonBar, Me.StartRibbonBar})
         Me.rtiFile = New DevComponents.DotNetBar.RibbonTabItem With {.Name = "rtiFile", .Text = "Files", .Panel = Me.ribbonPanel1}
         Me.rtiHome = New DevComponents.DotNetBar.RibbonTabItem With {.Name = "rtiHome", .Text = "Actions", .Panel = Me.ribbonPanel2}
         Me.rtiView = New DevComponents.DotNetBar.RibbonTabItem With {.Name = "rtiView", .Text = "Preview", .Panel = Me.ribbonPanel3}
@@ -194,64 +194,64 @@ Partial Public Class MainForm
         Me.RibbonBar2.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.rtiFile, Me.rtiHome, Me.rtiView, Me.RibbonTab})
 
         Me.ItemSelector = New FolderSelector With {.Location = New Point(4, 2), .Width = 310}
-        Me.NinthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 52), .Width = 194}
+        Me.FileNameComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 52), .Width = 194}
         Me.FileNameRegexButton = New DevComponents.DotNetBar.ButtonX With {.Text = "...", .Location = New Point(288, 52), .Size = New Size(26, 22)}
-        Me.TenthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 78), .Width = 224, .DropDownStyle = ComboBoxStyle.DropDownList}
-        Me.FirstGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Folder", .Dock = DockStyle.Top, .Height = 124}
-        Me.FirstGroupPanel.Controls.AddRange(New Control() {Me.ItemSelector, New Label With {.Text = "Name", .Location = New Point(4, 55), .AutoSize = True}, Me.NinthComboBox, Me.FileNameRegexButton,
-            New Label With {.Text = "Type", .Location = New Point(4, 81), .AutoSize = True}, Me.TenthComboBox})
+        Me.FileTypeComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 78), .Width = 224, .DropDownStyle = ComboBoxStyle.DropDownList}
+        Me.FolderGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Folder", .Dock = DockStyle.Top, .Height = 124}
+        Me.FolderGroupPanel.Controls.AddRange(New Control() {Me.ItemSelector, New Label With {.Text = "Name", .Location = New Point(4, 55), .AutoSize = True}, Me.FileNameComboBox, Me.FileNameRegexButton,
+            New Label With {.Text = "Type", .Location = New Point(4, 81), .AutoSize = True}, Me.FileTypeComboBox})
         Me.SizeCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Size", .Location = New Point(4, 2), .Width = 86}
-        Me.EighthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 2), .Width = 50}
+        Me.SizeComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 2), .Width = 50}
         Me.QuantityInput = New DevComponents.Editors.IntegerInput With {.Location = New Point(144, 2), .Width = 80, .MinValue = 0, .Enabled = False}
-        Me.FirstComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(228, 2), .Width = 60, .DropDownStyle = ComboBoxStyle.DropDownList, .Enabled = False}
-        Me.FirstComboBox.Items.AddRange(New Object() {"KB", "MB"})
-        Me.FirstComboBox.SelectedIndex = 0
+        Me.SizeUnitComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(228, 2), .Width = 60, .DropDownStyle = ComboBoxStyle.DropDownList, .Enabled = False}
+        Me.SizeUnitComboBox.Items.AddRange(New Object() {"KB", "MB"})
+        Me.SizeUnitComboBox.SelectedIndex = 0
         Me.WidthCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Width", .Location = New Point(4, 28), .Width = 86}
-        Me.ThirdComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 28), .Width = 50}
+        Me.WidthComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 28), .Width = 50}
         Me.widthInput = New DevComponents.Editors.IntegerInput With {.Location = New Point(144, 28), .Width = 80, .MinValue = 0, .Enabled = False}
         Me.HeightCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Height", .Location = New Point(4, 54), .Width = 86}
-        Me.FourthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 54), .Width = 50}
+        Me.HeightComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 54), .Width = 50}
         Me.heightInput = New DevComponents.Editors.IntegerInput With {.Location = New Point(144, 54), .Width = 80, .MinValue = 0, .Enabled = False}
         Me.ResolutionCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Resolution", .Location = New Point(4, 80), .Width = 86}
-        Me.SecondComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 80), .Width = 50}
+        Me.ResolutionComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 80), .Width = 50}
         Me.resolutionInput = New DevComponents.Editors.IntegerInput With {.Location = New Point(144, 80), .Width = 80, .MinValue = 0, .Enabled = False}
-        Me.SecondGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Size", .Dock = DockStyle.Top, .Height = 128}
-        Me.SecondGroupPanel.Controls.AddRange(New Control() {Me.SizeCheckBox, Me.EighthComboBox, Me.QuantityInput, Me.FirstComboBox, Me.WidthCheckBox, Me.ThirdComboBox, Me.widthInput,
-            Me.HeightCheckBox, Me.FourthComboBox, Me.heightInput, Me.ResolutionCheckBox, Me.SecondComboBox, Me.resolutionInput})
-        Me.SixthCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Created", .Location = New Point(4, 2), .Width = 86}
-        Me.SeventhComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 2), .Width = 50}
-        Me.ThirdDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 2), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
+        Me.SizeGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Size", .Dock = DockStyle.Top, .Height = 128}
+        Me.SizeGroupPanel.Controls.AddRange(New Control() {Me.SizeCheckBox, Me.SizeComparerComboBox, Me.QuantityInput, Me.SizeUnitComboBox, Me.WidthCheckBox, Me.WidthComparerComboBox, Me.widthInput,
+            Me.HeightCheckBox, Me.HeightComparerComboBox, Me.heightInput, Me.ResolutionCheckBox, Me.ResolutionComparerComboBox, Me.resolutionInput})
+        Me.CreatedDateCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Created", .Location = New Point(4, 2), .Width = 86}
+        Me.CreatedDateComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 2), .Width = 50}
+        Me.CreatedDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 2), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
         Me.ModifiedDateCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Modified", .Location = New Point(4, 28), .Width = 86}
-        Me.SixthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 28), .Width = 50}
+        Me.ModifiedDateComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 28), .Width = 50}
         Me.EndDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 28), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
         Me.AccessedDateCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Accessed", .Location = New Point(4, 54), .Width = 86}
-        Me.FifthComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 54), .Width = 50}
+        Me.AccessedDateComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 54), .Width = 50}
         Me.StartDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 54), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
-        Me.ThirdGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Dates", .Dock = DockStyle.Top, .Height = 102}
-        Me.ThirdGroupPanel.Controls.AddRange(New Control() {Me.SixthCheckBox, Me.SeventhComboBox, Me.ThirdDateInput, Me.ModifiedDateCheckBox, Me.SixthComboBox, Me.EndDateInput,
-            Me.AccessedDateCheckBox, Me.FifthComboBox, Me.StartDateInput})
-        For Each c As ComboBox In New ComboBox() {Me.EighthComboBox, Me.ThirdComboBox, Me.FourthComboBox, Me.SecondComboBox, Me.SeventhComboBox, Me.SixthComboBox, Me.FifthComboBox}
+        Me.DatesGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Dates", .Dock = DockStyle.Top, .Height = 102}
+        Me.DatesGroupPanel.Controls.AddRange(New Control() {Me.CreatedDateCheckBox, Me.CreatedDateComparerComboBox, Me.CreatedDateInput, Me.ModifiedDateCheckBox, Me.ModifiedDateComparerComboBox, Me.EndDateInput,
+            Me.AccessedDateCheckBox, Me.AccessedDateComparerComboBox, Me.StartDateInput})
+        For Each c As ComboBox In New ComboBox() {Me.SizeComparerComboBox, Me.WidthComparerComboBox, Me.HeightComparerComboBox, Me.ResolutionComparerComboBox, Me.CreatedDateComparerComboBox, Me.ModifiedDateComparerComboBox, Me.AccessedDateComparerComboBox}
             c.DropDownStyle = ComboBoxStyle.DropDownList
             c.Items.AddRange(New Object() {">", ">=", "=", "<=", "<"})
             c.SelectedIndex = 0
             c.Enabled = False
         Next
-        Me.FirstCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Read-only", .Location = New Point(4, 2), .Width = 100}
-        Me.SecondCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "System", .Location = New Point(110, 2), .Width = 100}
-        Me.ThirdCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Hidden", .Location = New Point(4, 26), .Width = 100}
+        Me.ReadOnlyCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Read-only", .Location = New Point(4, 2), .Width = 100}
+        Me.SystemCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "System", .Location = New Point(110, 2), .Width = 100}
+        Me.HiddenCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Hidden", .Location = New Point(4, 26), .Width = 100}
         Me.ArchivedCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Archive", .Location = New Point(110, 26), .Width = 100}
-        For Each c As CheckBox In New CheckBox() {Me.FirstCheckBox, Me.SecondCheckBox, Me.ThirdCheckBox, Me.ArchivedCheckBox}
+        For Each c As CheckBox In New CheckBox() {Me.ReadOnlyCheckBox, Me.SystemCheckBox, Me.HiddenCheckBox, Me.ArchivedCheckBox}
             c.ThreeState = True
             c.CheckState = CheckState.Indeterminate
         Next
-        Me.FourthGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Attributes", .Dock = DockStyle.Top, .Height = 72}
-        Me.FourthGroupPanel.Controls.AddRange(New Control() {Me.FirstCheckBox, Me.SecondCheckBox, Me.ThirdCheckBox, Me.ArchivedCheckBox})
+        Me.AttributesGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Attributes", .Dock = DockStyle.Top, .Height = 72}
+        Me.AttributesGroupPanel.Controls.AddRange(New Control() {Me.ReadOnlyCheckBox, Me.SystemCheckBox, Me.HiddenCheckBox, Me.ArchivedCheckBox})
         Me.btnScan = New DevComponents.DotNetBar.ButtonX With {.Text = "Scan", .Location = New Point(4, 2), .Size = New Size(100, 26)}
-        Me.FifthGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Scan", .Dock = DockStyle.Top, .Height = 52}
-        Me.FifthGroupPanel.Controls.Add(Me.btnScan)
-        Me.SecondaryPanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Search", .Dock = DockStyle.Left, .Width = 330, .AutoScroll = True}
-        Me.SecondaryPanel.Controls.AddRange(New Control() {Me.FifthGroupPanel, Me.FourthGroupPanel, Me.ThirdGroupPanel, Me.SecondGroupPanel, Me.FirstGroupPanel})
-        Me.FirstExpandableSplitter = New DevComponents.DotNetBar.ExpandableSplitter With {.Dock = DockStyle.Left, .ExpandableControl = Me.SecondaryPanel}
+        Me.ScanGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Scan", .Dock = DockStyle.Top, .Height = 52}
+        Me.ScanGroupPanel.Controls.Add(Me.btnScan)
+        Me.SearchPanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Search", .Dock = DockStyle.Left, .Width = 330, .AutoScroll = True}
+        Me.SearchPanel.Controls.AddRange(New Control() {Me.ScanGroupPanel, Me.AttributesGroupPanel, Me.DatesGroupPanel, Me.SizeGroupPanel, Me.FolderGroupPanel})
+        Me.SearchSplitter = New DevComponents.DotNetBar.ExpandableSplitter With {.Dock = DockStyle.Left, .ExpandableControl = Me.SearchPanel}
         Me.dummyColumnHeader = New ColumnHeader With {.Width = 0}
         Me.fileColumnHeader = New ColumnHeader With {.Text = "File", .Width = 480}
         Me.sizeColumnHeader = New ColumnHeader With {.Text = "Size", .Width = 90, .TextAlign = HorizontalAlignment.Right}
@@ -264,10 +264,10 @@ Partial Public Class MainForm
         Me.SuperTabControlPanel3.Controls.Add(Me.ImageBox)
         Me.InfoPanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Selected file", .Dock = DockStyle.Right, .Width = 220}
         Me.InfoPanel.Controls.Add(Me.SuperTabControlPanel3)
-        Me.ThirdExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Files", .Dock = DockStyle.Fill}
-        Me.ThirdExpandablePanel.Controls.AddRange(New Control() {Me.HeaderPanel, Me.InfoPanel, Me.FirstExpandableSplitter, Me.SecondaryPanel})
+        Me.FilesExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Files", .Dock = DockStyle.Fill}
+        Me.FilesExpandablePanel.Controls.AddRange(New Control() {Me.HeaderPanel, Me.InfoPanel, Me.SearchSplitter, Me.SearchPanel})
         Me.FirstTabPanel = New DevComponents.DotNetBar.TabControlPanel With {.Dock = DockStyle.Fill}
-        Me.FirstTabPanel.Controls.Add(Me.ThirdExpandablePanel)
+        Me.FirstTabPanel.Controls.Add(Me.FilesExpandablePanel)
 
         Me.useColumn = New DataGridViewCheckBoxColumn With {.Width = 30}
         Me.iconColumn = New DataGridViewImageColumn With {.Width = 24, .ReadOnly = True}
@@ -291,19 +291,19 @@ Partial Public Class MainForm
         Me._panImage.Controls.Add(Me.RightImageView)
         Me.SplitExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Compare", .Dock = DockStyle.Right, .Width = 440, .Expanded = False}
         Me.SplitExpandablePanel.Controls.Add(Me._panImage)
-        Me.SecondExpandableSplitter = New DevComponents.DotNetBar.ExpandableSplitter With {.Dock = DockStyle.Right, .ExpandableControl = Me.SplitExpandablePanel}
-        Me.SecondExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Preview", .Dock = DockStyle.Fill}
-        Me.SecondExpandablePanel.Controls.AddRange(New Control() {Me.LeftViewPanel, Me.SecondExpandableSplitter, Me.SplitExpandablePanel})
+        Me.CompareSplitter = New DevComponents.DotNetBar.ExpandableSplitter With {.Dock = DockStyle.Right, .ExpandableControl = Me.SplitExpandablePanel}
+        Me.PreviewExpandablePanel = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Preview", .Dock = DockStyle.Fill}
+        Me.PreviewExpandablePanel.Controls.AddRange(New Control() {Me.LeftViewPanel, Me.CompareSplitter, Me.SplitExpandablePanel})
         Me.TextBoxX3 = New DevComponents.DotNetBar.Controls.TextBoxX With {.Dock = DockStyle.Bottom, .Multiline = True, .ReadOnly = True, .Height = 40, .Visible = False}
-        Me.FifthPanel = New Panel With {.Dock = DockStyle.Fill}
-        Me.FifthPanel.Controls.AddRange(New Control() {Me.SecondExpandablePanel, Me.TextBoxX3})
+        Me.PreviewAreaPanel = New Panel With {.Dock = DockStyle.Fill}
+        Me.PreviewAreaPanel.Controls.AddRange(New Control() {Me.PreviewExpandablePanel, Me.TextBoxX3})
         Me.SnapshotPanel = New DevComponents.DotNetBar.ItemPanel With {.Dock = DockStyle.Fill, .AutoScroll = True}
         Me._ilDescrExpanded = New DevComponents.DotNetBar.ExpandablePanel With {.TitleText = "Snapshots", .Dock = DockStyle.Bottom, .Height = 150}
         Me._ilDescrExpanded.Controls.Add(Me.SnapshotPanel)
         Me.SecondTabPanel = New DevComponents.DotNetBar.TabControlPanel With {.Dock = DockStyle.Fill}
-        Me.SecondTabPanel.Controls.AddRange(New Control() {Me.FifthPanel, Me._ilDescrExpanded})
+        Me.SecondTabPanel.Controls.AddRange(New Control() {Me.PreviewAreaPanel, Me._ilDescrExpanded})
 
-        Me.EleventhComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(80, 2), .Width = 250, .DropDownStyle = ComboBoxStyle.DropDownList}
+        Me.OutputEncoderComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(80, 2), .Width = 250, .DropDownStyle = ComboBoxStyle.DropDownList}
         Me.PanelEx3 = New DevComponents.DotNetBar.PanelEx With {.Location = New Point(4, 30), .Size = New Size(326, 130)}
         Me.PreviewView = New FolderSelector With {.Location = New Point(80, 166), .Width = 250}
         Me.keepNameCheck = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Original names", .Location = New Point(4, 218), .Width = 200, .CheckBoxStyle = DevComponents.DotNetBar.eCheckBoxStyle.RadioButton, .Checked = True}
@@ -311,7 +311,7 @@ Partial Public Class MainForm
         Me.uteNameNew = New DevComponents.DotNetBar.Controls.MaskedTextBoxAdv With {.Location = New Point(110, 244), .Width = 220}
         Me.CheckBox1 = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Show tips bar", .Location = New Point(4, 274), .Width = 200}
         Me.groupPanel1 = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Output", .Dock = DockStyle.Left, .Width = 340}
-        Me.groupPanel1.Controls.AddRange(New Control() {New Label With {.Text = "Format", .Location = New Point(4, 5), .AutoSize = True}, Me.EleventhComboBox, Me.PanelEx3,
+        Me.groupPanel1.Controls.AddRange(New Control() {New Label With {.Text = "Format", .Location = New Point(4, 5), .AutoSize = True}, Me.OutputEncoderComboBox, Me.PanelEx3,
             New Label With {.Text = "Folder", .Location = New Point(4, 169), .AutoSize = True}, Me.PreviewView, Me.keepNameCheck, Me.nameNewCheck, Me.uteNameNew, Me.CheckBox1})
         Me.tgTitle = New DevComponents.DotNetBar.Controls.TextBoxX With {.Location = New Point(110, 2), .Width = 220}
         Me.cbgStyle = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(110, 28), .Width = 220, .DropDownStyle = ComboBoxStyle.DropDownList}
@@ -354,17 +354,17 @@ Partial Public Class MainForm
         Me.TabPanel = New DevComponents.DotNetBar.TabControlPanel With {.Dock = DockStyle.Fill}
         Me.TabPanel.Controls.AddRange(New Control() {Me.PreviewBrowser, Me.logPanel, Me.groupPanel2, Me.groupPanel1})
 
-        Me.FirstTab = New DevComponents.DotNetBar.TabItem With {.Text = "Files", .AttachedControl = Me.FirstTabPanel}
-        Me.ThirdTab = New DevComponents.DotNetBar.TabItem With {.Text = "Actions", .AttachedControl = Me.ThirdTabPanel}
-        Me.SecondTab = New DevComponents.DotNetBar.TabItem With {.Text = "Preview", .AttachedControl = Me.SecondTabPanel}
+        Me.FilesTab = New DevComponents.DotNetBar.TabItem With {.Text = "Files", .AttachedControl = Me.FirstTabPanel}
+        Me.ActionsTab = New DevComponents.DotNetBar.TabItem With {.Text = "Actions", .AttachedControl = Me.ThirdTabPanel}
+        Me.PreviewTab = New DevComponents.DotNetBar.TabItem With {.Text = "Preview", .AttachedControl = Me.SecondTabPanel}
         Me.TabItem = New DevComponents.DotNetBar.TabItem With {.Text = "Output", .AttachedControl = Me.TabPanel}
-        Me.FirstTabPanel.TabItem = Me.FirstTab
-        Me.ThirdTabPanel.TabItem = Me.ThirdTab
-        Me.SecondTabPanel.TabItem = Me.SecondTab
+        Me.FirstTabPanel.TabItem = Me.FilesTab
+        Me.ThirdTabPanel.TabItem = Me.ActionsTab
+        Me.SecondTabPanel.TabItem = Me.PreviewTab
         Me.TabPanel.TabItem = Me.TabItem
         Me.MainTabControl = New DevComponents.DotNetBar.TabControl With {.Dock = DockStyle.Fill}
         Me.MainTabControl.Controls.AddRange(New Control() {Me.FirstTabPanel, Me.ThirdTabPanel, Me.SecondTabPanel, Me.TabPanel})
-        Me.MainTabControl.Tabs.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.FirstTab, Me.ThirdTab, Me.SecondTab, Me.TabItem})
+        Me.MainTabControl.Tabs.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.FilesTab, Me.ActionsTab, Me.PreviewTab, Me.TabItem})
 
         Me.statusLabel = New DevComponents.DotNetBar.LabelItem With {.Width = 360}
         Me.filesCountLabel = New DevComponents.DotNetBar.LabelItem With {.Width = 90}
@@ -396,17 +396,17 @@ Partial Public Class MainForm
         AddHandler Me.flOpenButton.Click, AddressOf OnPropertiesClick
         AddHandler Me._flAddButton.Click, AddressOf AddFiles
         AddHandler Me.ItemsButton.Click, AddressOf OnNewItemClick
-        AddHandler Me.SelectionButton5.Click, AddressOf OnOpenFileClick
-        AddHandler Me.SelectionButton6.Click, AddressOf OnPasteClick
-        AddHandler Me.SelectionButton7.Click, AddressOf OnMenuItemClick
+        AddHandler Me.OpenSelectedButton.Click, AddressOf OnOpenFileClick
+        AddHandler Me.OpenFolderButton.Click, AddressOf OnPasteClick
+        AddHandler Me.PropertiesButton.Click, AddressOf OnMenuItemClick
         AddHandler Me.btnSortBySize.Click, AddressOf OnSortSizeClick
         AddHandler Me.btnSortBytime.Click, AddressOf OnSortTypeClick
         AddHandler Me.btnFileorderDescending.Click, AddressOf OnSortDescendingClick
-        AddHandler Me.SecondComboBox.SelectedIndexChanged, AddressOf OnResolutionComparerChanged
-        AddHandler Me.ThirdComboBox.SelectedIndexChanged, AddressOf OnWidthComparerChanged
-        AddHandler Me.FourthComboBox.SelectedIndexChanged, AddressOf OnHeightComparerChanged
+        AddHandler Me.ResolutionComparerComboBox.SelectedIndexChanged, AddressOf OnResolutionComparerChanged
+        AddHandler Me.WidthComparerComboBox.SelectedIndexChanged, AddressOf OnWidthComparerChanged
+        AddHandler Me.HeightComparerComboBox.SelectedIndexChanged, AddressOf OnHeightComparerChanged
         AddHandler Me.AccessedDateCheckBox.CheckedChanged, AddressOf OnAccessedDateCheckChanged
-        AddHandler Me.TenthButton.Click, AddressOf MoveSelectedUp
+        AddHandler Me.MoveDownButton.Click, AddressOf MoveSelectedUp
         AddHandler Me.FormatButton.Click, AddressOf MoveSelectedUp
         AddHandler Me.InsertButton.Click, AddressOf MoveSelectedDown
         AddHandler Me.ClearAllButton.Click, AddressOf ConfirmAndClear
@@ -417,8 +417,8 @@ Partial Public Class MainForm
         AddHandler Me.LivePreviewButton.Click, AddressOf ToggleLivePreview
         AddHandler Me.previewRefreshButton.Click, AddressOf RefreshPreviewClick
         AddHandler Me.saveImageButton.Click, AddressOf SaveImageAs
-        AddHandler Me.ThirdButton.Click, Sub() RemoveSnapshot(selectedIndex2)
-        AddHandler Me.SecondExpandablePanel.Resize, AddressOf ResizeSplitPanes
+        AddHandler Me.DeleteSnapshotButton.Click, Sub() RemoveSnapshot(selectedSnapshotIndex)
+        AddHandler Me.PreviewExpandablePanel.Resize, AddressOf ResizeSplitPanes
         AddHandler Me.bhUG.Click, AddressOf StartupModule.OpenSupportPage
         AddHandler Me.bhWebsite.Click, AddressOf StartupModule.OpenForumPage
         AddHandler Me.bContact.Click, AddressOf StartupModule.OpenContactPage

@@ -10,12 +10,12 @@ Partial Public Class MainForm
         Me.ItemsButton3.Enabled = Me.ItemsButton.Enabled
         Me.ItemsButton4.Enabled = Me.ItemsButton.Enabled
         Me.SelectionButton.Enabled = Me.fileListView.SelectedItems.Count > 0
-        Me.SelectionButton2.Enabled = Me.SelectionButton.Enabled
-        Me.SelectionButton3.Enabled = Me.SelectionButton.Enabled
-        Me.SelectionButton4.Enabled = Me.SelectionButton.Enabled
-        Me.SelectionButton5.Enabled = Me.SelectionButton.Enabled
-        Me.SelectionButton6.Enabled = Me.SelectionButton.Enabled
-        Me.SelectionButton7.Enabled = Me.SelectionButton.Enabled
+        Me.CopyToFolderButton.Enabled = Me.SelectionButton.Enabled
+        Me.CopyToClipboardButton.Enabled = Me.SelectionButton.Enabled
+        Me.PreviewSelectedButton.Enabled = Me.SelectionButton.Enabled
+        Me.OpenSelectedButton.Enabled = Me.SelectionButton.Enabled
+        Me.OpenFolderButton.Enabled = Me.SelectionButton.Enabled
+        Me.PropertiesButton.Enabled = Me.SelectionButton.Enabled
         Me.ItemsButton5.Enabled = Me.ItemsButton.Enabled
         Me.ItemsButton6.Enabled = Me.ItemsButton.Enabled
         Me.btnFindNext.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = ""
@@ -40,7 +40,7 @@ Partial Public Class MainForm
 
     Private Sub ExitPreview()
         Me.DisablePreviewMouseHook()
-        Me.MainTabControl.SelectedTab = Me.FirstTab
+        Me.MainTabControl.SelectedTab = Me.FilesTab
         Me.fileListView.Select()
     End Sub
 
@@ -48,17 +48,17 @@ Partial Public Class MainForm
         _tracker.Hook()
         AddHandler _tracker.MouseAction, AddressOf HandleMouseButton
         Me.isDragging = True
-        Me.MainTabControl.SelectedTab = Me.SecondTab
+        Me.MainTabControl.SelectedTab = Me.PreviewTab
         Me.PreviewView.Select()
     End Sub
 
     Private Sub SetBusyState(ByVal busy As Boolean)
         Me.RibbonBar2.Enabled = Not busy
-        Me.FirstGroupPanel.Enabled = Not busy
-        Me.SecondGroupPanel.Enabled = Not busy
-        Me.ThirdGroupPanel.Enabled = Not busy
-        Me.FourthGroupPanel.Enabled = Not busy
-        Me.FifthGroupPanel.Enabled = Not busy
+        Me.FolderGroupPanel.Enabled = Not busy
+        Me.SizeGroupPanel.Enabled = Not busy
+        Me.DatesGroupPanel.Enabled = Not busy
+        Me.AttributesGroupPanel.Enabled = Not busy
+        Me.ScanGroupPanel.Enabled = Not busy
         Me.ZoomSlider.Enabled = Not busy
         If busy Then
             Me.HeaderPanel.Visible = False
@@ -69,12 +69,12 @@ Partial Public Class MainForm
                 .Image = My.Resources.progress
                 .SizeMode = PictureBoxSizeMode.CenterImage
             End With
-            Me.ThirdExpandablePanel.Controls.Add(progressBox)
-            Me.ThirdExpandablePanel.Controls(4).Dock = DockStyle.Fill
-            Me.ThirdExpandablePanel.Invalidate(True)
-            Me.ThirdExpandablePanel.Update()
+            Me.FilesExpandablePanel.Controls.Add(progressBox)
+            Me.FilesExpandablePanel.Controls(4).Dock = DockStyle.Fill
+            Me.FilesExpandablePanel.Invalidate(True)
+            Me.FilesExpandablePanel.Update()
         Else
-            Me.ThirdExpandablePanel.Controls.RemoveAt(4)
+            Me.FilesExpandablePanel.Controls.RemoveAt(4)
             Me.HeaderPanel.Dock = DockStyle.Fill
             Me.HeaderPanel.Visible = True
         End If

@@ -59,34 +59,34 @@ Partial Public Class MainForm
     Private Sub CollectFileOptions()
         With AppState.SearchOptions
             .AccessedDate = AccessedDateCheckBox.Checked
-            .AccessedDateComparer = CType(FifthComboBox.SelectedIndex, ImageKind)
+            .AccessedDateComparer = CType(AccessedDateComparerComboBox.SelectedIndex, ImageKind)
             .AccessedDateValue = StartDateInput.Value
             .ArchivedAttribute = CType(ArchivedCheckBox.CheckState, CheckState)
-            .CreatedDate = SixthCheckBox.Checked
-            .CreatedDateComparer = CType(SeventhComboBox.SelectedIndex, ImageKind)
-            .CreatedDateValue = ThirdDateInput.Value
-            .FileName = NinthComboBox.Text
-            .FileType = CStr(CallByName(TenthComboBox.SelectedItem, String.Intern(Helpers.StringLookup.UnpackString("", 1282208915)), CallType.Get))
+            .CreatedDate = CreatedDateCheckBox.Checked
+            .CreatedDateComparer = CType(CreatedDateComparerComboBox.SelectedIndex, ImageKind)
+            .CreatedDateValue = CreatedDateInput.Value
+            .FileName = FileNameComboBox.Text
+            .FileType = CStr(CallByName(FileTypeComboBox.SelectedItem, String.Intern(Helpers.StringLookup.UnpackString("", 1282208915)), CallType.Get))
             .Folder = ItemSelector.FolderPath
             .Height = HeightCheckBox.Checked
-            .HeightComparer = CType(FourthComboBox.SelectedIndex, ImageKind)
+            .HeightComparer = CType(HeightComparerComboBox.SelectedIndex, ImageKind)
             .HeightValue = HeightInput.Value
-            .HiddenAttribute = CType(ThirdCheckBox.CheckState, CheckState)
+            .HiddenAttribute = CType(HiddenCheckBox.CheckState, CheckState)
             .ModifiedDate = ModifiedDateCheckBox.Checked
-            .ModifiedDateComparer = CType(SixthComboBox.SelectedIndex, ImageKind)
+            .ModifiedDateComparer = CType(ModifiedDateComparerComboBox.SelectedIndex, ImageKind)
             .ModifiedDateValue = EndDateInput.Value
-            .ReadOnlyAttribute = CType(FirstCheckBox.CheckState, CheckState)
+            .ReadOnlyAttribute = CType(ReadOnlyCheckBox.CheckState, CheckState)
             .Resolution = ResolutionCheckBox.Checked
-            .ResolutionComparer = CType(SecondComboBox.SelectedIndex, ImageKind)
+            .ResolutionComparer = CType(ResolutionComparerComboBox.SelectedIndex, ImageKind)
             .ResolutionValue = ResolutionInput.Value
             .Size = SizeCheckBox.Checked
-            .SizeComparer = CType(EighthComboBox.SelectedIndex, ImageKind)
-            .SizeType = FirstComboBox.SelectedIndex
+            .SizeComparer = CType(SizeComparerComboBox.SelectedIndex, ImageKind)
+            .SizeType = SizeUnitComboBox.SelectedIndex
             .SizeValue = QuantityInput.Value
             .Subfolders = ItemSelector.IncludeSubfolders
-            .SystemAttribute = CType(SecondCheckBox.CheckState, CheckState)
+            .SystemAttribute = CType(SystemCheckBox.CheckState, CheckState)
             .Width = WidthCheckBox.Checked
-            .WidthComparer = CType(ThirdComboBox.SelectedIndex, ImageKind)
+            .WidthComparer = CType(WidthComparerComboBox.SelectedIndex, ImageKind)
             .WidthValue = WidthInput.Value
         End With
     End Sub
@@ -99,39 +99,39 @@ Partial Public Class MainForm
         suppressSync = True
         With AppState.SearchOptions
             WidthInput.Value = .WidthValue
-            ThirdComboBox.SelectedIndex = .WidthComparer
+            WidthComparerComboBox.SelectedIndex = .WidthComparer
             WidthCheckBox.Checked = .Width
-            SecondCheckBox.CheckState = .SystemAttribute
+            SystemCheckBox.CheckState = .SystemAttribute
             ItemSelector.IncludeSubfolders = .Subfolders
             QuantityInput.Value = .SizeValue
-            FirstComboBox.SelectedIndex = .SizeType
-            EighthComboBox.SelectedIndex = .SizeComparer
+            SizeUnitComboBox.SelectedIndex = .SizeType
+            SizeComparerComboBox.SelectedIndex = .SizeComparer
             SizeCheckBox.Checked = .Size
             ResolutionInput.Value = .ResolutionValue
-            SecondComboBox.SelectedIndex = .ResolutionComparer
+            ResolutionComparerComboBox.SelectedIndex = .ResolutionComparer
             ResolutionCheckBox.Checked = .Resolution
-            FirstCheckBox.CheckState = .ReadOnlyAttribute
+            ReadOnlyCheckBox.CheckState = .ReadOnlyAttribute
             HeightInput.Value = .HeightValue
-            FourthComboBox.SelectedIndex = .HeightComparer
+            HeightComparerComboBox.SelectedIndex = .HeightComparer
             HeightCheckBox.Checked = .Height
             ItemSelector.FolderPath = .Folder
             Dim typeIndex As Integer = pendingFiles.IndexOf(.FileType)
             If typeIndex > 0 Then
-                TenthComboBox.SelectedIndex = typeIndex
+                FileTypeComboBox.SelectedIndex = typeIndex
             Else
-                TenthComboBox.SelectedIndex = 0
+                FileTypeComboBox.SelectedIndex = 0
             End If
-            NinthComboBox.Text = .FileName
-            ThirdDateInput.Value = .CreatedDateValue
-            SeventhComboBox.SelectedIndex = .CreatedDateComparer
-            SixthCheckBox.Checked = .CreatedDate
+            FileNameComboBox.Text = .FileName
+            CreatedDateInput.Value = .CreatedDateValue
+            CreatedDateComparerComboBox.SelectedIndex = .CreatedDateComparer
+            CreatedDateCheckBox.Checked = .CreatedDate
             ArchivedCheckBox.CheckState = .ArchivedAttribute
             StartDateInput.Value = .AccessedDateValue
-            FifthComboBox.SelectedIndex = .AccessedDateComparer
+            AccessedDateComparerComboBox.SelectedIndex = .AccessedDateComparer
             AccessedDateCheckBox.Checked = .AccessedDate
-            ThirdCheckBox.CheckState = .HiddenAttribute
+            HiddenCheckBox.CheckState = .HiddenAttribute
             ModifiedDateCheckBox.Checked = .ModifiedDate
-            SixthComboBox.SelectedIndex = .ModifiedDateComparer
+            ModifiedDateComparerComboBox.SelectedIndex = .ModifiedDateComparer
             EndDateInput.Value = .ModifiedDateValue
         End With
         suppressSync = Resized
@@ -399,7 +399,7 @@ Partial Public Class MainForm
 
             SplitExpandablePanel.Expanded = True
 
-            ImageExpandablePanel.Width = CInt(((FifthPanel.Width - SplitExpandablePanel.Width) / 2))
+            ImageExpandablePanel.Width = CInt(((PreviewAreaPanel.Width - SplitExpandablePanel.Width) / 2))
             AddHandler LeftImageView.ZoomChanged, AddressOf SyncZoomToRight
             AddHandler LeftImageView.OriginChanged, AddressOf SyncOriginToRight
             AddHandler RightImageView.ZoomChanged, AddressOf SyncZoomToLeft
@@ -579,7 +579,7 @@ Partial Public Class MainForm
     Private Sub ResizeSplitPanes(sender As Object, e As EventArgs)
         LeftViewPanel.SuspendLayout()
         ImageExpandablePanel.SuspendLayout()
-        LeftViewPanel.Width = CInt(((SecondExpandablePanel.Width - 8) / 2))
+        LeftViewPanel.Width = CInt(((PreviewExpandablePanel.Width - 8) / 2))
         LeftViewPanel.ResumeLayout(True)
         ImageExpandablePanel.ResumeLayout(True)
     End Sub

@@ -60,7 +60,7 @@ Partial Public Class MainForm
 
 #Region "Handlers"
 
-    Private Sub AppendLog2(ByVal line As String)
+    Private Sub AppendGalleryLog(ByVal line As String)
 
         If TitleTextBox.Text.Length > 30000 Then TitleTextBox.Text = ""
         TitleTextBox.Text = Now & " Line added: " & line & vbCrLf & TitleTextBox.Text
@@ -111,8 +111,8 @@ Partial Public Class MainForm
         Dim Encoder As Formats.EncoderInfo = Nothing
         Dim BitmapOriginal As System.Drawing.Image = Nothing
         Dim Saved As Boolean = False
-        Dim Encoder2 As Formats.EncoderInfo = Nothing
-        Dim SaveFilename2 As String = Nothing
+        Dim ThumbEncoder As Formats.EncoderInfo = Nothing
+        Dim ThumbFilename As String = Nothing
         Dim workImage As System.Drawing.Image = Nothing
         Dim Result As AppState.SortKey
 
@@ -134,7 +134,7 @@ Partial Public Class MainForm
         Dim iFileInfo As FileInfo = AppState.Files(fileId)
 
         Dim NameBase As String = Helpers.StringLookup.UnpackString("", 1635879693) & CStr(index)
-        Dim NameBase2 As String = Helpers.StringLookup.UnpackString("", 1834555716) & CStr(index)
+        Dim ThumbNameBase As String = Helpers.StringLookup.UnpackString("", 1834555716) & CStr(index)
 
         If currentSettings.ShowStatusBar Then
             Encoder = CodecRegistry.GetEncoder(iFileInfo.Extension)
@@ -145,18 +145,18 @@ Partial Public Class MainForm
         Select Case currentSettings.Layout
 
             Case AppState.LayoutKind.Original
-                Encoder2 = CodecRegistry.GetEncoder(Helpers.StringLookup.UnpackString("", 1524098047))
+                ThumbEncoder = CodecRegistry.GetEncoder(Helpers.StringLookup.UnpackString("", 1524098047))
 
             Case AppState.LayoutKind.Convert
-                Encoder2 = CodecRegistry.GetEncoder(Helpers.StringLookup.UnpackString("", 1152172560))
+                ThumbEncoder = CodecRegistry.GetEncoder(Helpers.StringLookup.UnpackString("", 1152172560))
 
             Case AppState.LayoutKind.Png
-                Encoder2 = CodecRegistry.GetEncoder("PNG")
+                ThumbEncoder = CodecRegistry.GetEncoder("PNG")
 
         End Select
 
         SaveFilename = currentSettings.ExportFolder & Helpers.StringLookup.UnpackString("", 791774984) & NameBase & Encoder.DefaultExtension
-        SaveFilename2 = currentSettings.ExportFolder & Helpers.StringLookup.UnpackString("", 1272386100) & NameBase2 & Encoder2.DefaultExtension
+        ThumbFilename = currentSettings.ExportFolder & Helpers.StringLookup.UnpackString("", 1272386100) & ThumbNameBase & ThumbEncoder.DefaultExtension
 
         If File.Exists(SaveFilename) Then
 
@@ -172,11 +172,11 @@ Partial Public Class MainForm
 
         End If
 
-        If File.Exists(SaveFilename2) Then
+        If File.Exists(ThumbFilename) Then
 
             Try
 
-                File.Delete(SaveFilename2)
+                File.Delete(ThumbFilename)
 
             Catch
 
@@ -188,7 +188,7 @@ Partial Public Class MainForm
 
         Result.PrimaryKey = iFileInfo.FullName
         Result.SecondaryKey = SaveFilename
-        Result.TertiaryKey = SaveFilename2
+        Result.TertiaryKey = ThumbFilename
         Result.Label = AppState.NamesById(fileId)
         Result.Rank = index
 
@@ -254,7 +254,7 @@ Partial Public Class MainForm
         Try
 
             Saved = Encoder.Encoder.Encode(SaveFilename, CodecHelper.CreateEncoderOptions(Encoder.Encoder, workImage))
-            Saved = Encoder2.Encoder.Encode(SaveFilename2, CodecHelper.CreateEncoderOptions(Encoder2.Encoder, newimage)) And Saved
+            Saved = ThumbEncoder.Encoder.Encode(ThumbFilename, CodecHelper.CreateEncoderOptions(ThumbEncoder.Encoder, newimage)) And Saved
 
         Catch
 
@@ -309,7 +309,7 @@ Partial Public Class MainForm
 
             PreviewBrowser.Navigate(Helpers.StringLookup.UnpackString("", 1138727823) + currentSettings.ExportFolder + Helpers.StringLookup.UnpackString("", 1280301761))
 
-            AppendLog2("Files  Complete: " + savedCount.ToString + " With taking, " + (Now - lastScan).ToString)
+            AppendGalleryLog("Files  Complete: " + savedCount.ToString + " With taking, " + (Now - lastScan).ToString)
 
             StatusLabel.Text = "Procesing Complete."
 

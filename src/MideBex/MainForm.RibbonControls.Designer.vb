@@ -27,45 +27,45 @@ Partial Class MainForm
     Friend WithEvents ribbonBar3 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar4 As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ribbonBar5 As DevComponents.DotNetBar.RibbonBar
-    Friend WithEvents SixthRibbonBar As DevComponents.DotNetBar.RibbonBar
-    Friend WithEvents SeventhRibbonBar As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents GalleryRibbonBar As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents HelpRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents MainTabControl As DevComponents.DotNetBar.TabControl
     Friend WithEvents FirstTabPanel As DevComponents.DotNetBar.TabControlPanel
-    Friend WithEvents FirstTab As DevComponents.DotNetBar.TabItem
+    Friend WithEvents FilesTab As DevComponents.DotNetBar.TabItem
     Friend WithEvents SecondTabPanel As DevComponents.DotNetBar.TabControlPanel
-    Friend WithEvents SecondTab As DevComponents.DotNetBar.TabItem
+    Friend WithEvents PreviewTab As DevComponents.DotNetBar.TabItem
     Friend WithEvents ThirdTabPanel As DevComponents.DotNetBar.TabControlPanel
-    Friend WithEvents ThirdTab As DevComponents.DotNetBar.TabItem
+    Friend WithEvents ActionsTab As DevComponents.DotNetBar.TabItem
     Friend WithEvents FirstPanel As System.Windows.Forms.Panel
     Friend WithEvents SecondPanel As System.Windows.Forms.Panel
     Friend WithEvents ThirdPanel As System.Windows.Forms.Panel
     Friend WithEvents FirstExpandablePanel As DevComponents.DotNetBar.ExpandablePanel
-    Friend WithEvents FirstExpandableSplitter As DevComponents.DotNetBar.ExpandableSplitter
-    Friend WithEvents SecondExpandablePanel As DevComponents.DotNetBar.ExpandablePanel
+    Friend WithEvents SearchSplitter As DevComponents.DotNetBar.ExpandableSplitter
+    Friend WithEvents PreviewExpandablePanel As DevComponents.DotNetBar.ExpandablePanel
     Friend WithEvents FourthPanel As System.Windows.Forms.Panel
-    Friend WithEvents ThirdExpandablePanel As DevComponents.DotNetBar.ExpandablePanel
+    Friend WithEvents FilesExpandablePanel As DevComponents.DotNetBar.ExpandablePanel
     Friend WithEvents EighthButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents NinthButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents FifthPanel As System.Windows.Forms.Panel
-    Friend WithEvents TenthButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents PreviewAreaPanel As System.Windows.Forms.Panel
+    Friend WithEvents MoveDownButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ItemsDataGrid As DevComponents.DotNetBar.Controls.DataGridViewX
     Friend WithEvents EleventhButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents TwelfthButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents ThirteenthButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents FourteenthButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents DeleteActionButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents MoveUpButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ItemSelector As FolderSelector
     Friend WithEvents FirstLabel As System.Windows.Forms.Label
     Friend WithEvents SecondLabel As System.Windows.Forms.Label
     Friend WithEvents label1 As System.Windows.Forms.Label
     Friend WithEvents StartDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
     Friend WithEvents EndDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
-    Friend WithEvents ThirdDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
-    Friend WithEvents FirstCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
-    Friend WithEvents SecondCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
-    Friend WithEvents ThirdCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents CreatedDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
+    Friend WithEvents ReadOnlyCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents SystemCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents HiddenCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents accessedCheck As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents modifiedCheck As DevComponents.DotNetBar.Controls.CheckBoxX
-    Friend WithEvents SixthCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents CreatedDateCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents widthCheck As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents heightCheck As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents heightInput As DevComponents.Editors.IntegerInput

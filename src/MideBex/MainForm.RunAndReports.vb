@@ -118,9 +118,9 @@ Partial Public Class MainForm
         ButtonItem2.Enabled = False
         ButtonItem3.Enabled = False
         ButtonItem4.Enabled = False
-        FifthRibbonBar.Enabled = False
-        FourthRibbonBar.Enabled = False
-        SixthRibbonBar2.Enabled = False
+        OptionsRibbonBar.Enabled = False
+        StartRibbonBar.Enabled = False
+        ThreadsRibbonBar.Enabled = False
 
 
     End Sub
@@ -129,9 +129,9 @@ Partial Public Class MainForm
         ButtonItem2.Enabled = True
         ButtonItem3.Enabled = True
         ButtonItem4.Enabled = True
-        FifthRibbonBar.Enabled = True
-        FourthRibbonBar.Enabled = True
-        SixthRibbonBar2.Enabled = True
+        OptionsRibbonBar.Enabled = True
+        StartRibbonBar.Enabled = True
+        ThreadsRibbonBar.Enabled = True
         sp1.Image = My.Resources.gal1_64
         StatusProgressBar.Value = 0
     End Sub
@@ -157,14 +157,14 @@ Partial Public Class MainForm
         ShowNotice()
     End Sub
 
-    Private Sub ShowAbout2()
+    Private Sub ShowHelp()
         StartupModule.ShowMessage("Help",
                               "OK",
                               "http://www.help.example/manual")
     End Sub
 
-    Private Sub OnAboutClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles helpPdfToolStripMenuItem.Click
-        ShowAbout2()
+    Private Sub OnHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles helpPdfToolStripMenuItem.Click
+        ShowHelp()
     End Sub
 #End Region
 

@@ -109,7 +109,7 @@ Partial Public Class MainForm
         _pmOther.Popup(_ribApd_Collection.PointToScreen(e.Location))
     End Sub
 
-    Private Sub OnDeleteClick2(ByVal sender As Object, ByVal e As EventArgs) Handles _btnDeleteSequence.Click
+    Private Sub OnDeleteSequenceClick(ByVal sender As Object, ByVal e As EventArgs) Handles _btnDeleteSequence.Click
         If contextItemId > -1 Then
             DeleteSavedSequence(contextItemId)
         End If
@@ -242,7 +242,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ShowSnapshot(ByVal index As Integer)
-        selectedIndex2 = index
+        selectedSnapshotIndex = index
         For Each irItem As BaseItem In SnapshotPanel.Items
             With CType(irItem, ButtonItem)
                 If CInt(.Tag) = index Then
@@ -272,7 +272,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub AddOriginalSnapshot()
-        selectedIndex2 = 1 : columnIndex = 1
+        selectedSnapshotIndex = 1 : columnIndex = 1
         Dim irImg As Image = CType(currentImage.Clone, Image)
         Dim irTmp As New SnapshotEntry(irImg, String.Intern(Helpers.StringLookup.UnpackString("", 1197549859)), CreateThumbnail(irImg), _
                                        String.Intern(Helpers.StringLookup.UnpackString("", 201110392)))
@@ -324,7 +324,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub UpdateSnapshotButtons()
-        ThirdButton.Enabled = If(itemStates.Count <= 1 OrElse selectedIndex2 <= 1, False, True)
+        DeleteSnapshotButton.Enabled = If(itemStates.Count <= 1 OrElse selectedSnapshotIndex <= 1, False, True)
     End Sub
 
     Private Sub RemoveSnapshot(ByVal index As Integer, Optional ByVal removeEntry As Boolean = True, Optional ByVal updateView As Boolean = True)
@@ -334,7 +334,7 @@ Partial Public Class MainForm
                 itemStates.Remove(index)
             End If
             If updateView Then
-                If index = selectedIndex2 AndAlso index <> 1 Then
+                If index = selectedSnapshotIndex AndAlso index <> 1 Then
                     ShowSnapshot(1)
                 End If
             End If

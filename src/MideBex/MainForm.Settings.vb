@@ -35,8 +35,8 @@ Partial Public Class MainForm
     ' The regex builder opens from the search's name box with the box's pattern; OK hands the new pattern back to it.
     Private Sub OnFileNameRegexClick(ByVal sender As Object, ByVal e As EventArgs) Handles FileNameRegexButton.Click
         Using builder As New CStringProperty
-            builder.RegExTextBox.Text = NinthComboBox.Text
-            If builder.ShowDialog(Me) = DialogResult.OK Then NinthComboBox.Text = builder.Pattern
+            builder.RegExTextBox.Text = FileNameComboBox.Text
+            If builder.ShowDialog(Me) = DialogResult.OK Then FileNameComboBox.Text = builder.Pattern
         End Using
     End Sub
 

@@ -194,7 +194,7 @@ Partial Public Class MainForm
 
             rtiFile.RecalcSize()
 
-            MainTabControl.SelectedTab = FirstTab
+            MainTabControl.SelectedTab = FilesTab
             TipBar.SetTips(StartupModule.Sections(0))
 
             ZoomSlider.Visible = True
@@ -210,7 +210,7 @@ Partial Public Class MainForm
             RibbonTab.FontBold = False
 
             rtiHome.RecalcSize()
-            MainTabControl.SelectedTab = ThirdTab
+            MainTabControl.SelectedTab = ActionsTab
             TipBar.SetTips(StartupModule.Sections(1))
             ZoomSlider.Visible = False
             bSelect.Visible = True
@@ -232,7 +232,7 @@ Partial Public Class MainForm
             rtiView.RecalcSize()
 
             EmptyPlaceholder()
-            MainTabControl.SelectedTab = SecondTab
+            MainTabControl.SelectedTab = PreviewTab
 
             TipBar.SetTips(StartupModule.Sections(2))
 
@@ -301,11 +301,11 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnEncoderChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EleventhComboBox.SelectedIndexChanged
+    Private Sub OnEncoderChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutputEncoderComboBox.SelectedIndexChanged
         If _loadingSettings Then Exit Sub
 
-        If EleventhComboBox.SelectedIndex > 0 Then
-            Dim selectedEncoder As EncoderInfo = AppState.Encoders(selectedIndexes(EleventhComboBox.SelectedIndex))
+        If OutputEncoderComboBox.SelectedIndex > 0 Then
+            Dim selectedEncoder As EncoderInfo = AppState.Encoders(selectedIndexes(OutputEncoderComboBox.SelectedIndex))
             Dim encoder As IEncoder = selectedEncoder.Encoder
 
             PanelEx3.Controls.Clear()
@@ -365,8 +365,8 @@ Partial Public Class MainForm
         rtiFile.Enabled = True
         rtiHome.Enabled = True
         RibbonTab.Enabled = True
-        SixthRibbonBar.Enabled = True
-        SeventhRibbonBar.Enabled = True
+        GalleryRibbonBar.Enabled = True
+        HelpRibbonBar.Enabled = True
         SuperTabItem4.Image = My.Resources.processb1_64
         StatusProgressBar.Value = 0
     End Sub

@@ -46,7 +46,7 @@ Partial Public Class MainForm
     Private thumbnailCache As New Dictionary(Of Integer, Image)
     Private itemStates As New Dictionary(Of Integer, SnapshotEntry)
     Private columnIndex As Integer = 1
-    Private selectedIndex2 As Integer = 1
+    Private selectedSnapshotIndex As Integer = 1
     Private pageNumber As Integer = -1
     Private actionSequence As New List(Of Actions.ActionSequenceItem)
     Private actionIndex As Integer = 0
@@ -81,8 +81,8 @@ Partial Public Class MainForm
         InitializeComponent()
         Me.Text = "BabelImagePro"
 
-        ImageHelpers.ApplySplitterTheme(SecondExpandableSplitter)
-        ImageHelpers.ApplySplitterTheme(FirstExpandableSplitter)
+        ImageHelpers.ApplySplitterTheme(CompareSplitter)
+        ImageHelpers.ApplySplitterTheme(SearchSplitter)
 
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         Me.SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
@@ -166,23 +166,23 @@ Partial Public Class MainForm
         Dim index As Integer = -1
         Dim counter As Integer
 
-        TenthComboBox.Items.Clear()
+        FileTypeComboBox.Items.Clear()
         pendingFiles.Clear()
         For Each decoder As DecoderInfo In AppState.Decoders.Values
-            TenthComboBox.Items.Add(decoder.Name + StringLookup.UnpackString("", 1745393913) + Replace(decoder.Extensions, StringLookup.UnpackString("", 547057342), StringLookup.UnpackString("", 640683773)) + StringLookup.UnpackString("", 894098553))
+            FileTypeComboBox.Items.Add(decoder.Name + StringLookup.UnpackString("", 1745393913) + Replace(decoder.Extensions, StringLookup.UnpackString("", 547057342), StringLookup.UnpackString("", 640683773)) + StringLookup.UnpackString("", 894098553))
             pendingFiles.Add(decoder.Extensions)
             openFilter = openFilter + decoder.Name + StringLookup.UnpackString("", 384207596) + Replace(decoder.Extensions, StringLookup.UnpackString("", 25877701), StringLookup.UnpackString("", 4325344)) + StringLookup.UnpackString("", 1319109855) + decoder.Extensions + StringLookup.UnpackString("", 549432202)
             index += 1
         Next
-        TenthComboBox.Items.Add(StringLookup.UnpackString("", 822438962))
+        FileTypeComboBox.Items.Add(StringLookup.UnpackString("", 822438962))
         pendingFiles.Add(StringLookup.UnpackString("", 579428757))
 
         openFilter += StringLookup.UnpackString("", 1359262918)
         Dim codecNames As String = CodecRegistry.ListNames()
-        TenthComboBox.Items.Add(StringLookup.UnpackString("", 1213082257) + codecNames + StringLookup.UnpackString("", 1706968197))
+        FileTypeComboBox.Items.Add(StringLookup.UnpackString("", 1213082257) + codecNames + StringLookup.UnpackString("", 1706968197))
         pendingFiles.Add(codecNames)
         openFilter = openFilter + StringLookup.UnpackString("", 1114629289) + Replace(codecNames, StringLookup.UnpackString("", 211524136), StringLookup.UnpackString("", 141452740)) + StringLookup.UnpackString("", 1773490146) + codecNames + StringLookup.UnpackString("", 2035232886)
-        TenthComboBox.Items.Add(StringLookup.UnpackString("", 1590120807))
+        FileTypeComboBox.Items.Add(StringLookup.UnpackString("", 1590120807))
         pendingFiles.Add(StringLookup.UnpackString("", 293973225))
         openFilter += StringLookup.UnpackString("", 24392496)
 
@@ -193,20 +193,20 @@ Partial Public Class MainForm
             .Multiselect = True
             .Title = StringLookup.UnpackString("", 2002718278)
         End With
-        TenthComboBox.SelectedItem = TenthComboBox.Items(index + 1)
+        FileTypeComboBox.SelectedItem = FileTypeComboBox.Items(index + 1)
 
         counter = -1
-        EleventhComboBox.Items.Clear()
+        OutputEncoderComboBox.Items.Clear()
         SaveFormatComboBox.Items.Clear()
         selectedIndexes.Clear()
-        EleventhComboBox.Items.Add(StringLookup.UnpackString("", 94807875))
+        OutputEncoderComboBox.Items.Add(StringLookup.UnpackString("", 94807875))
         SaveFormatComboBox.Items.Add(StringLookup.UnpackString("", 1992480676))
         selectedIndexes.Add(-1)
 
         Dim saveFilter As String = ""
         For Each encoder As KeyValuePair(Of Integer, EncoderInfo) In AppState.Encoders
             saveFilter = saveFilter + encoder.Value.Name + StringLookup.UnpackString("", 1155460079) + encoder.Value.DefaultExtension + StringLookup.UnpackString("", 1822904568) + encoder.Value.DefaultExtension + StringLookup.UnpackString("", 852879347)
-            EleventhComboBox.Items.Add(encoder.Value.Name + StringLookup.UnpackString("", 2063345433) + Replace(encoder.Value.Extensions, StringLookup.UnpackString("", 178987388), StringLookup.UnpackString("", 777483069)) + StringLookup.UnpackString("", 1551481542))
+            OutputEncoderComboBox.Items.Add(encoder.Value.Name + StringLookup.UnpackString("", 2063345433) + Replace(encoder.Value.Extensions, StringLookup.UnpackString("", 178987388), StringLookup.UnpackString("", 777483069)) + StringLookup.UnpackString("", 1551481542))
             SaveFormatComboBox.Items.Add(encoder.Value.Name + StringLookup.UnpackString("", 392365450) + Replace(encoder.Value.Extensions, StringLookup.UnpackString("", 1122004179), StringLookup.UnpackString("", 1578078278)) + StringLookup.UnpackString("", 2084820710))
             selectedIndexes.Add(encoder.Key)
             counter += 1
@@ -221,7 +221,7 @@ Partial Public Class MainForm
         _secondaryItems.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyPictures
         _secondaryItems.FilterIndex = 0
 
-        EleventhComboBox.SelectedItem = EleventhComboBox.Items(0)
+        OutputEncoderComboBox.SelectedItem = OutputEncoderComboBox.Items(0)
         SaveFormatComboBox.SelectedItem = SaveFormatComboBox.Items(0)
     End Sub
 

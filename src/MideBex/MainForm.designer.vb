@@ -2,8 +2,8 @@ Namespace MideBex
 Partial Class MainForm
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
-    Friend WithEvents PrimaryButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents SecondaryButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ThumbnailsViewButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents DetailsViewButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents FirstItemContainer2 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents SecondItemContainer2 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents ThirdItemContainer2 As DevComponents.DotNetBar.ItemContainer
@@ -27,54 +27,54 @@ Partial Class MainForm
     Friend WithEvents EighteenthItemContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents itemContainer34 As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents State As FolderSelector
-    Friend WithEvents ThirdButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents DeleteSnapshotButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents QuantityInput As DevComponents.Editors.IntegerInput
-    Friend WithEvents FirstComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents SizeUnitComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents FirstComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents SecondComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents SecondComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ResolutionComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents ThirdComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FourthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FifthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents SixthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents SeventhComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents ThirdComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents WidthComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents EighthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents NinthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents EleventhComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwelfthComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents FourthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents HeightComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents ThirteenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FourteenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FifteenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents SixteenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents SeventeenthComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents FifthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents AccessedDateComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents EighteenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents NineteenthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentiethComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentyFirstComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentySecondComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents SixthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ModifiedDateComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents TwentyThirdComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentyFourthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentyFifthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentySixthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentySeventhComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents SeventhComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents CreatedDateComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents TwentyEighthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents TwentyNinthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtiethComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtyFirstComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtySecondComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents EighthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents SizeComparerComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents ThirtyThirdComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtyFourthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtyFifthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtySixthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtySeventhComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents NinthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents FileNameComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents ThirtyEighthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents ThirtyNinthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FortiethComboItem As DevComponents.Editors.ComboItem
@@ -86,8 +86,8 @@ Partial Class MainForm
     Friend WithEvents FortySixthComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FortySeventhComboItem As DevComponents.Editors.ComboItem
     Friend WithEvents FortyEighthComboItem As DevComponents.Editors.ComboItem
-    Friend WithEvents TenthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
-    Friend WithEvents EleventhComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents FileTypeComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents OutputEncoderComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents MaskedTextBox As DevComponents.DotNetBar.Controls.MaskedTextBoxAdv
     Friend WithEvents TwelfthComboBox As DevComponents.DotNetBar.Controls.ComboBoxEx
     Friend WithEvents FortyNinthComboItem As DevComponents.Editors.ComboItem
@@ -97,8 +97,8 @@ Partial Class MainForm
     Friend WithEvents RibbonTab As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents TabPanel As DevComponents.DotNetBar.TabControlPanel
     Friend WithEvents TabItem As DevComponents.DotNetBar.TabItem
-    Friend WithEvents FourthRibbonBar As DevComponents.DotNetBar.RibbonBar
-    Friend WithEvents FifthRibbonBar As DevComponents.DotNetBar.RibbonBar
-    Friend WithEvents SixthRibbonBar2 As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents StartRibbonBar As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents OptionsRibbonBar As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents ThreadsRibbonBar As DevComponents.DotNetBar.RibbonBar
 End Class
 End Namespace

@@ -254,11 +254,11 @@ Namespace MideBex
                 End If
 
                 'view
-                If PrimaryButton.Checked Then
+                If ThumbnailsViewButton.Checked Then
                     .View = ViewMode.Thumbnails
                 End If
 
-                If SecondaryButton.Checked Then
+                If DetailsViewButton.Checked Then
                     .View = ViewMode.Details
                 End If
                 'view
