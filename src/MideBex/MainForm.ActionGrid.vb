@@ -168,15 +168,15 @@ Namespace MideBex
 
         Private Sub UpdateToolbarState()
             MoveUpButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0 AndAlso ItemsDataGrid.SelectedRows(0).Index > 0
-            InsertButton.Enabled = MoveUpButton.Enabled
+            MoveUpMenuButton.Enabled = MoveUpButton.Enabled
             MoveDownButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0 AndAlso ItemsDataGrid.SelectedRows(0).Index < ItemsDataGrid.Rows.Count - 1
-            FormatButton.Enabled = MoveDownButton.Enabled
+            MoveDownMenuButton.Enabled = MoveDownButton.Enabled
             ClearAllButton.Enabled = ItemsDataGrid.Rows.Count > 0
             DeleteActionButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0
-            TableButton.Enabled = DeleteActionButton.Enabled
+            DeleteActionMenuButton.Enabled = DeleteActionButton.Enabled
             SaveSequenceButton.Enabled = ItemsDataGrid.Rows.Count > 0
-            ConfigureButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0
-            ViewButton.Enabled = ConfigureButton.Enabled
+            DuplicateActionButton.Enabled = ItemsDataGrid.SelectedRows.Count > 0
+            DuplicateActionMenuButton.Enabled = DuplicateActionButton.Enabled
         End Sub
 
         Private Sub HandleCellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles ItemsDataGrid.CellClick
@@ -189,7 +189,7 @@ Namespace MideBex
             End If
         End Sub
 
-        Private Sub OpenSelectedAction(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteActionButton.Click, TableButton.Click
+        Private Sub DeleteSelectedAction(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteActionButton.Click, DeleteActionMenuButton.Click
             If ItemsDataGrid.SelectedRows.Count > 0 Then
                 RemoveAction(ItemsDataGrid.SelectedRows(0).Index, True)
             End If
@@ -306,13 +306,13 @@ Namespace MideBex
             End If
         End Sub
 
-        Private Sub MoveSelectedUp(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub MoveSelectedDown(ByVal sender As Object, ByVal e As EventArgs)
             If ItemsDataGrid.SelectedRows.Count > 0 Then
                 MoveActionItem(ItemsDataGrid.SelectedRows(0).Index, 1)
             End If
         End Sub
 
-        Private Sub MoveSelectedDown(ByVal sender As Object, ByVal e As EventArgs) Handles MoveUpButton.Click
+        Private Sub MoveSelectedUp(ByVal sender As Object, ByVal e As EventArgs) Handles MoveUpButton.Click
             If ItemsDataGrid.SelectedRows.Count > 0 Then
                 MoveActionItem(ItemsDataGrid.SelectedRows(0).Index, -1)
             End If

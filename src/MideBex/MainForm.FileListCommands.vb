@@ -114,19 +114,19 @@ Partial Public Class MainForm
     ''' Suche nach Text im Textfeld
     ''' </summary>
     Private Sub OnSearchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFilter.Click
-        ApplyViewFilter(Me.txtSearch.TextBox.Text)
+        FindPreviousMatch(Me.txtSearch.TextBox.Text)
     End Sub
 
     Private Sub RefreshCommandStates(ByVal sender As Object) Handles txtSearch.InputTextChanged
-        progressTotal = -1
+        matchIndex = -1
         btnFindNext.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "")
-        btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+        btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And matchIndex > 0)
     End Sub
 
     Private Sub OnSearchTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
-        progressTotal = -1
+        matchIndex = -1
         btnFindNext.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "")
-        btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+        btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And matchIndex > 0)
     End Sub
 
     Private Sub OnSearchKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyDown
@@ -140,11 +140,11 @@ Partial Public Class MainForm
         FindNextMatch(Me.txtSearch.TextBox.Text)
     End Sub
 
-    Private Sub OnNewItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnInvertSelectionClick(ByVal sender As Object, ByVal e As System.EventArgs)
         ToggleSelection()
     End Sub
 
-    Private Sub OnRefreshRequested(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAbout.Click
+    Private Sub OnAboutClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAbout.Click
         ShowAbout()
     End Sub
 
@@ -153,11 +153,11 @@ Partial Public Class MainForm
         ItemSuperTooltip.HideTooltip()
     End Sub
 
-    Private Sub OnMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenSelectedFileClick(ByVal sender As Object, ByVal e As System.EventArgs)
         OpenSelectedFile()
     End Sub
 
-    Private Sub OnOpenFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToFolderButton.Click
+    Private Sub OnCopyToFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToFolderButton.Click
         CopySelectedFiles()
     End Sub
 
@@ -165,7 +165,7 @@ Partial Public Class MainForm
         CopySelectedFilesToClipboard()
     End Sub
 
-    Private Sub OnPasteClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenContainingFolderClick(ByVal sender As Object, ByVal e As System.EventArgs)
         OpenContainingFolder()
     End Sub
 
@@ -174,7 +174,7 @@ Partial Public Class MainForm
         CancelTooltip()
     End Sub
 
-    Private Sub OnOpenFileLocationClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewSelectedButton.Click
+    Private Sub OnPreviewSelectedClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewSelectedButton.Click
         If fileListView.SelectedItems.Count > 0 Then
             pageNumber = fileListView.SelectedItems(0).Index
             LoadImageFile(AppState.Files(CInt(fileListView.SelectedItems(0).Tag)).FullName)
@@ -199,7 +199,7 @@ Partial Public Class MainForm
 #Region "User Key"
     Private Sub OnListMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim item As ListViewItem = fileListView.GetItemAt(e.X, e.Y)
-        If Not item Is Nothing Then progressTotal = item.Index : btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And progressTotal > 0)
+        If Not item Is Nothing Then matchIndex = item.Index : btnFilter.Enabled = (btnExport.Enabled And Not txtSearch.TextBox.Text = "" And matchIndex > 0)
     End Sub
 
     Private Sub OnListDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -245,7 +245,7 @@ Partial Public Class MainForm
         SortItems()
     End Sub
 
-    Private Sub OnSortAndRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearListButton.Click
+    Private Sub OnClearListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearListButton.Click
         ClearAll()
         UpdateMenuStates()
     End Sub
@@ -254,11 +254,11 @@ Partial Public Class MainForm
         RemoveSelectedItems()
     End Sub
 
-    Private Sub OnRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExport.Click
+    Private Sub OnExportListClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExport.Click
         ExportListWithDialog()
     End Sub
 
-    Private Sub OnPropertiesClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnLoadListClick(ByVal sender As Object, ByVal e As System.EventArgs)
         LoadFromChosenFile()
     End Sub
 

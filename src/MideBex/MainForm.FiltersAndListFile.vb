@@ -70,7 +70,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnModifiedDateCheckChanged(sender As Object, e As EventArgs) Handles ModifiedDateCheckBox.CheckedChanged
 			ModifiedDateComparerComboBox.Enabled = ModifiedDateCheckBox.Checked
-			EndDateInput.Enabled = ModifiedDateCheckBox.Checked
+			ModifiedDateInput.Enabled = ModifiedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
 			AppState.SearchOptions.ModifiedDate = ModifiedDateCheckBox.Checked
@@ -81,7 +81,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub OnAccessedDateCheckChanged(sender As Object, e As EventArgs)
 			AccessedDateComparerComboBox.Enabled = AccessedDateCheckBox.Checked
-			StartDateInput.Enabled = AccessedDateCheckBox.Checked
+			AccessedDateInput.Enabled = AccessedDateCheckBox.Checked
 
 			If _loadingSettings Then Exit Sub
 			AppState.SearchOptions.AccessedDate = AccessedDateCheckBox.Checked
@@ -194,7 +194,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub SetModifiedDate(ymodifiedIndex As Integer, ymodifiedValue As Date)
 			ModifiedDateComparerComboBox.SelectedItem = ModifiedDateComparerComboBox.Items(ymodifiedIndex)
-			EndDateInput.Value = ymodifiedValue
+			ModifiedDateInput.Value = ymodifiedValue
 		End Sub
 
 		''' <summary>
@@ -202,7 +202,7 @@ Namespace MideBex
 		''' </summary>
 		Private Sub SetAccessedDate(yaccessedIndex As Integer, yaccessedValue As Date)
 			AccessedDateComparerComboBox.SelectedItem = AccessedDateComparerComboBox.Items(yaccessedIndex)
-			StartDateInput.Value = yaccessedValue
+			AccessedDateInput.Value = yaccessedValue
 		End Sub
 
 		''' <summary>

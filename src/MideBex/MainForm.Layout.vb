@@ -4,7 +4,7 @@ Partial Public Class MainForm
 
     Friend WithEvents rtiFile, rtiHome, rtiView As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents ApplyAllButton, ApplyCurrentButton, DefaultImageButton, NextButton, PreviousButton, LivePreviewButton, SingleViewButton, SplitViewButton, SyncViewButton,
-        _btnSaveSnapshot, copyImageToolStripMenuItem, SaveSequenceButton, ConfigureButton, ClearAllButton, _btnLoadSequence, _btnPreviewSequence, _btnDeleteSequence,
+        _btnSaveSnapshot, copyImageToolStripMenuItem, SaveSequenceButton, DuplicateActionButton, ClearAllButton, _btnLoadSequence, _btnPreviewSequence, _btnDeleteSequence,
         ClearListButton, btnExport, ItemsButton, ItemsButton2, ItemsButton3, ItemsButton4, ItemsButton5, ItemsButton6, SelectionButton, CopyToFolderButton, CopyToClipboardButton,
         PreviewSelectedButton, OpenSelectedButton, OpenFolderButton, PropertiesButton, btnGroupNone, btnGroupByDate, btnGroupByType, miSlideshow, btnSort, SortDateButton,
         SortAscendingButton, btnSortBySize, btnSortBytime, btnFileorderDescending, btnFindNext, btnFilter, SuperTabItem4, btnContinueWithErrors, btnLinkImages,
@@ -71,17 +71,17 @@ Partial Public Class MainForm
         Me.MoveUpButton = New DevComponents.DotNetBar.ButtonItem("FourteenthButton", "Move up")
         Me.MoveDownButton = New DevComponents.DotNetBar.ButtonItem("TenthButton", "Move down")
         Me.DeleteActionButton = New DevComponents.DotNetBar.ButtonItem("ThirteenthButton", "Delete")
-        Me.ConfigureButton = New DevComponents.DotNetBar.ButtonItem("ConfigureButton", "Duplicate")
+        Me.DuplicateActionButton = New DevComponents.DotNetBar.ButtonItem("ConfigureButton", "Duplicate")
         Me.ClearAllButton = New DevComponents.DotNetBar.ButtonItem("ClearAllButton", "Clear")
         Me.SaveSequenceButton = New DevComponents.DotNetBar.ButtonItem("SaveSequenceButton", "Save sequence")
         Me._gpFltGallery = New DevComponents.DotNetBar.GalleryContainer()
         Me.RunButton = New DevComponents.DotNetBar.ButtonItem("RunButton", "Templates")
         Me.ToolsButton = New DevComponents.DotNetBar.ButtonItem("ToolsButton", "Action")
-        Me.InsertButton = New DevComponents.DotNetBar.ButtonItem("InsertButton", "Move up")
-        Me.FormatButton = New DevComponents.DotNetBar.ButtonItem("FormatButton", "Move down")
-        Me.TableButton = New DevComponents.DotNetBar.ButtonItem("TableButton", "Delete")
-        Me.ViewButton = New DevComponents.DotNetBar.ButtonItem("ViewButton", "Duplicate")
-        Me.ToolsButton.SubItems.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.InsertButton, Me.FormatButton, Me.TableButton, Me.ViewButton})
+        Me.MoveUpMenuButton = New DevComponents.DotNetBar.ButtonItem("InsertButton", "Move up")
+        Me.MoveDownMenuButton = New DevComponents.DotNetBar.ButtonItem("FormatButton", "Move down")
+        Me.DeleteActionMenuButton = New DevComponents.DotNetBar.ButtonItem("TableButton", "Delete")
+        Me.DuplicateActionMenuButton = New DevComponents.DotNetBar.ButtonItem("ViewButton", "Duplicate")
+        Me.ToolsButton.SubItems.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.MoveUpMenuButton, Me.MoveDownMenuButton, Me.DeleteActionMenuButton, Me.DuplicateActionMenuButton})
         Me._pmOther = New DevComponents.DotNetBar.ButtonItem("_pmOther", "Saved sequence")
         Me._btnLoadSequence = New DevComponents.DotNetBar.ButtonItem("_btnLoadSequence", "Load")
         Me._btnPreviewSequence = New DevComponents.DotNetBar.ButtonItem("_btnPreviewSequence", "Append")
@@ -165,7 +165,7 @@ Partial Public Class MainForm
         Me.ribbonBar3.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.SortNoneButton, Me.SortNameButton, Me.btnSortBySize, Me.btnSortBytime, Me.SortDateButton, Me.SortAscendingButton, Me.btnFileorderDescending, Me.btnSort})
         Me.ribbonBar4.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.txtSearch, Me.btnFindNext, Me.btnFilter})
         Me.ActionsRibbonBar.Items.Add(Me.slct)
-        Me.ribbonBar5.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.MoveUpButton, Me.MoveDownButton, Me.DeleteActionButton, Me.ConfigureButton, Me.ClearAllButton, Me.SaveSequenceButton})
+        Me.ribbonBar5.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.MoveUpButton, Me.MoveDownButton, Me.DeleteActionButton, Me.DuplicateActionButton, Me.ClearAllButton, Me.SaveSequenceButton})
         Me._ribApd_Collection.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me._gpFltGallery, Me.RunButton})
         Me.RibbonBar7.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.DefaultImageButton, Me.previewImageRandomButton, Me.PreviousButton, Me.NextButton, Me.ApplyCurrentButton, Me.ApplyAllButton, Me.LivePreviewButton, Me.previewRefreshButton})
         Me.RibbonBar8.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.SingleViewButton, Me.SplitViewButton, Me.SyncViewButton})
@@ -223,13 +223,13 @@ Partial Public Class MainForm
         Me.CreatedDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 2), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
         Me.ModifiedDateCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Modified", .Location = New Point(4, 28), .Width = 86}
         Me.ModifiedDateComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 28), .Width = 50}
-        Me.EndDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 28), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
+        Me.ModifiedDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 28), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
         Me.AccessedDateCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX With {.Text = "Accessed", .Location = New Point(4, 54), .Width = 86}
         Me.AccessedDateComparerComboBox = New DevComponents.DotNetBar.Controls.ComboBoxEx With {.Location = New Point(90, 54), .Width = 50}
-        Me.StartDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 54), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
+        Me.AccessedDateInput = New DevComponents.Editors.DateTimeAdv.DateTimeInput With {.Location = New Point(144, 54), .Width = 140, .Format = DateTimePickerFormat.Short, .Enabled = False}
         Me.DatesGroupPanel = New DevComponents.DotNetBar.Controls.GroupPanel With {.Text = "Dates", .Dock = DockStyle.Top, .Height = 102}
-        Me.DatesGroupPanel.Controls.AddRange(New Control() {Me.CreatedDateCheckBox, Me.CreatedDateComparerComboBox, Me.CreatedDateInput, Me.ModifiedDateCheckBox, Me.ModifiedDateComparerComboBox, Me.EndDateInput,
-            Me.AccessedDateCheckBox, Me.AccessedDateComparerComboBox, Me.StartDateInput})
+        Me.DatesGroupPanel.Controls.AddRange(New Control() {Me.CreatedDateCheckBox, Me.CreatedDateComparerComboBox, Me.CreatedDateInput, Me.ModifiedDateCheckBox, Me.ModifiedDateComparerComboBox, Me.ModifiedDateInput,
+            Me.AccessedDateCheckBox, Me.AccessedDateComparerComboBox, Me.AccessedDateInput})
         For Each c As ComboBox In New ComboBox() {Me.SizeComparerComboBox, Me.WidthComparerComboBox, Me.HeightComparerComboBox, Me.ResolutionComparerComboBox, Me.CreatedDateComparerComboBox, Me.ModifiedDateComparerComboBox, Me.AccessedDateComparerComboBox}
             c.DropDownStyle = ComboBoxStyle.DropDownList
             c.Items.AddRange(New Object() {">", ">=", "=", "<=", "<"})
@@ -393,12 +393,12 @@ Partial Public Class MainForm
         AddHandler Me.fileListView.MouseEnter, AddressOf OnListEnter
         AddHandler Me.fileListView.MouseLeave, AddressOf OnListMouseLeave
         AddHandler Me.fileListView.KeyDown, AddressOf OnListKeyDown
-        AddHandler Me.flOpenButton.Click, AddressOf OnPropertiesClick
+        AddHandler Me.flOpenButton.Click, AddressOf OnLoadListClick
         AddHandler Me._flAddButton.Click, AddressOf AddFiles
-        AddHandler Me.ItemsButton.Click, AddressOf OnNewItemClick
+        AddHandler Me.ItemsButton.Click, AddressOf OnInvertSelectionClick
         AddHandler Me.OpenSelectedButton.Click, AddressOf OnOpenFileClick
-        AddHandler Me.OpenFolderButton.Click, AddressOf OnPasteClick
-        AddHandler Me.PropertiesButton.Click, AddressOf OnMenuItemClick
+        AddHandler Me.OpenFolderButton.Click, AddressOf OnOpenContainingFolderClick
+        AddHandler Me.PropertiesButton.Click, AddressOf OnOpenSelectedFileClick
         AddHandler Me.btnSortBySize.Click, AddressOf OnSortSizeClick
         AddHandler Me.btnSortBytime.Click, AddressOf OnSortTypeClick
         AddHandler Me.btnFileorderDescending.Click, AddressOf OnSortDescendingClick
@@ -406,9 +406,9 @@ Partial Public Class MainForm
         AddHandler Me.WidthComparerComboBox.SelectedIndexChanged, AddressOf OnWidthComparerChanged
         AddHandler Me.HeightComparerComboBox.SelectedIndexChanged, AddressOf OnHeightComparerChanged
         AddHandler Me.AccessedDateCheckBox.CheckedChanged, AddressOf OnAccessedDateCheckChanged
-        AddHandler Me.MoveDownButton.Click, AddressOf MoveSelectedUp
-        AddHandler Me.FormatButton.Click, AddressOf MoveSelectedUp
-        AddHandler Me.InsertButton.Click, AddressOf MoveSelectedDown
+        AddHandler Me.MoveDownButton.Click, AddressOf MoveSelectedDown
+        AddHandler Me.MoveDownMenuButton.Click, AddressOf MoveSelectedDown
+        AddHandler Me.MoveUpMenuButton.Click, AddressOf MoveSelectedUp
         AddHandler Me.ClearAllButton.Click, AddressOf ConfirmAndClear
         AddHandler Me.HoverTimer.Tick, AddressOf HandleHoverTimerTick
         AddHandler Me.ItemsDataGrid.SelectionChanged, AddressOf HandleSelectionChanged

@@ -19,7 +19,7 @@ Partial Public Class MainForm
         Me.ItemsButton5.Enabled = Me.ItemsButton.Enabled
         Me.ItemsButton6.Enabled = Me.ItemsButton.Enabled
         Me.btnFindNext.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = ""
-        Me.btnFilter.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = "" And Me.progressTotal > 0
+        Me.btnFilter.Enabled = Me.ItemsButton.Enabled And Not Me.txtSearch.TextBox.Text = "" And Me.matchIndex > 0
         Me.txtSearch.Enabled = Me.ItemsButton.Enabled
     End Sub
 
@@ -226,7 +226,7 @@ Partial Public Class MainForm
         Dim thumbnail As Image = Nothing
         Me.ItemSuperTooltip.HideTooltip()
 
-        Dim item As ListViewItem = Me.fileListView.Items(Me.dragIndex)
+        Dim item As ListViewItem = Me.fileListView.Items(Me.hoveredIndex)
         Dim fileIndex As Integer = CInt(item.Tag)
         Dim file As FileInfo = AppState.Files(fileIndex)
         Dim displayName As String = AppState.NamesById(fileIndex)
@@ -309,11 +309,11 @@ Partial Public Class MainForm
 #Region "Events"
     Private Sub OnItemHover(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemMouseHoverEventArgs)
         If AppState.ShowThumbnails Then
-            If Not Me.dragIndex = e.Item.Index Then
+            If Not Me.hoveredIndex = e.Item.Index Then
                 Me.CancelTooltip()
                 Me.ItemSuperTooltip.HideTooltip()
             End If
-            Me.dragIndex = e.Item.Index
+            Me.hoveredIndex = e.Item.Index
             Me.ShowItemTooltip()
         End If
     End Sub
@@ -326,7 +326,7 @@ Partial Public Class MainForm
                                String.Intern(Helpers.StringLookup.UnpackString("", 1941589615)))
     End Sub
 
-    Private Sub ApplyViewFilter(ByVal searchText As String)
+    Private Sub FindPreviousMatch(ByVal searchText As String)
         Dim match As ListViewItem = Nothing
         Dim pattern As String = ""
         Select Case AppState.FileListSettings.View
@@ -336,11 +336,11 @@ Partial Public Class MainForm
                 pattern = String.Intern(Helpers.StringLookup.UnpackString("", 7437836)) & ImageHelpers.NormalizeText(searchText) & String.Intern(Helpers.StringLookup.UnpackString("", 1807759438))
         End Select
         Dim matcher As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        If Me.progressTotal - 1 < 0 Then
-            Me.progressTotal = 0
+        If Me.matchIndex - 1 < 0 Then
+            Me.matchIndex = 0
         End If
         Dim index As Integer
-        For index = Me.progressTotal - 1 To 0 Step -1
+        For index = Me.matchIndex - 1 To 0 Step -1
             Dim candidate As ListViewItem = Me.fileListView.Items(index)
             If matcher.Match(candidate.SubItems(1).Text).Success Then
                 match = candidate
@@ -348,10 +348,10 @@ Partial Public Class MainForm
             End If
         Next
         If Not match Is Nothing Then
-            Me.fileListView.Items(Me.progressTotal).Selected = False
-            Me.progressTotal = match.Index
+            Me.fileListView.Items(Me.matchIndex).Selected = False
+            Me.matchIndex = match.Index
             match.Selected = True
-            Me.fileListView.EnsureVisible(Me.progressTotal)
+            Me.fileListView.EnsureVisible(Me.matchIndex)
         End If
     End Sub
 
@@ -365,8 +365,8 @@ Partial Public Class MainForm
                 pattern = String.Intern(Helpers.StringLookup.UnpackString("", 578471291)) & ImageHelpers.NormalizeText(searchText) & String.Intern(Helpers.StringLookup.UnpackString("", 268734284))
         End Select
         Dim matcher As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        If Me.progressTotal >= Me.fileListView.Items.Count Then Me.progressTotal = 0
-        Dim index As Integer = (Me.progressTotal + 1) Mod Me.fileListView.Items.Count
+        If Me.matchIndex >= Me.fileListView.Items.Count Then Me.matchIndex = 0
+        Dim index As Integer = (Me.matchIndex + 1) Mod Me.fileListView.Items.Count
         Dim lastIndex As Integer = Me.fileListView.Items.Count - 1
         For index = index To lastIndex
             Dim candidate As ListViewItem = Me.fileListView.Items(index)
@@ -376,10 +376,10 @@ Partial Public Class MainForm
             End If
         Next
         If Not match Is Nothing Then
-            If Me.progressTotal > -1 Then Me.fileListView.Items(Me.progressTotal).Selected = False
-            Me.progressTotal = match.Index
+            If Me.matchIndex > -1 Then Me.fileListView.Items(Me.matchIndex).Selected = False
+            Me.matchIndex = match.Index
             match.Selected = True
-            Me.fileListView.EnsureVisible(Me.progressTotal)
+            Me.fileListView.EnsureVisible(Me.matchIndex)
         End If
     End Sub
 #End Region

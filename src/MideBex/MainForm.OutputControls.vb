@@ -59,10 +59,10 @@ Partial Public Class MainForm
     Friend WithEvents ExitButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents HelpMenuButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents ToolsButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents ViewButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents InsertButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents FormatButton As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents TableButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents DuplicateActionMenuButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents MoveUpMenuButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents MoveDownMenuButton As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents DeleteActionMenuButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents SidePanel As DevComponents.DotNetBar.ExpandablePanel
     Friend WithEvents ContentPanel As System.Windows.Forms.Panel
     Friend WithEvents ZoomSlider As DevComponents.DotNetBar.SliderItem

@@ -60,7 +60,7 @@ Partial Public Class MainForm
         With AppState.SearchOptions
             .AccessedDate = AccessedDateCheckBox.Checked
             .AccessedDateComparer = CType(AccessedDateComparerComboBox.SelectedIndex, ImageKind)
-            .AccessedDateValue = StartDateInput.Value
+            .AccessedDateValue = AccessedDateInput.Value
             .ArchivedAttribute = CType(ArchivedCheckBox.CheckState, CheckState)
             .CreatedDate = CreatedDateCheckBox.Checked
             .CreatedDateComparer = CType(CreatedDateComparerComboBox.SelectedIndex, ImageKind)
@@ -74,7 +74,7 @@ Partial Public Class MainForm
             .HiddenAttribute = CType(HiddenCheckBox.CheckState, CheckState)
             .ModifiedDate = ModifiedDateCheckBox.Checked
             .ModifiedDateComparer = CType(ModifiedDateComparerComboBox.SelectedIndex, ImageKind)
-            .ModifiedDateValue = EndDateInput.Value
+            .ModifiedDateValue = ModifiedDateInput.Value
             .ReadOnlyAttribute = CType(ReadOnlyCheckBox.CheckState, CheckState)
             .Resolution = ResolutionCheckBox.Checked
             .ResolutionComparer = CType(ResolutionComparerComboBox.SelectedIndex, ImageKind)
@@ -126,13 +126,13 @@ Partial Public Class MainForm
             CreatedDateComparerComboBox.SelectedIndex = .CreatedDateComparer
             CreatedDateCheckBox.Checked = .CreatedDate
             ArchivedCheckBox.CheckState = .ArchivedAttribute
-            StartDateInput.Value = .AccessedDateValue
+            AccessedDateInput.Value = .AccessedDateValue
             AccessedDateComparerComboBox.SelectedIndex = .AccessedDateComparer
             AccessedDateCheckBox.Checked = .AccessedDate
             HiddenCheckBox.CheckState = .HiddenAttribute
             ModifiedDateCheckBox.Checked = .ModifiedDate
             ModifiedDateComparerComboBox.SelectedIndex = .ModifiedDateComparer
-            EndDateInput.Value = .ModifiedDateValue
+            ModifiedDateInput.Value = .ModifiedDateValue
         End With
         suppressSync = Resized
     End Sub

@@ -57,8 +57,8 @@ Partial Class MainForm
     Friend WithEvents FirstLabel As System.Windows.Forms.Label
     Friend WithEvents SecondLabel As System.Windows.Forms.Label
     Friend WithEvents label1 As System.Windows.Forms.Label
-    Friend WithEvents StartDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
-    Friend WithEvents EndDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
+    Friend WithEvents AccessedDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
+    Friend WithEvents ModifiedDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
     Friend WithEvents CreatedDateInput As DevComponents.Editors.DateTimeAdv.DateTimeInput
     Friend WithEvents ReadOnlyCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents SystemCheckBox As DevComponents.DotNetBar.Controls.CheckBoxX

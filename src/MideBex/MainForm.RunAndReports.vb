@@ -183,13 +183,13 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub RunSelectedAction()
+    Private Sub DuplicateSelectedAction()
         Dim checkedItem As Actions.ActionSequenceItem = actionSequence(actionIndex).Clone()
         AddAction(checkedItem.Action, checkedItem.InUse)
     End Sub
 
-    Private Sub OnRunSelectedClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfigureButton.Click, ViewButton.Click
-        RunSelectedAction()
+    Private Sub OnDuplicateActionClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DuplicateActionButton.Click, DuplicateActionMenuButton.Click
+        DuplicateSelectedAction()
     End Sub
 
 #End Region

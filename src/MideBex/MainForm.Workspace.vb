@@ -30,11 +30,11 @@ Partial Public Class MainForm
     Private ReadOnly StandardPen As Pen = New Pen(Color.FromArgb(217, 217, 217), 1)
     Private hoverStep As Integer = 0
     Private FileExplorerHoverFile As String = ""
-    Private dragIndex As Integer = 0
+    Private hoveredIndex As Integer = 0
     Private tooltipInfos As New Dictionary(Of String, SuperTooltipInfo)
     Private actionsByKey As New Dictionary(Of String, ActionInfo)
     Private isDragging As Boolean = False
-    Private progressTotal As Integer = 0
+    Private matchIndex As Integer = 0
     Private isCancelled As Boolean = False
     Private processedCount As Integer = 0
     Private isPaused As Boolean = False
